@@ -163,6 +163,9 @@ namespace UDataClass
         public string L11ZAxisLabel;
         public string L11ZAxisUnitsLabel;
 
+        public enum DataType { ComplexSingle = 2, ComplexDouble = 4, BiOrdinateComplexSingle = 5, BiOrdinateComplexDouble = 6 }
+        public enum AbscissaSpacingType { Uneven = 0, Even = 1 }
+
         /// <summary>
         /// The defaults describe a time response channel with 1024 evenly spaced real
         /// single-precision points.
