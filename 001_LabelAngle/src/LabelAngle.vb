@@ -9,6 +9,9 @@ Partial Public Class LabelAngle
     Public Enum Orientations
         Horizontal = 0
         Vertical = 1
+        ' Other names for the one vertical drawing in OnPaint: turned 90 degrees counter-clockwise.
+        VerticalDown = Vertical
+        ccw_90_Degrees = Vertical
     End Enum
 
     Private varOrient As Integer
@@ -52,7 +55,7 @@ Partial Public Class LabelAngle
                     Case Drawing.ContentAlignment.TopCenter, Drawing.ContentAlignment.TopLeft, Drawing.ContentAlignment.TopRight
                         PointX = SF.Width
                     Case Drawing.ContentAlignment.MiddleCenter, Drawing.ContentAlignment.MiddleLeft, Drawing.ContentAlignment.MiddleRight
-                        PointX = Height - SF.Width / 2
+                        PointX = (Height + SF.Width) / 2
                 End Select
 
                 ' Translate before rotating: the origin moves PointX pixels down, and after the

@@ -5,6 +5,7 @@ Public Class LineCombo
     Public Enum FocusStyleEnum As Byte
         IDE = 0
         Normal = 1
+        Standard = Normal
     End Enum
     ''' <summary>
     ''' This captures the system colours when the control is built. They are recalculated only when

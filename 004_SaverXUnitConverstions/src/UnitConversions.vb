@@ -572,3 +572,23 @@ Public Class UnitConversions
     End Enum
 
 End Class
+
+''' <summary>
+''' The names the program's forms use for the indexes and modes above: Units.Temp is UnitsID.T,
+''' UnitSetting.SpeedMPH is UnitsID.Speed, and mode 0 is the English unit (G, Mi/H), 1 the metric.
+''' </summary>
+Public Enum Units
+    Temp = UnitConversions.UnitsID.T
+End Enum
+
+Public Enum UnitMode
+    English = UnitConversions.UnitAccel.G
+End Enum
+
+Public Class UnitSetting
+    Public Const SpeedMPH As Integer = UnitConversions.UnitsID.Speed
+    Enum UnitModes
+        English = UnitConversions.UnitSpeed.MPH
+        Metric = UnitConversions.UnitSpeed.kmPH
+    End Enum
+End Class
