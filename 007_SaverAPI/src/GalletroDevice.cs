@@ -12,7 +12,7 @@ using Newtonsoft.Json;
 
 namespace SaverAPI
 {
-    public class GalletroDevice : IDisposable
+    public partial class GalletroDevice : IDisposable
     {
         protected static int cmdIDCnt = 0;
         protected GalletroDeviceClass DeviceClass = GalletroDeviceClass.Undefined;

@@ -778,7 +778,11 @@ namespace SaverAPI
         //======== Private Methods ========
         private bool UpdateFileInfo()
         {
-            return false;
+            // Takes the content, size and creation time from the named file; a missing file leaves them unset.
+            if (fileName == null || !System.IO.File.Exists(fileName)) return false;
+            SetContent(System.IO.File.ReadAllBytes(fileName));
+            fileCreated = System.IO.File.GetCreationTimeUtc(fileName);
+            return true;
         }
 
         /// <summary>

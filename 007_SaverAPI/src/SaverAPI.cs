@@ -19,7 +19,8 @@ namespace SaverAPI
     /// Holds the JSON text of a command, an optional binary payload and the command ID it is sent
     /// with.
     /// </summary>
-    class CommandInfo
+    public partial class GalletroDevice {
+    internal class CommandInfo
     {
         public string jsonTxt {get; set;}
         public byte[] jsonBinary {get; set;}
@@ -27,6 +28,7 @@ namespace SaverAPI
         public CommandInfo() { }
         public CommandInfo(string txt, int id) { jsonTxt = txt; cmdID = id; }
         public CommandInfo(string txt, byte[] binary, int id) { jsonTxt = txt; jsonBinary = binary; cmdID = id; }
+    }
     }
     #endregion //SUPPORTING_INTERNAL_DATA_STRUCTURES
 
@@ -38,7 +40,7 @@ namespace SaverAPI
         public ErrorInformation()
         {
             errorCode = SaverError.OK;
-            // The message defaults to the enum member's name, e.g. "OK".
+            // The message defaults to the enum member's name: one of OK's names (OK, no_error, NoError).
             errorMessage = Enum.GetName(typeof(SaverError), errorCode);
         }
         public ErrorInformation(ErrorInformation orig)
@@ -197,6 +199,7 @@ namespace SaverAPI
         public bool? isSwitchOpen {get; set;}
         public bool? isChargingAllowed {get; set;}
         public bool? isChargerFound {get; set;}
+        public float? batteryFullChargeTime {get; set;}
         public PowerValues()
         {
         }
@@ -359,6 +362,7 @@ namespace SaverAPI
         public SaverCalibrationValue Humidity { get; set; }
         public SaverCalibrationValue Pressure { get; set; }
         public SaverCalibrationValue Light { get; set; }
+        [JsonIgnore] public SaverCalibrationValue Lux { get { return Light; } }
         public SaverCalibration()
         {
             Accelerometers100G = new SaverAccelerometerCalibration();

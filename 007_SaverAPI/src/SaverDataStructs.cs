@@ -14,7 +14,7 @@ namespace SaverAPI {
         /// Values 0 to 21 come from the USB DLL layer, so the gap after OK is part of the
         /// numbering.
         /// </summary>
-        OK = 0,
+        OK = 0, no_error = OK, NoError = OK,
         Timeout = 10,
         InvalidHandle = 11,
         InvalidParameter = 12,
@@ -108,7 +108,9 @@ namespace SaverAPI {
         SystemReset					= 16, 
         LEDFlashStart				= 17, 
         LEDFlashStop				= 18, 
-        ClearUserAndPswd			= 19
+        ClearUserAndPswd			= 19,
+        // Other names: Start clears and starts, Resume starts without clearing, Sleep parks the unit.
+        Start = ClearSaverMemoryAndStart, Resume = StartSaverDataCollection, Stop = StopSaverDataCollection, Sleep = ParkSaver
     }
 
     /// <summary>
@@ -205,7 +207,9 @@ namespace SaverAPI {
         Image_1		    = 3,
         Image_2		    = 4,
         CalCertificate  = 5,
-        DataCal         = 6
+        DataCal         = 6,
+        gatewayPayload = Combined, gatewayNote = Notes, gatewayImage1 = Image_1, gatewayImage2 = Image_2, certificatePEM = CalCertificate,
+        PD7_S_Notes = Notes, PD7_S_Image_1 = Image_1, PD7_S_Image_2 = Image_2, PD7_S_Operating_System = CalCertificate
     }
 
     /// <summary>
