@@ -5,6 +5,9 @@ Imports System.Convert
 
 Public Class TXTDataReaderClass
 
+  ''' <summary>The field separator: tab here, comma in CSVDataReaderClass.</summary>
+  Protected Separator As Char = Chr(9)
+
   ''' <summary>
   ''' Skips the info line and takes channel names from fields 1 to 3 of the second line. The rate
   ''' comes from the time column of the next two rows.
@@ -16,18 +19,18 @@ Public Class TXTDataReaderClass
 
     ReadLine(BR) '=== use this for the event, site and bridge info
 
-    ChanNames = ReadLine(BR).Split(Chr(9)) '=== use this for the channel names
+    ChanNames = ReadLine(BR).Split(Separator) '=== use this for the channel names
     ChanDesc(0) = ChanNames(1)
     ChanDesc(1) = ChanNames(2)
     ChanDesc(2) = ChanNames(3)
 
     Read_ChanDescriptions = FS.Position
 
-    ChanNames = ReadLine(BR).Split(Chr(9)) 'get time data for first event
+    ChanNames = ReadLine(BR).Split(Separator) 'get time data for first event
     ' Column 0 is converted to Double, and a non-numeric value throws. Times 0 and 0.0005 give
     ' 2000 per second; equal times give Infinity.
     Dim Time1 As Double = ChanNames(0)
-    ChanNames = ReadLine(BR).Split(Chr(9)) 'get time data for second event 
+    ChanNames = ReadLine(BR).Split(Separator) 'get time data for second event 
 
     Dim Time2 As Double = ChanNames(0)
     SampleRate = 1 / (Time2 - Time1)
@@ -75,7 +78,7 @@ Public Class TXTDataReaderClass
 
         If EventStr <> "" Then
           Dim DataStr() As String
-          DataStr = EventStr.Split(Chr(9))
+          DataStr = EventStr.Split(Separator)
           ' Column 0 holds time and is skipped. Each row needs four tab fields or this throws.
           Event_Details.DynamicDataTP(0, I) = DataStr(1)
           Event_Details.DynamicDataTP(1, I) = DataStr(2)

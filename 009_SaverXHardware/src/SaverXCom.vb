@@ -115,12 +115,20 @@ Public Class SaverXCom
         Port_Close_RunWithClear = 1
         Port_Close_RunNoClear = 2
         Port_Close_NoAction = 3
+        eSaverXCom_Start_ShipMode = Port_Close_Sleep
+        eSaverXCom_Start_ParkStore = Port_Close_RunWithClear
+        eSaverXCom_Start_BulkMode = Port_Close_RunNoClear
+        eSaverXCom_Start_NoModeChange = Port_Close_NoAction
+        ' frmBatteryUtil parks the unit before its batteries come out and restarts it, events kept.
+        SaverX_Com_Starup = Port_Close_Sleep
+        SaverX_Com_ByUser = Port_Close_RunNoClear
     End Enum
 
     Public Enum SaverX_Run
         RunStop = 0
         RunStart = 1
         RunContinue = 2
+        eSaverX_Run_Stop_Comm = RunStop
     End Enum
 
     Public Enum SaverX_InstrumentType            '** 24 Values used for INX Unit Type
@@ -135,6 +143,23 @@ Public Class SaverXCom
         TP4_IP = 40
         Three_AT = 50
         Three_AM = 51
+        eSaverXUnit3X90 = Three_X90
+        eSaverXUnit9X30 = Nine_X30
+        eSaverXUnit3D15 = Three_D15
+        eSaverXUnit_3X90_ExtendedRange = Three_X90_500
+        eSaverXMedUnit = Three_M30
+        eSaverXMedUnitPlus = Three_M30plus
+        eSaverAT = Three_AT
+        eSaverAM = Three_AM
+    End Enum
+    ''' <summary>
+    ''' The units frmBatteryUtil serves: the four types frmTalkToInstrument offers it for.
+    ''' </summary>
+    Public Enum SaverX_Com_InstrumentTypes
+        SaverX_Com_Type_9X30 = SaverX_InstrumentType.Nine_X30
+        SaverX_Com_Type_3X90 = SaverX_InstrumentType.Three_X90
+        SaverX_Com_Type_3XD15 = SaverX_InstrumentType.Three_D15
+        SaverX_Com_Type_9X90 = SaverX_InstrumentType.Three_X90_500
     End Enum
 
     Public Enum SaverX_Setup_DataFormat
@@ -161,6 +186,9 @@ Public Class SaverXCom
         ChargeAmp = 1
         AC = 2
         DC = 3
+        ChannelOff = OFF
+        Voltage_5V_AC = AC
+        Voltage_5V_DC = DC
     End Enum
     Public Enum SaverX_Setup_Chan_FilterFreq
         NONE = 0
@@ -275,19 +303,20 @@ Public Class SaverXCom
     Public Declare Function THAccess Lib "SAVERII.dll" Alias "_THAccess" (ByRef pTemperature As Single, ByRef pHumidity As Single) As Boolean
     Public Declare Function InitiateComm Lib "SAVERII.dll" Alias "_InitiateComm" () As Boolean
     ''' <summary>
-    ''' String outputs are marshalled as ANSI BSTRs; callers pre-size the buffers with spaces.
+    ''' String outputs are marshalled as BSTRs; callers pre-size the buffers with spaces. Dates
+    ''' returned ByRef pass as OLE Automation doubles (Date.ToOADate/FromOADate at the callers).
     ''' </summary>
     Public Declare Function StatusAndID Lib "SAVERII.dll" Alias "_StatusAndID" (ByRef pStillConnected As Boolean,
-                                                    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.AnsiBStr)>
+                                                    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)>
                                                     ByRef pInstrumentID As String,
-                                                    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.AnsiBStr)>
+                                                    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)>
                                                     ByRef pHardwareRev As String,
-                                                    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.AnsiBStr)>
+                                                    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)>
                                                     ByRef pFirmwareRev As String,
-                                                    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.AnsiBStr)>
-                                                    ByRef pBootCodeRev As String, ByRef pSaverTime As Date,
-                                                    ByRef pBatteryDate As Date, ByVal pVBArray() As Integer) As Boolean
-    Public Declare Function CalibrationInformation Lib "SAVERII.dll" Alias "_CalibrationInformation" (ByRef pCalDate As Date, ByRef pVBArray As Integer) As Boolean
+                                                    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)>
+                                                    ByRef pBootCodeRev As String, ByRef pSaverTime As Double,
+                                                    ByRef pBatteryDate As Double, ByVal pVBArray() As Integer) As Boolean
+    Public Declare Function CalibrationInformation Lib "SAVERII.dll" Alias "_CalibrationInformation" (ByRef pCalDate As Double, ByRef pVBArray As Integer) As Boolean
     Public Declare Function EventMemoryPartition Lib "SAVERII.dll" Alias "_EventMemoryPartition" (ByVal SignalAllocation As Single, ByVal SizeOfAttachment As Integer,
                                                             ByVal pConfigData() As Byte, ByRef pMaxSignalEvents As Single,
                                                             ByRef pMaxTimerEvents As Single) As Boolean
@@ -304,7 +333,7 @@ Public Class SaverXCom
     Public Declare Function FourierTransform Lib "SAVERII.dll" Alias "_FourierTransform" (ByVal WindowType As Integer, ByVal DataSize As Integer,
                                                         ByVal ComplexData As Boolean, ByRef pRealData As Single,
                                                         ByRef pImagData As Single) As Boolean
-    Public Declare Function UnitClock Lib "SAVERII.dll" Alias "_UnitClock" (ByVal WriteClock As Boolean, ByRef DateAndTime As Date) As Boolean
+    Public Declare Function UnitClock Lib "SAVERII.dll" Alias "_UnitClock" (ByVal WriteClock As Boolean, ByRef DateAndTime As Double) As Boolean
     Public Declare Function StartStop Lib "SAVERII.dll" Alias "_StartStop" (ByVal StartDataCollection As Boolean, ByVal ClearEvents As Boolean) As Boolean
     Public Declare Function RetrieveUserAttachment Lib "SAVERII.dll" Alias "_RetrieveUserAttachment" (ByVal GetSize As Boolean, ByRef pSizeOfAttachment As Integer,
                                                                 ByRef pBytesReturned As Integer,
@@ -315,14 +344,14 @@ Public Class SaverXCom
                                                             ByVal pConfigData() As Byte, ByRef pMaxSignalEvents As Single,
                                                             ByRef pMaxTimerEvents As Single, ByVal UnitType As Integer,
                                                             ByVal KBytesOfMemory As Integer) As Boolean
-    Public Declare Function DriverInfo Lib "SAVERII.dll" Alias "_DriverInfo" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.AnsiBStr)>
-                                                    ByRef pDriverRev As String, ByRef pDriverDate As Date) As Boolean
+    Public Declare Function DriverInfo Lib "SAVERII.dll" Alias "_DriverInfo" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)>
+                                                    ByRef pDriverRev As String, ByRef pDriverDate As Double) As Boolean
     Public Declare Function AllocationForUserUpdates Lib "SAVERII.dll" Alias "_AllocationForUserUpdates" (ByVal ChangeSize As Boolean, ByVal NewSize As Integer,
                                                                 ByRef CurrentSize As Integer) As Boolean
     Public Declare Function ChangeUserAttachment Lib "SAVERII.dll" Alias "_ChangeUserAttachment" (ByVal SizeOfAttachment As Integer,
                                                             ByVal pUserAttachment() As Byte, ByRef pErrorCode As Integer) As Boolean
     Public Declare Function AssignCellPhoneNumber Lib "SAVERII.dll" Alias "_AssignCellPhoneNumber" (ByVal ChangeNumber As Short, ByVal sNewNumber As String,
-                                                                <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.AnsiBStr)>
+                                                                <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)>
                                                                 ByRef psCurrentNumber As String) As Boolean
     Public Declare Function OptionalHardware Lib "SAVERII.dll" Alias "_OptionalHardware" (ByRef pOptionsPresent As Integer) As Boolean
     Public Declare Function FormatFlashMemory Lib "SAVERII.dll" Alias "_FormatFlashMemory" (ByVal BadBlockSelect As Integer, ByVal UnitType As Integer,
@@ -335,16 +364,16 @@ Public Class SaverXCom
     Public Declare Function InstallCalOrBatt Lib "SAVERII.dll" Alias "_InstallCalOrBatt" (ByVal ChangeCalInfo As Boolean, ByVal pNewCalInfo() As Integer,
                                                             ByVal NewCalDate As Date, ByVal ChangeBatteryInfo As Boolean,
                                                             ByVal NewBatteryID As String, ByVal NewBatteryDate As Date,
-                                                            ByVal NewBatteryCapacity As Integer, ByRef CurrentBattDate As Date,
-                                                            <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.AnsiBStr)>
+                                                            ByVal NewBatteryCapacity As Integer, ByRef CurrentBattDate As Double,
+                                                            <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)>
                                                             ByRef CurrentBattID As String, ByRef CurrentBattCapacity As Integer) As Boolean
     Public Declare Function UpdateFirmware Lib "SAVERII.dll" Alias "_UpdateFirmware" (ByVal ChangeFirmware As Boolean, ByVal FirmwareFileName As String,
-                                                            ByRef pResultCode As Integer, ByRef pFileDate As Date,
-                                                            <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.AnsiBStr)>
+                                                            ByRef pResultCode As Integer, ByRef pFileDate As Double,
+                                                            <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)>
                                                             ByRef pFileTitle As String,
-                                                            <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.AnsiBStr)>
+                                                            <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)>
                                                             ByRef pFirmwareRev As String,
-                                                            <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.AnsiBStr)>
+                                                            <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.BStr)>
                                                             ByRef pBootCodeRev As String) As Boolean
 
     ''' <summary>
@@ -415,7 +444,7 @@ Public Class SaverXCom
         Dim Results As Integer
         Dim sw As SaverAPI.ErrorInformation
         Dim sDriverRev As String = Space(12)
-        Dim dDriverDate As Date
+        Dim dDriverDate As Double
         Dim PopupResults As Integer
 
         Select Case Mode
@@ -425,7 +454,7 @@ Public Class SaverXCom
                 If PopUps Then PopupResults = PopupErrorControl(1)      'Turn Error popups to YES 
                 Results = DriverInfo(sDriverRev, dDriverDate)
                 ' Commas in the driver revision become dots, so "1,2" reads "1.2".
-                DriverRev = sDriverRev.Replace(",", ".") & " - " & dDriverDate.ToShortDateString
+                DriverRev = sDriverRev.Replace(",", ".") & " - " & Date.FromOADate(dDriverDate).ToShortDateString
             Case 0    'Stop Saver DLL
                 Results = StopSaverDll()
                 ' A SaverAPI stop failure is ignored so shutdown continues.
@@ -491,13 +520,15 @@ Public Class SaverXCom
     Public Function SaverX_Com_ClockSet(ByRef IDate As Date) As Integer
         Dim Results As Integer
 
-        Results = UnitClock(True, IDate)
+        Results = UnitClock(True, IDate.ToOADate)
         SaverX_Com_ClockSet = Results
     End Function
     Public Function SaverX_Com_ClockRead(ByRef IDate As Date) As Integer
         Dim Results As Integer
 
-        Results = UnitClock(False, IDate)
+        Dim D As Double
+        Results = UnitClock(False, D)
+        IDate = Date.FromOADate(D)
         SaverX_Com_ClockRead = Results
     End Function
     Public Function SaverX_Com_CellPhoneSet(ByVal CellNumber As String) As Integer
@@ -563,7 +594,7 @@ Public Class SaverXCom
         Dim sFwRev As String = Space(20)
         Dim sBootRev As String = Space(20)
         Dim sTitle As String = Space(20)
-        Dim dDate As Date
+        Dim dDate As Double
 
         Results = UpdateFirmware(True, Fname, iCode, dDate, sFwRev, sBootRev, sTitle)
         ' Returns the DLL's result code, not its success flag.
@@ -663,7 +694,9 @@ Public Class SaverXCom
 
         ' Calibration data fills 248 integers (indexes 0–247).
         ReDim CalInfo(247)
-        Results = CalibrationInformation(CalDate, CalInfo(0))
+        Dim D As Double
+        Results = CalibrationInformation(D, CalInfo(0))
+        CalDate = Date.FromOADate(D)
         SaverX_Com_GetCalInfo = Results
     End Function
     Public Function SaverX_Com_ReplaceBattery(ByVal NewBatLevel As Integer) As Integer
@@ -683,7 +716,7 @@ Public Class SaverXCom
         If NewBatLevel = 100 Then sName = "Hi Capacity" Else sName = "Alkaline"
         sName = sName & Space(16 - sName.Length)
         Dim NewBatCap As Integer = NewBatLevel  ' Alkaline = 30, Lithium = 50(Not Exist), 3rd Party = 100
-        Dim CBattDate As Date = Date.UtcNow
+        Dim CBattDate As Double = Date.UtcNow.ToOADate
         Dim CBatID As String = Space(16)
         Dim CBattLevel As Integer = 0
 
@@ -2143,6 +2176,7 @@ Public Class SaverXCom
         Dim sID(3) As String
         Dim ReturnDataStruc As SaverX_Type_Status
         Dim ReturnF(9) As Integer
+        Dim D(1) As Double
 
         ' Each ID string is pre-sized to 16 characters.
         sID(0) = Space(16)
@@ -2151,10 +2185,12 @@ Public Class SaverXCom
         sID(3) = Space(16)
         ReturnDataStruc = New SaverX_Type_Status
         For AttemptCnt = 0 To 5
-            Results = StatusAndID(ReturnDataStruc.Connected, sID(0), sID(1), sID(2), sID(3), ReturnDataStruc.InstrumentTime, ReturnDataStruc.BatteryDate, ReturnF)
+            Results = StatusAndID(ReturnDataStruc.Connected, sID(0), sID(1), sID(2), sID(3), D(0), D(1), ReturnF)
             If Results Then Exit For
         Next AttemptCnt
         S = ReturnDataStruc
+        S.InstrumentTime = Date.FromOADate(D(0))
+        S.BatteryDate = Date.FromOADate(D(1))
         S.InstrumentID = sID(0)           ' 16 characters
         S.RevHardware = sID(1)            ' 16 characters
         S.RevFirmware = sID(2)            ' 16 characters

@@ -128,10 +128,10 @@ Module SaverX_Module1
         ReservedBinSize = 4194304
         'generate the path to the common folder
         Dim tpath As String = Application.StartupPath
-        ' Upper-casing first makes the "\BIN" match case-insensitive, but the whole path stays
-        ' upper-case. Names below are appended straight onto tpath, so it must end in a backslash,
-        ' e.g. "C:\Tool\bin" becomes "C:\TOOL\".
-        tpath = tpath.ToUpper.Replace("\BIN", "\")
+        ' Names below are appended straight onto tpath, so it must end in a backslash: a "bin"
+        ' folder (any case) gives its parent, e.g. "C:\Tool\bin" becomes "C:\Tool\"; any other
+        ' folder gets the backslash added (under Mono, MONO_IOMAP then reads it as "/").
+        tpath = If(tpath.ToUpper.EndsWith("\BIN"), tpath.Remove(tpath.Length - 3), tpath & "\")
         ' DLLpath is set before SaverX_DLL is called.
         S.SetupGen.DLLpath = tpath
         S.SaverX_DLL(1, 0)
@@ -176,9 +176,10 @@ Module SaverX_Module1
         dbVerifyExists(FNameEventDatabase)
 
         frmMain = New frmTalkToInstrument
-        ' ShowDialog blocks until the main window closes, so the saves below run only after it
-        ' returns normally.
-        frmMain.ShowDialog()
+        ' Application.Run blocks until the main window closes, so the saves below run only after it
+        ' returns normally. Under Mono a ShowDialog here would take all input from the windows the
+        ' main window opens with Show, such as the Event Table.
+        Application.Run(frmMain)
 
         ' Writes back to the same default files that were read at startup.
         FileSetupSaveXML(FNameDefaultSetup, S, SHM_BELMEZA, SHM_Gen, SHM_Gen_TRHPressure)

@@ -219,6 +219,21 @@ Partial Module SaverX_Module2
         Next i
     End Sub
 
+    ''' <summary>
+    ''' Draws on Bmp: G paints into it and Rect is the whole bitmap (UGraph keeps its margins inside
+    ''' Rect). Preview graphs are small, so they get the small font and narrow margins of printed graphs.
+    ''' </summary>
+    Public Sub GraphInitBmp(ByVal UG As JaldeTro.UGraph, ByVal Preview As Boolean, ByVal Bmp As Bitmap, ByRef G As Graphics, ByRef Rect As RectangleF)
+        G = Graphics.FromImage(Bmp)
+        Rect = New RectangleF(0, 0, Bmp.Width, Bmp.Height)
+        If Preview Then
+            UG.Properties.TextFont = New System.Drawing.Font("Arial", 6)
+            UG.Margin.Bottom = 30
+            UG.Margin.Top = 5
+            UG.Margin.Right = 5
+        End If
+    End Sub
+
     Public Sub Graph_SetColor(ByVal UG As JaldeTro.UGraph, ByVal IsDisplay As Boolean)
         Dim Iseries As Integer
 

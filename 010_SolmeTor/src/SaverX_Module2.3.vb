@@ -14,7 +14,7 @@ Partial Module SaverX_Module2
         If Preview = True Then Exit Sub
 
         i = 1
-        UG.marker.Type = MarkerCodes.Marker_Type.Ubar
+        UG.marker.Type = JaldeTro.UGraph.MarkerType.VERTI
         UG.marker.Width = 1
         UG.marker.Color = System.Drawing.Color.Goldenrod
 
@@ -33,7 +33,7 @@ Partial Module SaverX_Module2
             UG.PlotMarker(i, G, Rect, UDg, DropResults.Feature4, GS, 0)
         End If
 
-        UG.marker.Type = MarkerCodes.Marker_Type.Ubar
+        UG.marker.Type = JaldeTro.UGraph.MarkerType.VERTI
         UG.marker.Width = 2
         UG.marker.Color = System.Drawing.Color.Yellow
         UG.PlotMarker(i, G, Rect, UDg, DropResults.MarkerDHLimit1, GS, 0)
@@ -115,13 +115,13 @@ Partial Module SaverX_Module2
             If Not UDg Is Nothing Then
                 Psd = UDg.YDomain
             Else
-                Psd = unitCodes.Yunits.Psd_Velocity
+                Psd = UData.Domain.PSD
             End If
             Dim CC As Single
-            If Psd = unitCodes.Yunits.Psd_Acceleration Then
+            If Psd = UData.Domain.FREQ Then
                 CC = U.Units(0).Constant
             End If
-            If Psd = unitCodes.Yunits.Psd_Velocity Then
+            If Psd = UData.Domain.PSD Then
                 ' PSD of velocity scales with the square of the unit constant, which matches the
                 ' "(unit)²/hz" label below.
                 CC = U.Units(0).Constant ^ 2
@@ -139,7 +139,7 @@ Partial Module SaverX_Module2
 
 
         UG.Properties.XKey = "Frequency (Hz)"
-        If Psd = unitCodes.Yunits.Psd_Acceleration Then
+        If Psd = UData.Domain.FREQ Then
             UG.Properties.YKey = "Acceleration " & vbCrLf & U.Units(0).Label
         Else
             UG.Properties.YKey = "PSD " & vbCrLf & "(" & U.Units(0).Label & ")²/hz"
@@ -173,10 +173,10 @@ Partial Module SaverX_Module2
         j = 1
 
         UG.trace.SeriesCnt = UDg.DataCHCnt
-        If UDg.YDomain = unitCodes.Yunits.Psd_Acceleration Then
+        If UDg.YDomain = UData.Domain.FREQ Then
             CC = U.Units(0).Constant
         End If
-        If UDg.YDomain = unitCodes.Yunits.Psd_Velocity Then
+        If UDg.YDomain = UData.Domain.PSD Then
             CC = U.Units(0).Constant ^ 2
         End If
 
@@ -253,7 +253,7 @@ Partial Module SaverX_Module2
 
         UG.Properties.XKey = "Frequency (Hz)"
         ' For domains other than SRS_Acc, the previous YKey is left in place.
-        If UDg.YDomain = unitCodes.Yunits.SRS_Acc Then UG.Properties.YKey = "Acceleration " & vbCrLf & U.Units(0).Label
+        If UDg.YDomain = UData.Domain.SRS Then UG.Properties.YKey = "Acceleration " & vbCrLf & U.Units(0).Label
 
         j = 1
         If WithClear = True Then

@@ -154,20 +154,20 @@ Partial Module SaverX_Module2
         UDin.dimData(0, 1, False)
 
         'PSD
-        UDin.header.YDomain = eYDomain.Frequency
+        UDin.header.YDomain = UData.Domain.FREQ
         ' PSD holds half as many points as the time record, spaced 1/(dt*N). Example: 1000 Hz and
         ' 1024 samples give 512 points 0.9766 Hz apart.
         UDin.header.DataLength = UDin.Group(1).DataLength / 2
         UDin.header.XSpacing = 1 / (UDin.Group(1).XSpacing * UDin.Group(1).DataLength)
         UDin.dimData(2, 2, False)
 
-        UDin.header.YDomain = eYDomain.enervel
+        UDin.header.YDomain = UData.Domain.PSD
         UDin.dimData(3, 3, False)
 
         'SRS
-        UDin.header.YDomain = eYDomain.EnerPWR
+        UDin.header.YDomain = UData.Domain.SRS
         ' SRS groups are XY data; their frequencies live in X.
-        UDin.header.DataType = eDataType.XYData
+        UDin.header.DataType = UData.DataType.XYYY
         Dim Xdata As Single
         Dim Logdata As Single
         Dim Expdata As Single
@@ -211,7 +211,7 @@ Partial Module SaverX_Module2
                 .DataType = 0
                 .XSpacingLogLin = 0
                 .XSpacing = 1 / ED.SampleRate
-                .YDomain = eYDomain.Time
+                .YDomain = UData.Domain.TIME
                 .YType = 1
             End With
         End With
@@ -267,7 +267,7 @@ Partial Module SaverX_Module2
                 .DataType = 0
                 .XSpacingLogLin = 0
                 .XSpacing = 1 / ED.SampleRate
-                .YDomain = eYDomain.Time
+                .YDomain = UData.Domain.TIME
                 .YType = 1
             End With
         End With
@@ -288,7 +288,7 @@ Partial Module SaverX_Module2
         Next j
 
     End Sub
-    Public Sub LoadEventData(ByVal Eid As Integer, ByRef UDin As UData, ByVal JustPSD As Boolean, ByVal db As SaverXDataReaderClass.SaverXEventReaderClass)
+    Public Sub LoadEventData(ByVal Eid As Integer, ByRef UDin As UData, ByVal JustPSD As Boolean, ByVal db As SaverXEventReaderClass)
         Dim UDbase As New UData
         Dim i As Integer
         Dim TriggerMethod As Byte
@@ -319,7 +319,7 @@ Partial Module SaverX_Module2
     ''' Same as LoadEventData, but reads each detail table and the trigger method with separate
     ''' calls.
     ''' </summary>
-    Public Sub LoadEventData_BAK(ByVal Eid As Integer, ByRef UDin As UData, ByVal JustPSD As Boolean, ByVal db As SaverXDataReaderClass.SaverXEventReaderClass)
+    Public Sub LoadEventData_BAK(ByVal Eid As Integer, ByRef UDin As UData, ByVal JustPSD As Boolean, ByVal db As SaverXEventReaderClass)
         Dim UDbase As New UData
         Dim i As Integer
         Dim TriggerMethod As Byte
@@ -371,11 +371,11 @@ Partial Module SaverX_Module2
         UDqh.header.DataCHCnt = 8
         UDqh.header.DataCHMap = 255
         UDqh.header.DataLength = DVqh.Count
-        UDqh.header.DataType = eDataType.XYData
+        UDqh.header.DataType = UData.DataType.XYYY
         UDqh.header.XSpacingLogLin = False
         UDqh.header.XDomain = 1
-        UDqh.header.XType = eXType.Date
-        UDqh.header.YDomain = eYDomain.Time
+        UDqh.header.XType = UData.ValueType.INT64
+        UDqh.header.YDomain = UData.Domain.TIME
         UDqh.header.YType = 1
 
         'Load in non dynamic data here etc or also only have the group... just a choice...
@@ -466,10 +466,10 @@ Partial Module SaverX_Module2
                 .header.DataType = 0
                 .header.YType = 1
 
-                UDav(TrigDex).header.YDomain = eYDomain.Time
+                UDav(TrigDex).header.YDomain = UData.Domain.TIME
                 Ncnt = UDav(TrigDex).dimData(0, 0, False)
 
-                UDav(TrigDex).header.YDomain = eYDomain.Displacement
+                UDav(TrigDex).header.YDomain = UData.Domain.DISP
                 Ncnt = UDav(TrigDex).dimData(1, 1, False)
 
                 'now go through each one to set the values at the position in the array and depending on this event guys detail channels 

@@ -24,7 +24,7 @@ Partial Module SaverX_PDF
         ByVal db As SaverXEventReaderClass, ByVal DS As DataSet, ByVal ExportPath As String, ByVal Custom_CPS As Single)
 
         Dim FullExportPath As String = db.DBName
-        Dim ExportFileSpec As String = Path.GetFileName(db.DBName)
+        Dim ExportFileSpec As String = System.IO.Path.GetFileName(db.DBName)
         Dim Title As String = ""
         Dim ExportFullPath As String = ""
         Dim ExportPathFile As String = ""

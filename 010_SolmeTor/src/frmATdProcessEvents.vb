@@ -327,6 +327,15 @@ Partial Public Class frmATdProcessEvents
     End Sub
 
     Private Delegate Sub P_StatusUpdate_Delegate()
+    ''' <summary>
+    ''' Imports FileNames on thread T; P_StatusUpdate reports each event and the end.
+    ''' </summary>
+    Private Sub ProcessEvents()
+        P.FileNames = FileNames
+        T = New Threading.Thread(AddressOf P.Compute)
+        T.IsBackground = True
+        T.Start()
+    End Sub
 
     Private Sub frmSXdProcessEvents_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.FormClosing
         ' Runs on every close, including Cancel and normal completion, so the owner is always

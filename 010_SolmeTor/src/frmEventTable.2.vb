@@ -147,6 +147,8 @@ Partial Public Class frmEventTable
         ' closes the connection.
         If dsM.Tables("EventsMaster").Rows.Count <= 0 Then
             MsgBox("No Events have been processed into this file...", MsgBoxStyle.Information, "Event Database")
+            ' Mono's Close ignores a disabled form, so it is enabled again first.
+            Me.Enabled = True
             Me.Close()
             Exit Sub
         End If

@@ -470,7 +470,7 @@ Partial Public Class frmEventTable
         End If
     End Sub
     Public Sub DisplayGraph_SummaryPSD()
-        Dim Bc As Color = GraphTime1.BackColor
+        Dim Bc As System.Drawing.Color = GraphTime1.BackColor
         ' The background comes from the first result present, UDpsd(0) then UDpsd(1). Only when
         ' both are Nothing does it fall back to UDTri.Group(3), even if UDpsd(2) exists.
         If UDpsd(0) IsNot Nothing Then
@@ -612,7 +612,7 @@ Partial Public Class frmEventTable
 
         Const GraphID As Integer = 0
         Dim grp As Integer
-        Dim Bc As Color
+        Dim Bc As System.Drawing.Color
         Dim GraphOnce As Integer = 0
         Dim GSdefault As JaldeTro.GraphScale
 
@@ -704,7 +704,7 @@ Partial Public Class frmEventTable
             pos = DateDiff(DateInterval.Second, XTimeStart, dt.ToLocalTime())
 
             UG(i).cursor.Type = 0
-            UG(i).cursor.Color = Color.White
+            UG(i).cursor.Color = System.Drawing.Color.White
             UG(i).cursor.HLength = 10
             UG(i).CursorOnOff = 1
 

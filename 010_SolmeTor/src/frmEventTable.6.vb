@@ -641,6 +641,12 @@ Partial Public Class frmEventTable
         TimerQHGraph.Enabled = True
     End Sub
 
+    Private Enum AnalysisTypes
+        Shock
+        Vibration
+        Drop
+    End Enum
+
     Private Sub TabSyncMenu()
         '***
         '***  remove/add tabs based on menu status
@@ -724,7 +730,7 @@ Partial Public Class frmEventTable
         Dim GridCurrRow As GridEXRow = Nothing
         ' The current row is captured before the columns change and restored by MoveTo below, so
         ' switching tabs keeps the same event selected.
-        GridEX1.GetRow(GridCurrRow)
+        GridCurrRow = GridEX1.GetRow()
         GridEX1.Enabled = False 'hide screen changes
         '***need to save the current row so we dont change the event selection
         'Save current grid Event ID so we can restore with a move to

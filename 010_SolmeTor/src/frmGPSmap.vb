@@ -51,6 +51,20 @@ Public Class frmGPSmap
 
 
     ''' <summary>
+    ''' Sets what the timers and the legend draw with (the six legend levels, the triangle symbol,
+    ''' the whole-world extent, the legend bitmap), takes the map folder from the GPS map folder
+    ''' option when the opener gives none, and starts the set-up chain with TimerMapSetup.
+    ''' </summary>
+    Private Sub frmGPSmap_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ReDim L(5)
+        PtsArrow = New Point() {New Point(7, 2), New Point(12, 12), New Point(2, 12)}
+        mFullExtent = New Geometry.RectangleR(-180, 90, 180, -90)
+        mLegend = New Bitmap(Math.Max(PictureBox1.Width, 128), Math.Max(PictureBox1.Height, 365))
+        If MapDataPath = "" Then MapDataPath = PathGPSmap
+        TimerMapSetup.Enabled = True
+    End Sub
+
+    ''' <summary>
     ''' If the USA data is missing, the world map is pushed instead. The world button is then
     ''' unpushed if its own data is missing too. When both are missing the form closes.
     ''' </summary>
@@ -906,6 +920,36 @@ Public Class frmGPSmap
         Me.Timer1.Enabled = False
         TimerGPSTrack.Enabled = False
 
+    End Sub
+
+    ''' <summary>
+    ''' Prints the map as shown, with its legend to the right, under the page header, scaled to the
+    ''' page width. Positions are from the margin (PreparePrintDocument sets OriginAtMargins).
+    ''' </summary>
+    Private Sub PrintDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDoc.PrintPage
+        Dim g As Graphics = e.Graphics
+        Dim rc As New RectangleF(0, 0, e.MarginBounds.Width, e.MarginBounds.Height)
+
+        If g.VisibleClipBounds.X < -e.MarginBounds.X Then
+            g.TranslateTransform(e.MarginBounds.X, e.MarginBounds.Y)
+        End If
+
+        SaverX_Print.Print_PageHeader(g, rc, Caption, 0)
+
+        Dim MapImage As New Bitmap(Map1.Width, Map1.Height)
+        Map1.DrawToBitmap(MapImage, New Rectangle(0, 0, Map1.Width, Map1.Height))
+        Dim LegendWidth As Integer = 0
+        If mLegend IsNot Nothing Then LegendWidth = mLegend.Width
+        ' One scale for map and legend, so the whole width fits the page.
+        Dim Scale As Single = Math.Min(1, rc.Width / (MapImage.Width + LegendWidth))
+        Dim MapRect As New RectangleF(0, 70, MapImage.Width * Scale, MapImage.Height * Scale)
+        g.DrawImage(MapImage, MapRect)
+        g.DrawRectangle(Pens.LightGray, MapRect.X, MapRect.Y, MapRect.Width, MapRect.Height)
+        If mLegend IsNot Nothing Then
+            g.DrawImage(mLegend, MapRect.Right, MapRect.Y, mLegend.Width * Scale, mLegend.Height * Scale)
+        End If
+        MapImage.Dispose()
+        e.HasMorePages = False
     End Sub
 
     ''' <summary>

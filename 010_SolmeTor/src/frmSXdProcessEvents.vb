@@ -358,6 +358,15 @@ Public Class frmSXdProcessEvents
 
     End Sub
     Private Delegate Sub P_StatusUpdate_Delegate()
+    ''' <summary>
+    ''' Imports FileNames on thread T; P_StatusUpdate reports each event and the end.
+    ''' </summary>
+    Private Sub ProcessEvents()
+        P.FileNames = FileNames
+        T = New Threading.Thread(AddressOf P.Compute)
+        T.IsBackground = True
+        T.Start()
+    End Sub
     Private Sub frmSXdProcessEvents_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.FormClosing
         ' The caller must set Owner, since this runs on every close and dereferences it.
         Me.Owner.Enabled = True

@@ -71,7 +71,7 @@ Public Class frmSetup_AT
         lblTempUnit2.Text = U.Units(Units.Temp).Label
 
         ' This instrument type has no network LED or pressure alarm, so those controls are hidden.
-        If TargetInstrument = InstrType.RTD4 Then
+        If TargetInstrument = SaverXHardware.SaverXCom.SaverX_InstrumentType.eSaverAM Then
             CheckBoxNetwork.Visible = False
             GroupBoxAlarmPressure.Visible = False
 

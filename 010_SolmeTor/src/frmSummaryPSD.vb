@@ -512,13 +512,13 @@ Public Class frmSummaryPSD
             Lx = NDX * UDpsd(PartitionSel).Group(0).XSpacing
             Ly = UDpsd(PartitionSel).Group(0).CH(EditCh).Y(NDX)
             Select Case UDpsd(PartitionSel).Group(0).YDomain
-                Case FilesIO.YDomain.YDOMAIN_TIME
+                Case UDataClass.UData.Domain.TIME
                     Lx = Lx * 1000
                     Ly *= U.Units(0).Constant
                     XUnits = " msec"
                     Prefix = " " & U.Units(0).Label
                     Format = "f2"
-                Case FilesIO.YDomain.YDOMAIN_FREQ
+                Case UDataClass.UData.Domain.PSD
                     Ly *= U.Units(0).Constant * U.Units(0).Constant
                     XUnits = " Hz"
                     ' ChrW(&HB2) is the superscript two, so the unit reads like "(g)²/hz"; nine
@@ -632,11 +632,11 @@ Public Class frmSummaryPSD
 
             If TB_Zoom.Pushed Then
                 Select Case UDpsd(PartitionSel).Group(0).YDomain
-                    Case FilesIO.YDomain.YDOMAIN_TIME
+                    Case UDataClass.UData.Domain.TIME
                         ' Time data is shown in milliseconds: index 20 at 0.0005 s spacing gives
                         ' 10 ms. Frequency data stays in Hz: index 40 at 0.5 Hz gives 20 Hz.
                         Zoom(1).XMax = CursorNDX * UDpsd(PartitionSel).Group(0).XSpacing * 1000
-                    Case FilesIO.YDomain.YDOMAIN_FREQ
+                    Case UDataClass.UData.Domain.PSD
                         Zoom(1).XMax = CursorNDX * UDpsd(PartitionSel).Group(0).XSpacing
                 End Select
 
@@ -666,9 +666,9 @@ Public Class frmSummaryPSD
 
             If TB_Zoom.Pushed Then
                 Select Case UDpsd(PartitionSel).Group(0).YDomain
-                    Case FilesIO.YDomain.YDOMAIN_TIME
+                    Case UDataClass.UData.Domain.TIME
                         Zoom(1).XMin = CursorNDX * UDpsd(PartitionSel).Group(0).XSpacing * 1000
-                    Case FilesIO.YDomain.YDOMAIN_FREQ
+                    Case UDataClass.UData.Domain.PSD
                         Zoom(1).XMin = CursorNDX * UDpsd(PartitionSel).Group(0).XSpacing
                 End Select
             End If

@@ -165,6 +165,20 @@ Partial Public Class frmSummaryPSDstatus
 
     End Sub
 
+    ''' <summary>
+    ''' Averages the trip's summary PSDs on thread T; P_PSDupdate reports each event and the end.
+    ''' </summary>
+    Sub ComputePSDsum()
+
+        P = New Analysis_PSD
+        P.EventMasterID = EventMasterID
+        P.DBName = DBName
+        T = New Thread(AddressOf P.Compute)
+        T.IsBackground = True
+        T.Start()
+
+    End Sub
+
     Sub CancelPSD()
 
         ' CancelMe is set before the abort so that P can stop on its own if it checks the flag

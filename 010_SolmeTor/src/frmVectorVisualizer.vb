@@ -34,6 +34,27 @@ Partial Public Class frmVectorVisualizer
         AddHandler Me.Load, AddressOf frmVectorVisualizer_Load
     End Sub
 
+    ''' <summary>
+    ''' Wired in New. Takes the filtered time group of UDin, sizes the bitmaps and lets Timer1 draw.
+    ''' </summary>
+    Private Sub frmVectorVisualizer_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim N As Integer
+        UDg = UDin.Group(1)
+        UG.trace.SeriesCnt = UDg.DataCHCnt
+        HScrollBar1.Maximum = UDg.DataLength - 1
+
+        Bmp = New Bitmap(PictureBox4.Width, PictureBox4.Height)
+        SaverX_Module2.GraphInitBmp(UG, False, Bmp, g, rect)
+        For N = 0 To 2
+            Bmp1(N) = New Bitmap(PictureBox1.Width, PictureBox1.Height)
+            g1(N) = Graphics.FromImage(Bmp1(N))
+            rect1(N) = New RectangleF(0, 0, Bmp1(N).Width, Bmp1(N).Height)
+        Next N
+
+        FormIsLoaded = True
+        Timer1.Enabled = True
+    End Sub
+
     Public Sub UpdateVector(ByVal TimeNdx As Integer)
         Dim PenGrid As New Pen(UG.Properties.Grid.Color)
         Dim PenAxial As New Pen(UG.trace.Series(1).Color, 2)

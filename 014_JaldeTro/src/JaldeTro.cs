@@ -3,7 +3,7 @@ using System.Drawing.Printing;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.Drawing.Drawing2D;
-using UData;
+using UDataClass;
 
 
 namespace JaldeTro
@@ -136,10 +136,13 @@ namespace JaldeTro
 
     public partial class UGraph
     { //UGraph
-        public enum TraceType { CURVE=0x00, SCATTER=0x01, BAR=0x02, CURVESCATTER=-1};
-        public enum CursorType { CROSS=0x00, HORIZ=0x01, VERTI=0x02};
-        public enum MarkerType { CROSS=0x00, HORIZ=0x01, VERTI=0x02};
+        public enum TraceType { CURVE=0x00, SCATTER=0x01, BAR=0x02, CURVESCATTER=-1, Hcursor=-1};
+        public enum CursorType { CROSS=0x00, HORIZ=0x01, VERTI=0x02, Overlap=CROSS};
+        public enum MarkerType { CROSS=0x00, HORIZ=0x01, VERTI=0x02, Point=CROSS};
         public enum SymbolStyle { SQUARE=0x01, ROUND=0x02, TRIANGLE=0x03, DIAMOND=0x04 };
+        public enum PieType { Pie=0x00 };
+        public enum PieLabelPosition { LabelOff=0x00 };
+        public enum PieDisplay { PieDrawNone=0x00, PieDrawFront=0x01 };
 
         //* data2XY calculation, apply trace.Series[seriesN].XConst, offset and log *//
         //* plot cursor *//

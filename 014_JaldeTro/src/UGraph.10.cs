@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using ceTe.DynamicPDF.PageElements;
+using Rectangle = System.Drawing.Rectangle;
 
 namespace JaldeTro
 {

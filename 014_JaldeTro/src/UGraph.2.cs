@@ -2,7 +2,7 @@ using System;
 using System.Drawing;
 using ceTe.DynamicPDF;
 using ceTe.DynamicPDF.PageElements;
-using UDataClass_40;
+using UDataClass;
 namespace JaldeTro {
 	///
 	/// UGraph를 이용한 그래프 작성
