@@ -4,8 +4,8 @@
  * keeps the setup image, clock, attachment, calibration, battery data and cell number it is sent
  * and returns them. While a unit runs it takes one timer event per wakeup interval of its clock
  * and one signal event (a half-sine shock) per hour; _EventData writes them as an .SXd file in the
- * layout described in 008's SaverXDataReaderClass.vb. Only the entry points that the program
- * reaches through SaverXCom. */
+ * layout described in 008's SaverXDataReaderClass.vb. It exports only the entry points that the
+ * program reaches through SaverXCom. */
 #include <math.h>
 #include <stdio.h>
 #include <stdlib.h>
