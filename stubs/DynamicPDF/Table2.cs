@@ -58,12 +58,18 @@ namespace ceTe.DynamicPDF.PageElements
         float CSize => Get(c => c.fontSize) ?? 12;
         TextAlign CAlign => Get(c => c.align) ?? TextAlign.Left;
 
+        (Font, float, float, float) measured; // font, size and width of the last text measure, and its height
+
         internal float RequiredHeight(float width)
         {
             if (content is Table2 t) return t.GetRequiredHeight();
             if (content is Image img) return img.Height + 2 * Padding;
             if (content is PageElement) return 0;
-            return CFont.Wrap((string)content, CSize, width - 2 * Padding).Count * CFont.LineHeight(CSize) + 2 * Padding;
+            Font f = CFont;
+            float size = CSize;
+            if (measured.Item1 != f || measured.Item2 != size || measured.Item3 != width)
+                measured = (f, size, width, f.Wrap((string)content, size, width - 2 * Padding).Count * f.LineHeight(size) + 2 * Padding);
+            return measured.Item4;
         }
 
         internal void Draw(XGraphics g, double x, double y, double w, double h)
