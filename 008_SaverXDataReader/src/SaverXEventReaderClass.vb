@@ -398,15 +398,17 @@ Public Class SaverXEventReaderClass
                                  ByVal TriggerNumber As Integer, ByVal EventTime As Date, ByVal SubSecondOrder As Integer, ByVal Valid As Integer,
                                  ByVal GPSenable As Boolean, ByVal Temperature As Single, ByVal RH As Single, ByVal Pressure As Single,
                                  ByVal Altitude As Single, ByVal UD As UDataClass.UData, ByVal PeakAccel As Single, ByVal PeakDeltaV As Single,
-                                 ByVal PeakGRMS As Single, ByVal DropHeight As Single, ByVal DropTypeID As Integer, ByVal DropComments As String,
+                                 ByVal PeakGRMS As Single, ByVal DropHeight As Single, ByVal DropTypeID As Integer, ByVal ImpactDir As String,
                                  ByVal StaticDir As String) As Integer
     Dim MS As New MemoryStream
     UD.WriteDescriptorToFile(MS)
     UD.WriteDataToFile(MS, 0, 0)
-    Return Save("Events", "EventID", "EventID = ?", {EventID},
-                "EventMasterID, InstrumentID, TriggerMethodID, TriggerNumber, EventTime, SubSecondOrder, Valid, GPSenable, Temperature, RH, Pressure, Altitude, Waveforms, QHLevel_A, QHLevel_V, QHLevel_RMS, QHLevel_DH, DropTypeID, DropComments, StaticDir",
+    ' The row is found as dbEvent_CheckExists finds it: the importer hands in the ID of the event
+    ' it processed before, so EventID does not name this event.
+    Return Save("Events", "EventID", "InstrumentID = ? AND EventTime = ? AND SubSecondOrder = ? AND TriggerMethodID = ?", {InstrumentID, EventTime, SubSecondOrder, MemType},
+                "EventMasterID, InstrumentID, TriggerMethodID, TriggerNumber, EventTime, SubSecondOrder, Valid, GPSenable, Temperature, RH, Pressure, Altitude, Waveforms, QHLevel_A, QHLevel_V, QHLevel_RMS, QHLevel_DH, DropTypeID, ImpactDir, StaticDir",
                 EventMasterID, InstrumentID, MemType, TriggerNumber, EventTime, SubSecondOrder, Valid, GPSenable, Temperature, RH, Pressure,
-                Altitude, MS.ToArray, PeakAccel, PeakDeltaV, PeakGRMS, DropHeight, DropTypeID, DropComments, StaticDir)
+                Altitude, MS.ToArray, PeakAccel, PeakDeltaV, PeakGRMS, DropHeight, DropTypeID, ImpactDir, StaticDir)
   End Function
 
   Public Function dbEventDetail_Update(ByVal C As SaverXEventDetailChanResults) As Integer

@@ -423,6 +423,9 @@ Partial Public Class frmEventTable
                     fsum.DBName = DBName
                     fsum.Owner = Me
                     fsum.ShowStatus = Mnu_Op_PSD.Checked
+                    ' Set before Show, as its Load sets it: Mono recreates a shown form's window when
+                    ' ShowInTaskbar changes, and the old one then outlives the closed form.
+                    fsum.ShowInTaskbar = fsum.ShowStatus
                     ' The handler is attached once, when the window is created, and routes its
                     ' results to PSD_UpdateEvent.
                     AddHandler fsum.PSDSummaryUpdate, AddressOf PSD_UpdateEvent

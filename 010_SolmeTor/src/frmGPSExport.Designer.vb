@@ -145,14 +145,14 @@ Partial Class frmGPSExport
         'Button1
         '
         Me.Button1.Name = "Button1"
-        Me.Button1.Location = New System.Drawing.Point(74, 222)
+        Me.Button1.Location = New System.Drawing.Point(124, 222)
         Me.Button1.Size = New System.Drawing.Size(75, 23)
         Me.Button1.Text = "Export..."
         '
         'Button2
         '
         Me.Button2.Name = "Button2"
-        Me.Button2.Location = New System.Drawing.Point(155, 222)
+        Me.Button2.Location = New System.Drawing.Point(205, 222)
         Me.Button2.Size = New System.Drawing.Size(75, 23)
         Me.Button2.Text = "Cancel"
         Me.Button2.DialogResult = System.Windows.Forms.DialogResult.Cancel
@@ -161,7 +161,7 @@ Partial Class frmGPSExport
         '
         Me.AcceptButton = Me.Button1
         Me.CancelButton = Me.Button2
-        Me.ClientSize = New System.Drawing.Size(240, 256)
+        Me.ClientSize = New System.Drawing.Size(290, 256)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False

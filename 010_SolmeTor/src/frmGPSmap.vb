@@ -938,16 +938,12 @@ Public Class frmGPSmap
 
         Dim MapImage As New Bitmap(Map1.Width, Map1.Height)
         Map1.DrawToBitmap(MapImage, New Rectangle(0, 0, Map1.Width, Map1.Height))
-        Dim LegendWidth As Integer = 0
-        If mLegend IsNot Nothing Then LegendWidth = mLegend.Width
         ' One scale for map and legend, so the whole width fits the page.
-        Dim Scale As Single = Math.Min(1, rc.Width / (MapImage.Width + LegendWidth))
+        Dim Scale As Single = Math.Min(1, rc.Width / (MapImage.Width + mLegend.Width))
         Dim MapRect As New RectangleF(0, 70, MapImage.Width * Scale, MapImage.Height * Scale)
         g.DrawImage(MapImage, MapRect)
         g.DrawRectangle(Pens.LightGray, MapRect.X, MapRect.Y, MapRect.Width, MapRect.Height)
-        If mLegend IsNot Nothing Then
-            g.DrawImage(mLegend, MapRect.Right, MapRect.Y, mLegend.Width * Scale, mLegend.Height * Scale)
-        End If
+        g.DrawImage(mLegend, MapRect.Right, MapRect.Y, mLegend.Width * Scale, mLegend.Height * Scale)
         MapImage.Dispose()
         e.HasMorePages = False
     End Sub

@@ -1179,6 +1179,9 @@ Public Class frmTalkToInstrument
                 ' target follows the attached instrument. When the value changes,
                 ' SelectedValueChanged runs this method again. The nested pass sets the same
                 ' value, so it goes no further.
+                ' An attached type missing from the list (SAVER AT without IsETC) joins it, so the
+                ' setup target still follows the unit.
+                If DT.Select("InstrumentType = " & IStatus.InstrumentType).Length = 0 Then DT.Rows.Add(IStatus.InstrumentType, namedesc)
                 ComboBox1.SelectedValue = IStatus.InstrumentType
 
 

@@ -42,6 +42,10 @@ Partial Public Class frmVectorVisualizer
         UDg = UDin.Group(1)
         UG.trace.SeriesCnt = UDg.DataCHCnt
         HScrollBar1.Maximum = UDg.DataLength - 1
+        ' DisplayGraph keeps this time axis (msec) and scales only Y.
+        GS.Xmin = 0
+        GS.Xmax = UDg.XSpacing * UDg.DataLength * 1000
+        UG.AutoScaleGridX(GS.Xmax, GS.Xmin)
 
         Bmp = New Bitmap(PictureBox4.Width, PictureBox4.Height)
         SaverX_Module2.GraphInitBmp(UG, False, Bmp, g, rect)

@@ -1,0 +1,222 @@
+Imports SaverXDataReader
+
+' 010 keeps its state in modules (S, U, Defaults, the file names), so the tests sit in one class and
+' run one after another, each on a fresh event database made from DefaultStore's master.
+Public Class SolmeTorTests
+    Implements IDisposable
+
+    Private Shared ReadOnly Here As String = AppDomain.CurrentDomain.BaseDirectory
+    Private ReadOnly Work As String = Path.Combine(Path.GetTempPath, "SolmeTor." & Guid.NewGuid.ToString("N")) & "/"
+
+    ' 010's modules are Friend, so their globals and routines are reached by reflection.
+    Private Shared ReadOnly App As Reflection.Assembly = GetType(frmSXdProcessEvents).Assembly
+
+    Private Shared Function G(Name As String) As Object
+        Return App.GetType("SolmeTor.SaverX_Module1").GetField(Name).GetValue(Nothing)
+    End Function
+
+    Private Shared Sub SetG(Name As String, Value As Object)
+        App.GetType("SolmeTor.SaverX_Module1").GetField(Name).SetValue(Nothing, Value)
+    End Sub
+
+    Private Shared Function Run(Name As String, ParamArray Args() As Object) As Object
+        Dim M = App.GetTypes.Where(Function(T) T.Name.StartsWith("SaverX_") Or T.Name.StartsWith("Analysis_Module")).
+            SelectMany(Function(T) T.GetMethods).First(Function(X) X.Name = Name And X.GetParameters.Length = Args.Length)
+        Return M.Invoke(Nothing, Args)
+    End Function
+
+    ' The start-up of Sub Main (SaverX_Module1), with the files in Work.
+    Public Sub New()
+        Directory.CreateDirectory(Work)
+        Dim D As DefaultsValues = G("Defaults")
+        D.VibMeanRemoval = True
+        D.SRSDamping = 0.1F
+        D.SRStype = 3
+        SetG("Defaults", D)
+        Run("DefaultTraceProperties")
+        Run("DefaultScaleProperties")
+        SetG("S", New SaverXHardware.SaverXCom)
+        SetG("U", New SaverXUnitConverstions.UnitConversions)
+        SetG("ReservedBinSize", 4194304)
+        SetG("PathDefaultStore", Path.Combine(Here, "DefaultStore") & "/")
+        SetG("PathDataStore", Work)
+        SetG("FNameDefaultSetup", Work & "SaverXSetup.SXs")
+        SetG("FNameDefaultData_AT", Work & "SaverXData.ATd")
+        SetG("FNameEventDatabase", Work & "EventDatabase.SXe")
+        SetG("SHM_BELMEZA", Run("BELMEZA_DefaultSafetyLevels"))
+        SetG("SHM_Gen", Run("Gen_DefaultSafetyLevels"))
+        SetG("SHM_Gen_TRHPressure", Run("Gen_DefaultSafetyLevels_TRHPressure"))
+        Run("dbVerifyExists", G("FNameEventDatabase"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Work, True)
+    End Sub
+
+    Private Shared Sub Pump(Done As Func(Of Boolean))
+        Dim T As Stopwatch = Stopwatch.StartNew
+        Do Until Done()
+            Assert.True(T.Elapsed.TotalSeconds < 60, "timed out")
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(F As Form, Name As String) As T
+        Return DirectCast(F.Controls.Find(Name, True)(0), T)
+    End Function
+
+    Private Shared Function OpenDB() As SaverXEventReaderClass
+        Dim DB As New SaverXEventReaderClass
+        DB.DBName = G("FNameEventDatabase")
+        DB.OpenDatabase(DB.DBName)
+        Return DB
+    End Function
+
+    ' Analysis > Process SXd/ATd: the form with the chosen files, OK, then messages until the
+    ' worker is done and the form closes (re-enabling the main window).
+    Private Shared Function Process(ParamArray Names() As String) As DataSet
+        Dim Main As New Form With {.Enabled = False}
+        Dim F As New frmSXdProcessEvents
+        F.FileNames = Names.Select(Function(N) Path.Combine(Here, "Data", N)).ToArray
+        F.Owner = Main
+        F.Show()
+        Find(Of Button)(F, "Btn_OK").PerformClick()
+        Pump(Function() F.IsDisposed)
+        Assert.True(Main.Enabled)
+        Return OpenDB().ReadEventTable(False)
+    End Function
+
+    Private Shared Function Trip(DS As DataSet, File As String) As Integer
+        Return DS.Tables("EventsMaster").Select("OriginalFilename = '" & File & "'").Single()("EventMasterID")
+    End Function
+
+    Private Shared Function Events(DS As DataSet, EventMasterID As Integer) As DataRow()
+        Return DS.Tables("Events").Select("EventMasterID = " & EventMasterID, "TriggerMethodID, TriggerNumber")
+    End Function
+
+    <Fact>
+    Public Sub ProcessesSXdAndATdFilesIntoTheEventDatabase()
+        Dim DS As DataSet = Process("sample.SXd", "vib.ATd")
+        ' One trip per file with each of its events: memory (trigger method), number and time.
+        Dim E = Events(DS, Trip(DS, "sample.SXd"))
+        Assert.Equal({"0 1 10:20:30", "1 1 11:00:00"}, E.Select(Function(R) R("TriggerMethodID") & " " & R("TriggerNumber") & " " & CDate(R("EventTime")).ToString("HH:mm:ss")))
+        E = Events(DS, Trip(DS, "vib.ATd"))
+        Assert.Equal({"0 1", "0 2"}, E.Select(Function(R) R("TriggerMethodID") & " " & R("TriggerNumber")))
+        ' Each AT event keeps its GPS fix, and the peaks grow with the recorded amplitude.
+        Assert.Equal(2, DS.Tables("EventsGPS").Select("EventID IN (" & E(0)("EventID") & "," & E(1)("EventID") & ")").Length)
+        Assert.True(E(1)("QHLevel_A") > E(0)("QHLevel_A"))
+    End Sub
+
+    ' Summary graph of vibration: frmSummaryPSDstatus averages the PSDs of the trip's summary
+    ' vibration events (the mean, upper and lower envelopes) and reports them when done.
+    <Fact>
+    Public Sub AveragesThePSDsOfTheSummaryVibrationEvents()
+        Dim DS As DataSet = Process("vib.ATd")
+        Dim DB = OpenDB()
+        Dim E = Events(DS, Trip(DS, "vib.ATd"))
+        For Each R In E
+            DB.dbEvent_UpdateEventClassification(R("EventID"), 2)
+        Next
+
+        Dim F As New frmSummaryPSDstatus With {.EventMasterID = Trip(DS, "vib.ATd"), .DBName = DB.DBName, .ShowStatus = False}
+        Dim Result() As UDataClass.UData = Nothing
+        AddHandler F.PSDSummaryUpdate, Sub(M, Status, UDp, Ysf) If Status = 3 Then Result = UDp
+        F.Show()
+        Pump(Function() Result IsNot Nothing)
+
+        Dim PSD = E.Select(Function(R)
+                               Dim A() As Object = {R("EventID"), Nothing, True, DB}
+                               Run("LoadEventData", A)
+                               Return DirectCast(A(1), UDataClass.UData).Group(3)
+                           End Function).ToArray
+        For Ch = 1 To 3
+            For Z = 0 To PSD(0).DataLength - 1
+                Dim P1 = PSD(0).CH(Ch).Y(Z), P2 = PSD(1).CH(Ch).Y(Z)
+                Assert.Equal((P1 + P2) / 2, Result(0).Group(0).CH(Ch).Y(Z), 4)
+                Assert.Equal(Math.Max(P1, P2), Result(0).Group(1).CH(Ch).Y(Z), 4)
+                Assert.Equal(Math.Min(P1, P2), Result(0).Group(2).CH(Ch).Y(Z), 4)
+            Next
+        Next
+    End Sub
+
+    ' Tools > GPS - Export to Google Earth KML, with the view settings frmGPSExport passes.
+    <Fact>
+    Public Sub ExportsTheGPSTrackToKML()
+        Dim DS As DataSet = Process("vib.ATd")
+        Dim KML As String = Work & "trip.KML"
+        Run("ExportGPS_KML", KML, Trip(DS, "vib.ATd"), OpenDB(), 30.0F, 65.0F, 1500.0F, True, True, True, True, 1000, 50, 20, False)
+        Dim X = XDocument.Load(KML)
+        Dim Points = X.Descendants.Where(Function(N) N.Name.LocalName = "coordinates").Select(Function(N) N.Value.Trim).ToList
+        Assert.Contains(Points, Function(C) C.StartsWith("-75.51,45.51"))
+        Assert.Contains(Points, Function(C) C.StartsWith("-75.52,45.52"))
+    End Sub
+
+    ' Tools > Event Type > Set To, then Reset Classification: every event of the trip gets the
+    ' chosen class, and the reset gives back the classes the import computed.
+    <Fact>
+    Public Sub SetsAndResetsTheEventClassification()
+        Dim DS As DataSet = Process("sample.SXd", "vib.ATd")
+        Dim DB = OpenDB()
+        Dim Trip1 As Integer = Trip(DS, "vib.ATd")
+        Dim Imported = Events(DS, Trip1).Select(Function(R) CInt(R("EventClassificationID"))).ToArray
+
+        Dim F As New frmEventType With {.EventMasterID = Trip1, .DB = DB}
+        Assert.Equal(2, F.SetEventType(-1, 3))
+        Dim After As DataSet = DB.ReadEventTable(False)
+        Assert.All(Events(After, Trip1), Sub(R) Assert.Equal(3, CInt(R("EventClassificationID"))))
+        Assert.DoesNotContain(Events(After, Trip(DS, "sample.SXd")), Function(R) R("EventClassificationID") = 3)
+        Assert.Equal(0, F.SetEventType(1, 0))
+
+        Dim F2 As New frmEventTypeReset With {.EventMasterID = Trip1, .DB = DB, .DS = After}
+        Assert.Equal(2, F2.ResetEventTypes())
+        Assert.Equal(Imported, Events(After, Trip1).Select(Function(R) CInt(R("EventClassificationID"))))
+        Assert.Equal(Imported, Events(DB.ReadEventTable(False), Trip1).Select(Function(R) CInt(R("EventClassificationID"))))
+    End Sub
+
+    ' Event Table > Analysis > GPS Map > Print map: the page carries the caption, the map with the
+    ' trip's points as shown, and the legend beside it.
+    <Fact>
+    Public Sub PrintsTheGPSMap()
+        Dim DS As DataSet = Process("vib.ATd")
+        ' The world map's layers, as empty shapefiles at the paths RenderWorld opens.
+        For Each Name In ("physical\cover human\cntry02 human\countrytext physical\ocean physical\evergreen physical\evergreen2 " &
+                "physical\grass physical\crop physical\tundra physical\snowice physical\seaice physical\swamp physical\sand " &
+                "physical\permanentriver physical\intermittentriver physical\canal human\urbanarea human\mainroad human\minorroad " &
+                "human\rail human\pass human\pipeline human\utility human\Internationalborder human\Primaryborder " &
+                "human\Contestedborder physical\mainriver physical\lake human\capital human\noncapital physical\oceantext " &
+                "human\latlon human\degree30 human\degree20 human\equator").Split(" "c)
+            Dim P As String = Path.Combine(Work, "Maps", "RenderWorldData", Name.Replace("\", "/") & ".shp")
+            Directory.CreateDirectory(Path.GetDirectoryName(P))
+            File.Create(P).Close()
+        Next
+
+        ' Opened as the Event Table opens it, the maps taken from the GPS map folder option.
+        SetG("PathGPSmap", Work & "Maps")
+        Dim F As New frmGPSmap With {.EventMasterID = Trip(DS, "vib.ATd"), .DB = OpenDB(), .Caption = "vib.ATd GPS"}
+        F.Show()
+        Dim Map1 As Object = F.GetType.GetProperty("Map1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F)
+        Pump(Function() Map1.MapShapes.Count > 0)
+
+        ' The page PrintDoc hands to its PrintPage handler: Letter at 100 dpi, half-inch margins, the
+        ' origin at the margin (OriginAtMargins). No printer is installed here to run PrintDoc itself.
+        Dim Img As New Bitmap(850, 1100)
+        Dim G As Graphics = Graphics.FromImage(Img)
+        G.Clear(Color.White)
+        G.TranslateTransform(50, 50)
+        Dim Args As New Printing.PrintPageEventArgs(G, New Rectangle(50, 50, 750, 975), New Rectangle(0, 0, 850, 1100), Nothing)
+        F.GetType.GetMethod("PrintDoc_PrintPage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {Nothing, Args})
+        Assert.False(Args.HasMorePages)
+
+        ' Ink (the grey frame aside) in the caption's place right of the logo, among the map's points
+        ' and in the legend beside the map.
+        Dim Inked = Function(X0 As Integer, Y0 As Integer, X1 As Integer, Y1 As Integer) _
+            Enumerable.Range(X0, X1 - X0).Any(Function(X) Enumerable.Range(Y0, Y1 - Y0).Any(Function(Y) Img.GetPixel(X, Y).GetBrightness < 0.6))
+        Dim MapW As Integer = Map1.Width * Math.Min(1, 750 / (Map1.Width + 128))
+        Assert.True(Inked(400, 50, 800, 90), "caption")
+        Assert.True(Inked(55, 125, 45 + MapW, 495), "map")
+        Assert.True(Inked(55 + MapW, 125, 800, 400), "legend")
+        F.Close()
+    End Sub
+
+End Class
