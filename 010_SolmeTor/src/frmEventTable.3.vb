@@ -388,8 +388,8 @@ Partial Public Class frmEventTable
             For Each dr As DataRow In dtt.Rows
                 ' Imported rows are added to EventsPhotos. RowCollapsed removes them using the
                 ' same EventID, so expand and collapse must see the same EventID for the photos to
-                ' be released.
-                dsM.Tables("EventsPhotos").ImportRow(dr)
+                ' be released. A photo added while the row was collapsed is already there.
+                If dsM.Tables("EventsPhotos").Rows.Find(dr("EventPhotoID")) Is Nothing Then dsM.Tables("EventsPhotos").ImportRow(dr)
             Next
 
             Me.Cursor = Cursors.Default

@@ -500,6 +500,8 @@ namespace Janus.Windows.GridEX
             }
             current = keepNew ? records.Find(r => r.View == null)
                 : keepRow == null ? null : records.Find(r => r.Row == keepRow && r.Table == keepTable);
+            // As soon as a grid holds rows, one of them is current.
+            if (current == null && records.Count > 0) current = records[Math.Max(0, Math.Min(lastPosition, records.Count - 1))];
             QueueRefresh();
         }
 
