@@ -223,6 +223,19 @@ Public Class SaverXComTests
         Assert.Equal({"Not Original Support File"}, Boxes)
     End Sub
 
+    ' Utility_UpdateFirmware (frmFirmwareBrowse): an Intel HEX file loads (code 0), other files don't.
+    <Fact>
+    Public Sub UpdatesFirmware()
+        Start("3X90")
+        GetInstrument(0)
+        Dim Hex = Path.GetTempFileName
+        File.WriteAllText(Hex, ":10000000000102030405060708090A0B0C0D0E0F78" & vbCrLf & ":00000001FF" & vbCrLf)
+        Assert.Equal(0, S.SaverX_UpdateFirmware(Hex))
+        File.WriteAllText(Hex, "<SaverXSetup/>")
+        Assert.Equal(3, S.SaverX_UpdateFirmware(Hex))
+        File.Delete(Hex)
+    End Sub
+
     ' Offline analysis (Analysis_PSDcompute): window 13, RMS amplitude per bin in the real part.
     <Fact>
     Public Sub TransformsForAnalysis()

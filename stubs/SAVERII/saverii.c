@@ -11,6 +11,7 @@
 #include <stdlib.h>
 #include <string.h>
 #include <stdint.h>
+#include <sys/stat.h>
 #include <sys/time.h>
 
 #define MAXU 16
@@ -259,6 +260,38 @@ int _FlashMemoryAccess(unsigned char code, int count, int addr, unsigned char *d
         memcpy(u->flash + addr, u->flashBuf, FLASH_BLOCK); *done = FLASH_BLOCK; return 1;
     }
     return 0;
+}
+
+/* Loads a firmware file of Intel HEX records. *code: 0 loaded, 1 no unit, 2 file missing or
+ * without records, 3 a record that is not ':' and hex bytes summing to zero. The file's date and
+ * name come back with the unit's revisions. */
+int _UpdateFirmware(int change, const char *fileName, int *code, double *fileDate, uint16_t **title,
+                    uint16_t **fwRev, uint16_t **bootRev) {
+    Unit *u = cur();
+    struct stat st;
+    char line[1024];
+    int records = 0;
+    FILE *f;
+    (void)change;
+    *code = 1;
+    if (!u) return 0;
+    *code = 2;
+    if (stat(fileName, &st) || !(f = fopen(fileName, "r"))) return 0;
+    *fileDate = 25569.0 + st.st_mtime / 86400.0;
+    putBstr(title, strrchr(fileName, '/') ? strrchr(fileName, '/') + 1 : fileName);
+    putBstr(fwRev, u->fw); putBstr(bootRev, u->boot);
+    while (fgets(line, sizeof line, f)) {
+        size_t n = strcspn(line, "\r\n"), i;
+        unsigned sum = 0, b;
+        if (!n) continue;
+        if (line[0] != ':' || n % 2 == 0 || strspn(line + 1, "0123456789abcdefABCDEF") < n - 1) { records = -1; break; }
+        for (i = 1; i < n; i += 2) { sscanf(line + i, "%2x", &b); sum += b; }
+        if (sum & 0xff) { records = -1; break; }
+        records++;
+    }
+    fclose(f);
+    *code = records < 0 ? 3 : records ? 0 : 2;
+    return *code == 0;
 }
 
 /* ---- .SXd writer ---- */

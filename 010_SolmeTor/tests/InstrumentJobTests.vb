@@ -1,0 +1,53 @@
+' Main window instrument jobs with simulated units (SAVER_SIM_UNITS), the drivers started as Sub Main
+' starts them.
+Public Class InstrumentJobTests
+    Implements IDisposable
+
+    Private Shared ReadOnly App As Reflection.Assembly = GetType(frmTalkToInstrument).Assembly
+    Private ReadOnly Work As String = Path.Combine(Path.GetTempPath, "SolmeTor." & Guid.NewGuid.ToString("N")) & "/"
+    Private S As SaverXHardware.SaverXCom
+
+    Private Shared Sub SetG(Name As String, Value As Object)
+        App.GetType("SolmeTor.SaverX_Module1").GetField(Name).SetValue(Nothing, Value)
+    End Sub
+
+    Private Sub Start(Units As String)
+        Directory.CreateDirectory(Work)
+        Environment.SetEnvironmentVariable("SAVER_SIM_UNITS", Units)
+        S = New SaverXHardware.SaverXCom
+        S.SetupGen.DLLpath = AppDomain.CurrentDomain.BaseDirectory
+        SetG("S", S)
+        SetG("FNameDefaultSetup", Work & "SaverXSetup.SXs")
+        S.SaverX_DLL(1, 0)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        S.SaverX_DLL(0, 0)
+        Directory.Delete(Work, True)
+    End Sub
+
+    ' Job 2: an attached SAVER AT, which the Standard Version's type list leaves out, still becomes
+    ' the setup target that Setup Details, Cell and GPS and Send Setup read.
+    <Fact>
+    Public Sub AttachedATBecomesTheSetupTarget()
+        Start("AT")
+        Dim F As New frmTalkToInstrument
+        F.Show()
+        Dim T As Stopwatch = Stopwatch.StartNew
+        Do Until F.Controls.Find("Label2", True)(0).Text.StartsWith("SAVER AT") Or T.Elapsed.TotalSeconds > 30
+            Application.DoEvents()
+        Loop
+        Assert.Equal(50, CInt(DirectCast(F.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedValue))
+        F.Close()
+    End Sub
+
+    ' Job 26: Read Back Calibration Certificate writes the unit's certificate PDF.
+    <Fact>
+    Public Sub ReadsTheATCertificate()
+        Start("AT")
+        S.SaverX_Unit_Connect(0, 0)
+        Dim Read = App.GetType("SolmeTor.SaverX_Module2").GetMethod("GetInstrumentCertificate")
+        Assert.True(Read.Invoke(Nothing, New Object() {0, Work & "c.pdf"}))
+        Assert.StartsWith("%PDF", File.ReadAllText(Work & "c.pdf"))
+    End Sub
+End Class
