@@ -89,7 +89,7 @@ Public Class EventDatabaseTests
     Assert.Equal(3, Events.Length)
     Dim E = DS.Tables("Events").Rows.Find(Events(1)("EventID"))
     Assert.IsType(Of Integer)(E("EventID"))
-    Assert.Equal(New Object() {T0.AddSeconds(10), True, 2, 0, 9.0F, "Top"}, {E("EventTime"), E("Summary"), E("TriggerNumber"), E("TriggerMethodID"), E("QHLevel_A"), E("StaticDir")})
+    Assert.Equal(New Object() {T0.AddSeconds(10), True, 2, CByte(0), 9.0F, "Top"}, {E("EventTime"), E("Summary"), E("TriggerNumber"), E("TriggerMethodID"), E("QHLevel_A"), E("StaticDir")})
     Assert.Equal(4, E.GetChildRows("EventsDetail").Length)
     Assert.Equal(9.0F / 2, E.GetChildRows("EventsDetail").First(Function(R) R("Channel") = 2)("Acceleration"))
     Assert.Equal(0.3F, E.GetChildRows("EventsDetailVib").Last()("RMS"))

@@ -243,7 +243,8 @@ Partial Public Class frmEventTable
             bmpPad = New Bitmap(177, 300)
             bmpXod = New Bitmap(177, 120)
             bmpPSD = New Bitmap(177, 120)
-            bmpLogo = Image.FromFile("C:\Marketing_Materials\Home\NewWeb\Logos\VALSARIX-NoBar-Mini.png")
+            FileName = "C:\Marketing_Materials\Home\NewWeb\Logos\VALSARIX-NoBar-Mini.png"
+            If IO.File.Exists(FileName) Then bmpLogo = Image.FromFile(FileName) ' the pad goes without it on a machine that lacks it
             GraphicsPhoto = Graphics.FromImage(bmpPad)
             Graphics = Graphics.FromImage(bmpXod)
             GraphicsPad = Graphics.FromImage(bmpPSD)
@@ -304,8 +305,8 @@ Partial Public Class frmEventTable
                 ' The path is relative to the current working directory, and the PNG and PNG\JPG
                 ' folders must already exist for Save to succeed. The format pads the ID to seven
                 ' digits, so 42 becomes EventID_0000042.
-                FileName = "PNG\EventID_" & Format(EventIDtemp, "0000000") & ".png"
-                GraphicsPhoto.DrawImage(bmpLogo, 10, 5)
+                FileName = IO.Path.Combine("PNG", "EventID_" & Format(EventIDtemp, "0000000") & ".png")
+                If bmpLogo IsNot Nothing Then GraphicsPhoto.DrawImage(bmpLogo, 10, 5)
                 GraphicsPhoto.DrawImage(bmpXod, 0, 50)
                 GraphicsPhoto.DrawImage(bmpPSD, 0, 180)
                 ' DrawRectangle extends one pixel past its width and height, so 176 x 299 is the
@@ -313,7 +314,7 @@ Partial Public Class frmEventTable
                 GraphicsPhoto.DrawRectangle(Pens.Black, 0, 0, 176, 299)
                 bmpPad.Save(FileName, System.Drawing.Imaging.ImageFormat.Png)
 
-                FileName = "PNG\JPG\EventID_" & Format(EventIDtemp, "0000000") & ".jpg"
+                FileName = IO.Path.Combine("PNG", "JPG", "EventID_" & Format(EventIDtemp, "0000000") & ".jpg")
 
                 dtGPS = myDB.ReadEventPhoto(EventIDtemp)
                 If dtGPS.Rows.Count > 0 Then

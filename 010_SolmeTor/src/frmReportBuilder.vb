@@ -85,8 +85,8 @@ Public Class frmReportBuilder
             Me.Close()
             Exit Sub
         End If
-        ' A trailing backslash is needed so the file name can be appended directly.
-        If path.EndsWith("\") = False Then path &= "\"
+        ' A trailing separator is needed so the file name can be appended directly.
+        If path.EndsWith(IO.Path.DirectorySeparatorChar) = False Then path &= IO.Path.DirectorySeparatorChar
 
         Dim doc As New ceTe.DynamicPDF.Document
         With doc

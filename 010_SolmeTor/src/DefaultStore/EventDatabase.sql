@@ -17,7 +17,7 @@ CREATE TABLE EventsMasterChannels (EventMasterChanID INTEGER PRIMARY KEY AUTOINC
   EventMasterID INTEGER, Channel INTEGER, Description TEXT, ChanOnOff BIT);
 
 CREATE TABLE Events (EventID INTEGER PRIMARY KEY AUTOINCREMENT, EventMasterID INTEGER,
-  InstrumentID INTEGER, TriggerMethodID INTEGER, TriggerNumber INTEGER, EventTime DATETIME,
+  InstrumentID INTEGER, TriggerMethodID BYTE, TriggerNumber INTEGER, EventTime DATETIME,
   SubSecondOrder INTEGER, Valid INTEGER, GPSenable BIT, Temperature SINGLE, RH SINGLE,
   Pressure SINGLE, Altitude SINGLE, QHLevel_A SINGLE, QHLevel_V SINGLE, QHLevel_RMS SINGLE,
   QHLevel_DH SINGLE, DropTypeID INTEGER DEFAULT 0, DropComments TEXT, StaticDir TEXT, ImpactDir TEXT,
@@ -60,7 +60,7 @@ CREATE TABLE EventsTags (EventTagID INTEGER PRIMARY KEY AUTOINCREMENT, EventID I
 CREATE TABLE EventsPhotos (EventPhotoID INTEGER PRIMARY KEY AUTOINCREMENT, EventID INTEGER, EventPhoto BLOB);
 
 -- Events.TriggerMethodID is the memory the event came from (SaverXDataReaderClass.Mem).
-CREATE TABLE TriggerMethods (TriggerMethodID INTEGER PRIMARY KEY, TriggerMethod TEXT);
+CREATE TABLE TriggerMethods (TriggerMethodID BYTE PRIMARY KEY, TriggerMethod TEXT);
 INSERT INTO TriggerMethods VALUES (0, 'Signal'), (1, 'Timer');
 
 -- Drop estimate types of Analysis_AutoAnalyzeDropHt: 0 none, 1 no features found, 2 threshold crossing,

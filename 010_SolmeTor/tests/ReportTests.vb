@@ -1,0 +1,239 @@
+Imports SaverXDataReader
+
+' The outputs share 010's module state with SolmeTorTests, so no two test classes run at once.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Partial Public Class SolmeTorTests
+
+    ' One event database for the output tests: sample.SXd (its signal event set to Shock and its timer
+    ' event to Drop, as Tools > Event Type does) and vib.ATd (two vibration events with GPS).
+    Public Class Trips
+        Implements IDisposable
+        Public ReadOnly Start As New SolmeTorTests
+        Public ReadOnly DB As SaverXEventReaderClass
+        Public ReadOnly DS As DataSet
+        Public ReadOnly Dir As String = Start.Work
+        Public ReadOnly Shock, Vib As Integer
+
+        Public Sub New()
+            DS = Process("sample.SXd", "vib.ATd")
+            DB = OpenDB()
+            Shock = Trip(DS, "sample.SXd")
+            Vib = Trip(DS, "vib.ATd")
+            DB.dbEvent_UpdateEventClassification(Events(DS, Shock)(0)("EventID"), 1)
+            DB.dbEvent_UpdateEventClassification(Events(DS, Shock)(1)("EventID"), 3)
+            DS = DB.ReadEventTable(False)
+        End Sub
+
+        Public Function Filter(ParamArray Trips() As Integer) As String
+            Return "(" & String.Join(" OR ", Trips.Select(Function(M) "EventMasterID=" & M & " ")) & ")"
+        End Function
+
+        ' A report of SaverX_PDF into a new Document with the resource logo, as the report forms
+        ' make it; returns the text of its pages.
+        Public Function PDF(Report As String, ParamArray Args() As Object) As String
+            Dim Doc As New ceTe.DynamicPDF.Document
+            Dim Logo As New ceTe.DynamicPDF.PageElements.Image(New Bitmap(App.GetManifestResourceStream("SolmeTor.ALTEMEX-LOGO-LARGE2.png")), 0, 0, 0.42)
+            Run(Report, {Doc, Logo, 1}.Concat(Args).ToArray)
+            Dim FName = Dir & Report & ".pdf"
+            Doc.Draw(FName)
+            Dim P = Diagnostics.Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & FName & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim Text = P.StandardOutput.ReadToEnd
+            P.WaitForExit()
+            Return Text
+        End Function
+
+        Public Function Rows(M As Integer, Optional Where As String = "") As DataRow()
+            Return DS.Tables("Events").Select("EventMasterID=" & M & Where, "EventTime")
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Start.Dispose()
+        End Sub
+    End Class
+
+    Public Class Outputs
+        Implements IClassFixture(Of Trips)
+        Private ReadOnly T As Trips
+
+        Public Sub New(T As Trips)
+            Me.T = T
+        End Sub
+
+        Private Shared Function F2(V As Object) As String
+            Return Format(CSng(V), "f2")
+        End Function
+
+        ' The pages a form's PrintDocument gives to the preview (File > Print > Preview).
+        Private Shared Function Preview(F As Form, Doc As String) As Bitmap()
+            Dim D As Printing.PrintDocument = F.GetType.GetProperty(Doc, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F)
+            Dim P As New Printing.PreviewPrintController
+            D.PrintController = P
+            D.Print()
+            Return P.GetPreviewPageInfo.Select(Function(I) DirectCast(I.Image, Bitmap)).ToArray
+        End Function
+
+        ' Dark pixels in a band of the page, as a share of the band.
+        Private Shared Function Ink(B As Bitmap, Y0 As Integer, Y1 As Integer) As Double
+            Dim N As Integer
+            For Y = Y0 To Y1 - 1 Step 2
+                For X = 0 To B.Width - 1 Step 2
+                    If B.GetPixel(X, Y).GetBrightness < 0.6 Then N += 1
+                Next
+            Next
+            Return N / ((Y1 - Y0) * B.Width / 4)
+        End Function
+
+        ' Reports > Report Builder: each section over both trips, as frmReportBuilder calls them.
+        <Fact>
+        Public Sub ReportBuilderSections()
+            Dim Both = T.Filter(T.Shock, T.Vib)
+            Dim Sh = T.Rows(T.Shock)(0), Dr = T.Rows(T.Shock)(1)
+            Dim S As String = T.PDF("Report_QuickReport", Both, T.DB, T.DS)
+            Assert.Matches("Acceleration Max\s+" & F2(Sh("QHLevel_A")) & " G\s+Signal\s+" & Sh("TriggerNumber"), S)
+            S = T.PDF("Report_Shock", Both, T.DB, T.DS)
+            Assert.Matches("2 Events[\s\S]*Max\s+" & F2(Sh("QHLevel_A")) & " G", S) ' the shock and the drop
+            S = T.PDF("Report_ImpactDir", Both, T.DB, T.DS)
+            Assert.Matches("Impact Orientation Overview .* 2 Events", S)
+            S = T.PDF("Report_VibDir", Both, T.DB, T.DS)
+            Assert.Matches("2 Events[\s\S]*Max .*" & Format(T.Rows(T.Vib).Max(Function(R) CSng(R("QHLevel_RMS"))), "f3") & " G RMS", S)
+            S = T.PDF("Report_VibIntensity", Both, T.DB, T.DS, T.Dir, 50.0F)
+            Assert.Matches("Number of Events\s+2", S)
+            S = T.PDF("Report_DropDir", Both, T.DB, T.DS)
+            Assert.Matches("1 Events[\s\S]*Max .*" & F2(Dr("QHLevel_DH")) & " in", S)
+            S = T.PDF("Report_SourceData", Both, T.DB, T.DS)
+            Assert.Matches("sample.SXd[\s\S]*vib.ATd", S)
+        End Sub
+
+        ' Reports > Simple Health Monitor: the PDF, the CSV (cb_CSV ticked) and the summary CSV.
+        <Fact>
+        Public Sub SimpleHealthMonitor()
+            Dim Sh = T.Rows(T.Shock)(0)
+            Dim S = T.PDF("Report_SimpleHealthMonitor_Gen", T.Filter(T.Shock), T.DB, T.DS)
+            Assert.Matches("Peak Acceleration\s+" & F2(Sh("QHLevel_A")) & " G", S)
+            Run("Report_SimpleHealthMonitor_Gen_CSV", T.Dir & "R.CSV", T.Filter(T.Shock), T.DB, T.DS)
+            Assert.Contains(F2(Sh("QHLevel_A")), File.ReadAllText(T.Dir & "R.CSV"))
+            Run("Report_SimpleHealthMonitor_Summary_CSV", T.Dir & "S.CSV", T.Filter(T.Shock), T.DB, T.DS)
+            ' One line per trip: the source file, then the times of its first and last events.
+            Dim E = T.Rows(T.Shock).Select(Function(R) CDate(R("EventTime")).ToString("MM/dd/yyyy HH:mm:ss"))
+            Assert.Contains(",sample.SXd,", File.ReadAllText(T.Dir & "S.CSV"))
+            Assert.Contains("," & E.First & "," & E.Last & ",", File.ReadAllText(T.Dir & "S.CSV"))
+        End Sub
+
+        ' File > Export > Event Table (top level, per channel) and Event Table - Temperature/RH.
+        <Fact>
+        Public Sub ExportsTheEventTable()
+            For Each Name In {"ExportEventTable_TopLevel", "ExportEventTable_PerChannel", "ExportEventTable_TopLevel_TempRH"}
+                Dim FName = T.Dir & Name & ".csv"
+                Run(Name, T.DS, T.Vib, FName, T.DB.DBName, False, False, 1, False, True)
+                Dim Text = File.ReadAllText(FName)
+                For Each R In T.Rows(T.Vib)
+                    Assert.Contains(CDate(R("EventTime")).ToString("MM/dd/yyyy HH:mm:ss"), Text)
+                Next
+            Next
+        End Sub
+
+        ' File > Export > Events: time data, the PSD (vibration tab, analysis type 1), then the SRS
+        ' (shock tab, type 0) of each event of the trip, one file each.
+        <Fact>
+        Public Sub ExportsEventWaveforms()
+            For Each E In {({-1, "Time Domain"}), ({1, "Event PSD"}), ({0, "Event SRS"})}
+                Dim F As New frmExportEvent With {.EventMasterID = T.Vib, .db = T.DB, .DSin = T.DS, .AnalysisType = Math.Max(E(0), 0)}
+                F.Show()
+                Find(Of Label)(F, "FNameLabel").Text = T.Dir & E(0) & ".csv"
+                Find(Of CheckBox)(F, "EventSelect2").Checked = False
+                Find(Of CheckBox)(F, "SingleFile").Checked = False
+                Find(Of RadioButton)(F, "DataSel_Analysis").Checked = E(0) >= 0
+                Find(Of Button)(F, "Button1").PerformClick()
+                For Each R In T.Rows(T.Vib)
+                    Dim Text = File.ReadAllText(T.Dir & E(0) & "_Signal " & R("TriggerNumber") & ".csv")
+                    Assert.Contains("SolmeTor " & E(1) & " Export File", Text)
+                    Assert.Contains("Event: Signal " & R("TriggerNumber"), Text)
+                Next
+            Next
+        End Sub
+
+        ' File > Print > Preview: overview, summary, QuickHistory multi view and the event table
+        ' with details and graphs, for the vibration trip.
+        <Fact>
+        Public Sub PrintsTheEventReport()
+            Dim F As New frmPrintDialog With {.db = T.DB, .DS = T.DS, .EventMasterID = T.Vib, .SortOrder = "", .AnalysisType = 1}
+            F.Show()
+            For Each N In {"PrintSel_Overview", "PrintSel_Summary", "PrintSel_QHMulti", "PrintSel_EventTable", "PrintSel_EventDetail", "PrintSel_EventGraph"}
+                Find(Of CheckBox)(F, N).Checked = True
+            Next
+            Find(Of CheckBox)(F, "EventSelect2").Checked = False
+            Dim Pages = Preview(F, "PrintDoc")
+            ' Overview, the summary's three pages (QuickHistory, PSD summary, QuickHistory multi view),
+            ' then both events with their details and graphs on one page.
+            Assert.Equal(5, Pages.Length)
+            Assert.All(Pages, Sub(P) Assert.True(Ink(P, 100, 400) > 0.005))
+            F.Close()
+        End Sub
+
+        ' Summary graph of vibration > Export: the averaged PSDs of the trip's summary vibration
+        ' events with their envelopes.
+        <Fact>
+        Public Sub ExportsThePSDSummary()
+            Dim F As New frmSummaryPSDstatus With {.EventMasterID = T.Vib, .DBName = T.DB.DBName, .ShowStatus = False}
+            Dim UDp() As UDataClass.UData = Nothing
+            AddHandler F.PSDSummaryUpdate, Sub(M, Status, U, Ysf) If Status = 3 Then UDp = U
+            F.Show()
+            Pump(Function() UDp IsNot Nothing)
+            Run("ExportPSDSummary", 14, UDp(0), T.Dir & "psd.csv", T.DB.DBName)
+
+            ' The line of the first frequency bin: per channel the upper envelope, ..., the lower envelope.
+            Dim PSD = T.Rows(T.Vib).Select(Function(R)
+                                               Dim A() As Object = {R("EventID"), Nothing, True, T.DB}
+                                               Run("LoadEventData", A)
+                                               Return DirectCast(A(1), UDataClass.UData).Group(3)
+                                           End Function).ToArray
+            Dim Line = File.ReadAllLines(T.Dir & "psd.csv")(4).Split(","c)
+            For Ch = 1 To 3
+                Dim P = PSD.Select(Function(G) G.CH(Ch).Y(1))
+                Assert.Equal(Format(P.Max, "E"), Line(1 + 5 * (Ch - 1)).Trim)
+                Assert.Equal(Format(P.Min, "E"), Line(5 + 5 * (Ch - 1)).Trim)
+            Next
+        End Sub
+
+        ' Event Table > Tools > Photo Overlays: a time and PSD pad for each summary event of the
+        ' trip, in the PNG folder of the working directory.
+        <Fact>
+        Public Sub DrawsPhotoOverlays()
+            Dim Here = Environment.CurrentDirectory
+            Directory.CreateDirectory(T.Dir & "PNG/JPG")
+            Environment.CurrentDirectory = T.Dir
+            Dim F As New frmEventTable With {.DBName = T.DB.DBName}
+            F.Show()
+            Try
+                Pump(Function() F.FormIsLoaded)
+                F.GetType.GetMethod("LoadTopLevel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {T.Vib})
+                DirectCast(F.GetType.GetProperty("Mnu_Tool_PhotoOverlay", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F), MenuItem).PerformClick()
+            Finally
+                Environment.CurrentDirectory = Here
+                F.Close()
+            End Try
+            For Each R In T.Rows(T.Vib)
+                Dim Pad As New Bitmap(T.Dir & "PNG/EventID_" & Format(R("EventID"), "0000000") & ".png")
+                Assert.Equal(New Size(177, 300), Pad.Size)
+                Assert.True(Ink(Pad, 50, 300) > 0.01)
+            Next
+        End Sub
+
+        ' Setup > Detail > Print: each setup form prints its own picture.
+        <Fact>
+        Public Sub PrintsTheSetupForms()
+            For Each F As Form In {New frmSetup With {.TargetInstrument = 4}, New frmSetup3M With {.TargetInstrument = 8}, New frmSetup_AT With {.TargetInstrument = 50}}
+                F.Show()
+                Dim Shown = Stopwatch.StartNew
+                Pump(Function() Shown.ElapsedMilliseconds > 500) ' painted on the screen it is copied from
+                F.GetType.GetMethod("GetFormImage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, Nothing)
+                Dim Pages = Preview(F, "pd")
+                Assert.Single(Pages)
+                Assert.InRange(Ink(Pages(0), 100, 300), 0.01, 0.5) ' the form's text on its light face
+                F.Close()
+            Next
+        End Sub
+    End Class
+
+End Class
