@@ -99,6 +99,9 @@ Partial Public Class SolmeTorTests
             Assert.Matches("2 Events[\s\S]*Max .*" & Format(T.Rows(T.Vib).Max(Function(R) CSng(R("QHLevel_RMS"))), "f3") & " G RMS", S)
             S = T.PDF("Report_VibIntensity", Both, T.DB, T.DS, T.Dir, 50.0F)
             Assert.Matches("Number of Events\s+2", S)
+            ' Its first page, at 36 dpi, shows the distribution graph beside the statistics.
+            Diagnostics.Process.Start(New ProcessStartInfo("pdftoppm", "-r 36 -l 1 -png -singlefile """ & T.Dir & "Report_VibIntensity.pdf"" """ & T.Dir & "VI""") With {.UseShellExecute = False}).WaitForExit()
+            Assert.True(Ink(New Bitmap(T.Dir & "VI.png"), 55, 90) > 0.1)
             S = T.PDF("Report_DropDir", Both, T.DB, T.DS)
             Assert.Matches("1 Events[\s\S]*Max .*" & F2(Dr("QHLevel_DH")) & " in", S)
             S = T.PDF("Report_SourceData", Both, T.DB, T.DS)

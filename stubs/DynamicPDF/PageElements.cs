@@ -135,15 +135,16 @@ namespace ceTe.DynamicPDF.PageElements
         }
     }
 
-    // A bitmap, sized from its resolution (72 pt per inch) times the scale.
+    // A bitmap, sized from its resolution (72 pt per inch; 96 dpi where it has none, as a new Bitmap has under Mono)
+    // times the scale.
     public class Image : PageElement
     {
         readonly byte[] png;
         public Image(System.Drawing.Image image, float x, float y, float scale = 1)
         {
             X = x; Y = y;
-            Width = image.Width * 72f / image.HorizontalResolution * scale;
-            Height = image.Height * 72f / image.VerticalResolution * scale;
+            Width = image.Width * 72f / (image.HorizontalResolution > 0 ? image.HorizontalResolution : 96) * scale;
+            Height = image.Height * 72f / (image.VerticalResolution > 0 ? image.VerticalResolution : 96) * scale;
             using (var ms = new MemoryStream()) { image.Save(ms, ImageFormat.Png); png = ms.ToArray(); }
         }
         public float X { get; set; }
