@@ -1629,6 +1629,8 @@ namespace UDataClass
 
 
             dataStartPtr = groupStartPtr + Group[GroupNdx].Header.iheadLength;
+            // The header takes its full length even when no data follows it.
+            if (fs.Length < dataStartPtr) { fs.SetLength(dataStartPtr); }
             groupStartPtr = dataStartPtr;
             wdescriptor.iGroupMapExt[GroupNdx] = 1;
 
