@@ -1,6 +1,3 @@
-Imports MapSuite
-Imports Xunit
-
 Public Class RenderersTests
     Implements IDisposable
 

@@ -1,7 +1,3 @@
-Imports MapSuite
-Imports RenderUSA
-Imports Xunit
-
 Public Class RenderUSATests
     Implements IDisposable
 

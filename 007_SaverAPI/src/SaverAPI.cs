@@ -40,7 +40,7 @@ namespace SaverAPI
         public ErrorInformation()
         {
             errorCode = SaverError.OK;
-            // The message defaults to the enum member's name: one of OK's names (OK, no_error, NoError).
+            // The message defaults to the enum member's name, e.g. "OK".
             errorMessage = Enum.GetName(typeof(SaverError), errorCode);
         }
         public ErrorInformation(ErrorInformation orig)

@@ -14,7 +14,7 @@ namespace SaverAPI {
         /// Values 0 to 21 come from the USB DLL layer, so the gap after OK is part of the
         /// numbering.
         /// </summary>
-        OK = 0, no_error = OK, NoError = OK,
+        OK = 0,
         Timeout = 10,
         InvalidHandle = 11,
         InvalidParameter = 12,

@@ -110,31 +110,31 @@ namespace SaverAPI.Tests
         [Fact]
         public void ReceivesAUnitsPushPacketOnASubscribedTopic()
         {
-            Assert.Equal(SaverError.no_error, dll.StartNetwork(Config("secret", broker.Port)).errorCode);
+            Assert.Equal(SaverError.OK, dll.StartNetwork(Config("secret", broker.Port)).errorCode);
             try
             {
                 broker.Publish("SAVERSIM", PushPacket("AT00042", 17));
                 SaverATAMRxMsgEventArgs e;
                 Assert.True(received.TryTake(out e, 5000));
-                Assert.Equal(SaverError.NoError, e.GetError().errorCode);
+                Assert.Equal(SaverError.OK, e.GetError().errorCode);
                 Assert.Equal("AT00042", e.GetRxMsg().DeviceInformation.SerialNumber);
                 SaverEventData evt = e.GetRxMsg().SignalEvents.Single();
                 Assert.Equal(17, evt.EventID);
                 Assert.Equal(new[] { 1, -1 }, evt.Data.Select(d => d.X.Value));
 
-                Assert.Equal(SaverError.no_error, dll.NetworkAddMessageTopics("OTHER").errorCode);
-                Assert.Equal(SaverError.no_error, dll.NetworkRemoveMessageTopics("SAVERSIM").errorCode);
+                Assert.Equal(SaverError.OK, dll.NetworkAddMessageTopics("OTHER").errorCode);
+                Assert.Equal(SaverError.OK, dll.NetworkRemoveMessageTopics("SAVERSIM").errorCode);
                 broker.Publish("SAVERSIM", PushPacket("AT00043", 18));
                 broker.Publish("OTHER", PushPacket("AT00044", 19));
                 Assert.True(received.TryTake(out e, 5000));
                 Assert.Equal("AT00044", e.GetRxMsg().DeviceInformation.SerialNumber);
-                Assert.Equal(SaverError.no_error, dll.NetworkRemoveAllTopics().errorCode);
+                Assert.Equal(SaverError.OK, dll.NetworkRemoveAllTopics().errorCode);
                 broker.Publish("OTHER", PushPacket("AT00045", 20));
                 Assert.False(received.TryTake(out e, 1000));
             }
             finally
             {
-                Assert.Equal(SaverError.no_error, dll.StopNetwork().errorCode);
+                Assert.Equal(SaverError.OK, dll.StopNetwork().errorCode);
             }
         }
 

@@ -14,7 +14,7 @@ namespace SaverAPI.Tests
         public SaverDLLTests()
         {
             Environment.SetEnvironmentVariable("SAVER_SIM_UNITS", "AT");
-            Assert.Equal(SaverError.no_error, dll.Start(AppDomain.CurrentDomain.BaseDirectory, true, false, null).errorCode);
+            Assert.Equal(SaverError.OK, dll.Start(AppDomain.CurrentDomain.BaseDirectory, true, false, null).errorCode);
         }
 
         public void Dispose()

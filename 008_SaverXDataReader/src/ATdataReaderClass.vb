@@ -1,5 +1,3 @@
-Imports SaverAPI
-
 ''' <summary>
 ''' Turns an event of an AT/AM unit's data (the JSON of SaverATSaverAMDeviceData) into
 ''' Event_Details: channels X, Y and Z (map 7) in g, scaled by the unit's full scale.

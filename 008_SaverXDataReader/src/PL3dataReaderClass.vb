@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Reader of .pl3 plot files, offered only when IsETC is set. The file layout is not in the
 ''' project, so both members refuse the file rather than guess at it.

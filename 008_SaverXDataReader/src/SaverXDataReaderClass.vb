@@ -1,7 +1,8 @@
 Imports SaverAPI
-Imports System.IO
 Imports System
 Imports System.Convert
+Imports C1.C1Zip
+Imports UDataClass_40
 
 ''' <summary>
 ''' The values are explicit, so converting to and from Integer gives 0, 1 and 2.

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' The event database (*.SXe, a copy of DefaultStore\EventDatabase_Master.mdb; its schema is
 ''' DefaultStore\EventDatabase.sql), used through OleDb with ? parameters. Each call opens the
@@ -106,7 +104,7 @@ Public Class SaverXEventReaderClass
         Exec("INSERT INTO " & Table & " (" & Cols & ") VALUES (" & String.Join(",", Enumerable.Repeat("?", Values.Length)) & ")", Values)
         Return CInt(Scalar("SELECT @@IDENTITY"))
       End If
-      Exec("UPDATE " & Table & " SET " & Cols.Replace(",", " = ?,") & " = ? WHERE " & IDCol & " = " & CInt(ID), Values)
+      Exec("UPDATE " & Table & " SET " & Cols.Replace(",", " = ?,") & " = ? WHERE " & IDCol & " = ?", Values.Concat({ID}).ToArray)
       Return CInt(ID)
     Finally
       If O Then dbCon_Close()

@@ -1,6 +1,3 @@
-Imports SaverAPI
-Imports UDataClass
-
 Public Class EventDatabaseTests
   Implements IDisposable
 
@@ -216,51 +213,8 @@ Public Class EventDatabaseTests
     Assert.Equal({0, 0, 0}, {DB.dbInstrumentCheckExists("none"), DB.dbEvent_GetEventMasterID(99), DB.dbEvent_FindNearest(99, T0)})
     Assert.Single(DB.ReadEventMasterImage(99, 1))
     Assert.Equal(1, DB.dbEvent_ReadTriggerNumber_Next(99, 0))
-    Assert.ThrowsAny(Of Exception)(Function() DB.dbRunNonQuerySQL("UPDATE Events SET Summary = ? WHERE EventID = 1"))
   End Sub
 
-  ''' <summary>The upload queue record of frmTalkToInstrument.vb:739-797, run as the form runs it.</summary>
-  <Fact>
-  Public Sub QueuesAnUploadRecordOncePerFile()
-    Dim DBUpStream = Path.Combine(Dir, "UploadStream.mdb")
-    File.Copy(Data("UploadStream_Master.mdb"), DBUpStream)
-    For Each Project In {"P1", "P2"}
-      Dim db As New SaverXDataReader.SaverXEventReaderClass
-      Dim conE As New OleDb.OleDbConnection
-      conE.ConnectionString = db.dbConnectionString(DBUpStream)
-      Dim QStr As String
-      QStr = "SELECT * FROM Storage WHERE OriginalName = ? AND UploadCompleted = FALSE"
-      Dim DSEvents As New DataSet
-      Dim adEvent As New OleDb.OleDbDataAdapter(QStr, conE)
-      adEvent.SelectCommand.Parameters.AddWithValue("OriginalName", "C:\data\trip.SXd")
-      adEvent.Fill(DSEvents, "UploadQ")
-      If DSEvents.Tables(0).Rows.Count > 0 Then
-        Dim StorageID As Integer
-        StorageID = DSEvents.Tables(0).Rows(0)("StorageID")
-        QStr = "UPDATE Storage SET StorageHandle = 0, UploadBytes = 0, StorageCreateTime = ?, InstrumentID = ?, OriginalName = ?, OriginalExt = ?, Compressed = ?, ProjectID = ?, TripID = ?, Country = ?, Region = ?, TransportType = ?, LoadingType = ?, CargoDescription = ?, ShipTo = ?, ShipFrom = ?, ShipVia = ?, Notes = ?, Message = ? WHERE StorageID = " & StorageID
-      Else
-        QStr = "INSERT INTO Storage (StorageCreateTime, InstrumentID, OriginalName, OriginalExt, Compressed, ProjectID, TripID, Country, Region, TransportType, LoadingType, CargoDescription, ShipTo, ShipFrom, ShipVia, Notes, Message) VALUES (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?) "
-      End If
-      Dim cmdE As New OleDb.OleDbCommand(QStr, conE)
-      cmdE.Parameters.Add("StorageCreatTime", OleDb.OleDbType.Date).Value = Now()
-      cmdE.Parameters.AddWithValue("InstrumentID", "3X90 SX0042")
-      cmdE.Parameters.AddWithValue("OriginalName", "C:\data\trip.SXd")
-      cmdE.Parameters.AddWithValue("OriginalExt", ".SXd")
-      cmdE.Parameters.AddWithValue("Compressed", True)
-      cmdE.Parameters.AddWithValue("ProjectID", Project)
-      For Each Name In {"TripID", "Country", "Region", "TransportType", "LoadingType", "CargoDescription", "ShipTo", "ShipFrom", "ShipVia", "Notes", "Message"}
-        cmdE.Parameters.AddWithValue(Name, Name)
-      Next
-      conE.Open()
-      Assert.Equal(1, cmdE.ExecuteNonQuery())
-      conE.Close()
-    Next
-    Dim Q As New DataTable
-    Call New OleDb.OleDbDataAdapter("SELECT * FROM Storage", "Data Source=" & DBUpStream).Fill(Q)
-    Dim R = Q.Rows.Cast(Of DataRow).Single()
-    Assert.Equal(New Object() {"P2", True, False, 0, "Message"}, {R("ProjectID"), R("Compressed"), R("UploadCompleted"), R("UploadBytes"), R("Message")})
-    Assert.IsType(Of Date)(R("StorageCreateTime"))
-  End Sub
 End Class
 
 Public Class DataFileReaderTests

@@ -2448,18 +2448,18 @@ Public Class SaverXCom
     End Sub
 
     ''' <summary>
-    ''' True only when SaverAPI returns no_error.
+    ''' True only when SaverAPI returns OK.
     ''' </summary>
     Public Function SaverX_StartNetwork() As Boolean
         Dim Config As New SaverAPI.SaverNetworkConfiguration
         SetupNetwork_ClassToArray_AT(Config)
         Dim ret As SaverAPI.ErrorInformation = Sdll.StartNetwork(Config)
-        If ret.errorCode = SaverAPI.SaverError.no_error Then Return True Else Return False
+        If ret.errorCode = SaverAPI.SaverError.OK Then Return True Else Return False
     End Function
 
     Public Function SaverX_StopNetwork() As Boolean
         Dim ret As SaverAPI.ErrorInformation = Sdll.StopNetwork
-        If ret.errorCode = SaverAPI.SaverError.no_error Then Return True Else Return False
+        If ret.errorCode = SaverAPI.SaverError.OK Then Return True Else Return False
     End Function
 
     ''' <summary>
@@ -2484,7 +2484,7 @@ Public Class SaverXCom
     Public Sub SaverX_addTopic(ByVal topic As String)
         Dim ret As SaverAPI.ErrorInformation = Sdll.NetworkAddMessageTopics(topic)
         ' The topic is kept locally only when the network accepted it.
-        If ret.errorCode = SaverAPI.SaverError.no_error Then SetupTopics.Add(topic)
+        If ret.errorCode = SaverAPI.SaverError.OK Then SetupTopics.Add(topic)
     End Sub
     ''' <summary>
     ''' Replaces only the payload attachment; the configuration is not resent.

@@ -1,9 +1,3 @@
-Imports System.Collections.Concurrent
-Imports System.Net
-Imports System.Text
-Imports System.Net.Sockets
-Imports SaverXHardware
-
 ' Debian's mosquitto on 127.0.0.1, a free port, with user solme / secret.
 Public Class Broker
     Implements IDisposable
@@ -105,7 +99,7 @@ Public Class NetworkTests
     Private Function NextMsg(Wait As Integer) As String
         Dim E As SaverAPI.SaverATAMRxMsgEventArgs = Nothing
         If Not Received.TryTake(E, Wait) Then Return Nothing
-        Assert.Equal(SaverAPI.SaverError.NoError, E.GetError.errorCode)
+        Assert.Equal(SaverAPI.SaverError.OK, E.GetError.errorCode)
         Return E.GetRxMsg.DeviceInformation.SerialNumber & " " & E.GetRxMsg.SignalEvents.Single.EventID
     End Function
 

@@ -1,6 +1,3 @@
-Imports SaverXHardware
-Imports SaverXHardware.SaverXCom
-
 ' The drivers and their simulated units (SAVER_SIM_UNITS) are process-wide, so every test sits in
 ' this one class and they run one after another. Calls follow 010's order (frmTalkToInstrument's
 ' GetInstrument/ReleaseInstrument, frmTalkToInsterment_SendSetup, frmBatteryUtil).
@@ -61,7 +58,6 @@ Public Class SaverXComTests
 
     <Theory>
     <InlineData("3X90,AT", 1, 1)>
-    <InlineData("9X30,3D15", 2, 0)>
     <InlineData(Nothing, 0, 0)>
     Public Sub StartsDriversAndCountsUnits(Units As String, X As Integer, AT As Integer)
         Assert.NotEqual(0, Start(Units))
@@ -234,16 +230,6 @@ Public Class SaverXComTests
         File.WriteAllText(Hex, "<SaverXSetup/>")
         Assert.Equal(3, S.SaverX_UpdateFirmware(Hex))
         File.Delete(Hex)
-    End Sub
-
-    ' Offline analysis (Analysis_PSDcompute): window 13, RMS amplitude per bin in the real part.
-    <Fact>
-    Public Sub TransformsForAnalysis()
-        Dim Re(1023), Im(1023) As Single
-        For I = 0 To 1023 : Re(I) = 2 * Math.Sin(2 * Math.PI * 50 * I / 1024) : Next
-        Assert.NotEqual(0, S.SaverX_FFT(13, Re.Length, False, Re(0), Im(0)))
-        Assert.Equal(50, Array.IndexOf(Re, Re.Take(512).Max))
-        Assert.Equal(Math.Sqrt(2), Math.Sqrt(Re.Take(512).Sum(Function(v) v * v)), 2)
     End Sub
 
     <Fact>

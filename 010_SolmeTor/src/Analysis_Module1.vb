@@ -1180,9 +1180,10 @@ Module Analysis_Module1
         Dim Ndx As Integer, CX, CX0, CY, CY0 As Single
 
         Analysis_PSDDistribution_PcntAtOrBelow = 0
-        CX0 = 0 : CX = PSDbins(0) : CY0 = 0 : CY = 0
+        CX0 = 0 : CX = 0 : CY0 = 0 : CY = 0
 
         If PSDbins.Length <= 1 Then Exit Function
+        CX = PSDbins(0)
 
         For Ndx = 0 To PSDbins.Length - 1 - 1
             If CY < PSDpct(Ndx + 1, FreqLine) Then

@@ -1,5 +1,3 @@
-Imports SaverXDataReader
-
 ''' <summary>
 ''' One event's graph, opened from the Event Table: GraphTypeID 1 time history, 2 drop height,
 ''' 4 PSD, 5 SRS. The data is loaded with LoadEventData and drawn with the SaverX_Module2 graph

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports SaverXDataReader
-Imports SaverXDataReader.SaverXDataReaderClass
-
 ''' <summary>
 ''' DirectView: lists the events of a data file (FType 0 = .SXd, 1 = .ATd) and draws the time
 ''' history of the selected one, without an event database. The file is decoded as Process Events

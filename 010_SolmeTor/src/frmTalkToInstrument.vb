@@ -1179,9 +1179,6 @@ Public Class frmTalkToInstrument
                 ' target follows the attached instrument. When the value changes,
                 ' SelectedValueChanged runs this method again. The nested pass sets the same
                 ' value, so it goes no further.
-                ' An attached type missing from the list (SAVER AT without IsETC) joins it, so the
-                ' setup target still follows the unit.
-                If DT.Select("InstrumentType = " & IStatus.InstrumentType).Length = 0 Then DT.Rows.Add(IStatus.InstrumentType, namedesc)
                 ComboBox1.SelectedValue = IStatus.InstrumentType
 
 
@@ -1306,7 +1303,7 @@ Public Class frmTalkToInstrument
     Public Sub OnNetworkMsg(ByVal sender As Object, ByVal e As SaverAPI.SaverATAMRxMsgEventArgs)
 
         ' Messages that carry an error code are dropped.
-        If e.GetError.errorCode = SaverAPI.SaverError.NoError Then
+        If e.GetError.errorCode = SaverAPI.SaverError.OK Then
 
             Sdata = e.GetRxMsg
 

@@ -1,5 +1,3 @@
-Imports SaverXDataReader
-
 ' The GPS and photo jobs of the Event Table and the network view, through the forms the menus open.
 ' Data/gps.ATd is a trip of three events 30 minutes apart (10:00, 10:30, 11:00), each with a GPS
 ' fix (latitude 45.40, 45.45, 45.50) and peak accelerations of about 1.2, 5.2 and 11.2 G.

@@ -26,21 +26,6 @@ Public Class InstrumentJobTests
         Directory.Delete(Work, True)
     End Sub
 
-    ' Job 2: an attached SAVER AT, which the Standard Version's type list leaves out, still becomes
-    ' the setup target that Setup Details, Cell and GPS and Send Setup read.
-    <Fact>
-    Public Sub AttachedATBecomesTheSetupTarget()
-        Start("AT")
-        Dim F As New frmTalkToInstrument
-        F.Show()
-        Dim T As Stopwatch = Stopwatch.StartNew
-        Do Until F.Controls.Find("Label2", True)(0).Text.StartsWith("SAVER AT") Or T.Elapsed.TotalSeconds > 30
-            Application.DoEvents()
-        Loop
-        Assert.Equal(50, CInt(DirectCast(F.Controls.Find("ComboBox1", True)(0), ComboBox).SelectedValue))
-        F.Close()
-    End Sub
-
     ' Job 26: Read Back Calibration Certificate writes the unit's certificate PDF.
     <Fact>
     Public Sub ReadsTheATCertificate()

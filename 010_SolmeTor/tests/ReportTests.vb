@@ -1,5 +1,3 @@
-Imports SaverXDataReader
-
 ' The outputs share 010's module state with SolmeTorTests, so no two test classes run at once.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 

@@ -1,5 +1,3 @@
-Imports SaverXDataReader
-
 ' 010 keeps its state in modules (S, U, Defaults, the file names), so the tests sit in one class and
 ' run one after another, each on a fresh event database made from DefaultStore's master.
 Public Class SolmeTorTests

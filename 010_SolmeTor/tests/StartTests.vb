@@ -1,6 +1,3 @@
-Imports Janus.Windows.GridEX
-Imports SaverXDataReader
-
 ' Sub Main's start path (SaverX_Module1) on a copy of DefaultStore, and the Event Table's grid.
 Public Class StartTests
     Implements IDisposable

@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-
 ''' <summary>
 ''' Colour picker of the trace properties window, sibling of LineCombo: an owner-drawn list of
 ''' colours, each shown as a sample and its name.
