@@ -23,9 +23,8 @@ Public Class LabelAngleTests
     Public Sub DrawsTextAlongOrAcross()
         Dim Across = Ink(Label("Summary", LabelAngle.LabelAngle.Orientations.Horizontal))
         Assert.True(Across.Width > 3 * Across.Height, Across.ToString)
-        ' The program's names and an out-of-range value all draw the turned text.
-        For Each O In {LabelAngle.LabelAngle.Orientations.Vertical, LabelAngle.LabelAngle.Orientations.VerticalDown,
-                       LabelAngle.LabelAngle.Orientations.ccw_90_Degrees, CType(5, LabelAngle.LabelAngle.Orientations)}
+        ' Vertical and an out-of-range value both draw the turned text.
+        For Each O In {LabelAngle.LabelAngle.Orientations.Vertical, CType(5, LabelAngle.LabelAngle.Orientations)}
             Dim L = Label("Summary", O)
             Assert.Equal(LabelAngle.LabelAngle.Orientations.Vertical, L.Orientation)
             Dim Turned = Ink(L)

@@ -19,7 +19,6 @@ namespace uPLibrary.Networking.M2Mqtt
     {
         public delegate void MqttMsgPublishEventHandler(object sender, MqttMsgPublishEventArgs e);
         public event MqttMsgPublishEventHandler MqttMsgPublishReceived;
-        public bool IsConnected { get; private set; }
 
         private const ushort KeepAlive = 60;
         private readonly string host;
@@ -55,7 +54,6 @@ namespace uPLibrary.Networking.M2Mqtt
             if (ReadPacket(out connack) != 0x20 || connack.Length < 2) throw new IOException("No CONNACK from broker");
             tcp.ReceiveTimeout = 0;
             if (connack[1] != MqttMsgConnack.CONN_ACCEPTED) { tcp.Close(); return connack[1]; }
-            IsConnected = true;
             new Thread(ReceiveLoop) { IsBackground = true }.Start();
             pinger = new Timer(_ => { try { Send(0xC0, new byte[0]); } catch { } }, null, KeepAlive * 1000, KeepAlive * 1000);
             return connack[1];
@@ -81,7 +79,6 @@ namespace uPLibrary.Networking.M2Mqtt
         {
             if (pinger != null) pinger.Dispose();
             try { Send(0xE0, new byte[0]); } catch { }
-            IsConnected = false;
             tcp.Close();
         }
 
@@ -125,7 +122,7 @@ namespace uPLibrary.Networking.M2Mqtt
                     }
                 }
             }
-            catch { IsConnected = false; }
+            catch { }
         }
 
         private int ReadPacket(out byte[] body)
