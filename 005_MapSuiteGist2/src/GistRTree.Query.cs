@@ -40,12 +40,9 @@ namespace MapSuiteGist2
             return Module.gist_nearest(m_pFile, x, y, MaxNum);
         }
 
-        unsafe private int[] NearestPt(double x, double y, int MaxNum)
+        private int[] NearestPt(double x, double y, int MaxNum)
         {
-            if (m_pFile == null)
-                return new int[0];
-
-            return Module.gist_nearest(m_pFile, x, y, MaxNum);
+            return NearestRect(x, y, MaxNum);
         }
     }
 }

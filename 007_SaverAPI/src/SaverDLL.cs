@@ -188,12 +188,7 @@ namespace SaverAPI
                 return new ErrorInformation(SaverError.ResourceNotAvailable, ex.Message);
             }
             topics = new List<string>();
-            foreach (string topic in config.mqttTopics.Distinct())
-            {
-                ErrorInformation err = NetworkAddMessageTopics(topic);
-                if (err.errorCode != SaverError.OK) return err;
-            }
-            return new ErrorInformation();
+            return NetworkTopics(config.mqttTopics.Distinct().ToArray(), true);
         }
 
         public ErrorInformation StopNetwork()

@@ -50,6 +50,16 @@ Public Class SaverXEventReaderClass
     Return True
   End Function
 
+  ''' <summary>Runs Work on the open connection, opening and closing it around Work when it is closed.</summary>
+  Private Function InOpen(Of T)(ByVal Work As Func(Of T)) As T
+    Dim O As Boolean = Opened()
+    Try
+      Return Work()
+    Finally
+      If O Then dbCon_Close()
+    End Try
+  End Function
+
   Private Function Command(ByVal SQL As String, ByVal Values() As Object) As OleDb.OleDbCommand
     Dim C As New OleDb.OleDbCommand(SQL, Con)
     For Each V As Object In Values
@@ -59,37 +69,21 @@ Public Class SaverXEventReaderClass
   End Function
 
   Private Function Exec(ByVal SQL As String, ByVal ParamArray Values() As Object) As Integer
-    Dim O As Boolean = Opened()
-    Try
-      Return Command(SQL, Values).ExecuteNonQuery()
-    Finally
-      If O Then dbCon_Close()
-    End Try
+    Return InOpen(Function() Command(SQL, Values).ExecuteNonQuery())
   End Function
 
   ''' <summary>The first column of the first row, or Nothing when there is no row or it is Null.</summary>
   Private Function Scalar(ByVal SQL As String, ByVal ParamArray Values() As Object) As Object
-    Dim O As Boolean = Opened()
-    Try
-      Dim R As Object = Command(SQL, Values).ExecuteScalar()
-      Return If(TypeOf R Is DBNull, Nothing, R)
-    Finally
-      If O Then dbCon_Close()
-    End Try
+    Dim R As Object = InOpen(Function() Command(SQL, Values).ExecuteScalar())
+    Return If(TypeOf R Is DBNull, Nothing, R)
   End Function
 
   ''' <summary>The rows as a table of that name, keyed on its first column.</summary>
   Private Function Fill(ByVal TableName As String, ByVal SQL As String, ByVal ParamArray Values() As Object) As DataTable
-    Dim O As Boolean = Opened()
-    Try
-      Dim T As New DataTable(TableName)
-      Dim A As New OleDb.OleDbDataAdapter(Command(SQL, Values))
-      A.Fill(T)
-      T.PrimaryKey = New DataColumn() {T.Columns(0)}
-      Return T
-    Finally
-      If O Then dbCon_Close()
-    End Try
+    Dim T As New DataTable(TableName)
+    InOpen(Function() New OleDb.OleDbDataAdapter(Command(SQL, Values)).Fill(T))
+    T.PrimaryKey = New DataColumn() {T.Columns(0)}
+    Return T
   End Function
 
   ''' <summary>
@@ -97,8 +91,7 @@ Public Class SaverXEventReaderClass
   ''' columns Cols to Values; returns the row's ID column.
   ''' </summary>
   Private Function Save(ByVal Table As String, ByVal IDCol As String, ByVal Where As String, ByVal Keys() As Object, ByVal Cols As String, ByVal ParamArray Values() As Object) As Integer
-    Dim O As Boolean = Opened()
-    Try
+    Return InOpen(Function()
       Dim ID As Object = Scalar("SELECT " & IDCol & " FROM " & Table & " WHERE " & Where, Keys)
       If ID Is Nothing Then
         Exec("INSERT INTO " & Table & " (" & Cols & ") VALUES (" & String.Join(",", Enumerable.Repeat("?", Values.Length)) & ")", Values)
@@ -106,9 +99,7 @@ Public Class SaverXEventReaderClass
       End If
       Exec("UPDATE " & Table & " SET " & Cols.Replace(",", " = ?,") & " = ? WHERE " & IDCol & " = ?", Values.Concat({ID}).ToArray)
       Return CInt(ID)
-    Finally
-      If O Then dbCon_Close()
-    End Try
+    End Function)
   End Function
 
   Private Function IntOrZero(ByVal V As Object) As Integer
@@ -123,8 +114,7 @@ Public Class SaverXEventReaderClass
   ''' </summary>
   Public Function ReadEventTable(ByVal Flag As Boolean) As DataSet
     Dim DS As New DataSet
-    Dim O As Boolean = Opened()
-    Try
+    InOpen(Function()
       DS.Tables.Add(Fill("EventsMaster", "SELECT " & MasterCols & " FROM EventsMaster"))
       DS.Tables.Add(Fill("Events", "SELECT " & EventCols & " FROM Events"))
       DS.Tables.Add(Fill("EventsDetail", "SELECT *, Accel AS Acceleration, SoftFilterFreq AS SoftFilter FROM EventsDetail"))
@@ -133,9 +123,8 @@ Public Class SaverXEventReaderClass
         DS.Tables.Add(Fill(T, "SELECT * FROM " & T))
       Next
       DS.Tables.Add(Fill("EventsPhotos", "SELECT * FROM EventsPhotos WHERE EventPhotoID = 0"))
-    Finally
-      If O Then dbCon_Close()
-    End Try
+      Return DS
+    End Function)
     DS.Relations.Add("Events", DS.Tables("EventsMaster").Columns("EventMasterID"), DS.Tables("Events").Columns("EventMasterID"))
     DS.Relations.Add("EventsMasterChannels", DS.Tables("EventsMaster").Columns("EventMasterID"), DS.Tables("EventsMasterChannels").Columns("EventMasterID"))
     For Each T As String In {"EventsDetail", "EventsDetailVib", "EventsSensorData", "EventsTags", "EventsPhotos", "EventsGPS"}
@@ -300,8 +289,7 @@ Public Class SaverXEventReaderClass
   ''' (acceleration, delta V, RMS) and returns the trip's events.
   ''' </summary>
   Public Function db_QuickHistory_UpdateLevels(ByVal EventMasterID As Integer) As DataTable
-    Dim O As Boolean = Opened()
-    Try
+    Return InOpen(Function()
       Dim Map As Integer = db_GetDisplayedChannelMap(EventMasterID)
       For Each E As DataRow In Fill("Events", "SELECT EventID FROM Events WHERE EventMasterID = ?", EventMasterID).Rows
         Dim A As Single = 0, V As Single = 0, G As Single = 0
@@ -316,9 +304,7 @@ Public Class SaverXEventReaderClass
         Exec("UPDATE Events SET QHLevel_A = ?, QHLevel_V = ?, QHLevel_RMS = ? WHERE EventID = ?", A, V, G, E("EventID"))
       Next
       Return Fill("Events", "SELECT " & EventCols & " FROM Events WHERE EventMasterID = ?", EventMasterID)
-    Finally
-      If O Then dbCon_Close()
-    End Try
+    End Function)
   End Function
 
   ''' <summary>The trip's event nearest in time to EventTime (0 when the trip has none).</summary>
@@ -484,16 +470,14 @@ Public Class SaverXEventReaderClass
 
   ''' <summary>Removes a trip with its events and everything stored with them.</summary>
   Public Sub db_RemoveTrip(ByVal EventMasterID As Integer)
-    Dim O As Boolean = Opened()
-    Try
+    InOpen(Function()
       For Each T As String In {"EventsDetail", "EventsDetailVib", "EventsDetailDrop", "EventsGPS", "EventsSensorData", "EventsTags", "EventsPhotos"}
         Exec("DELETE FROM " & T & " WHERE EventID IN (SELECT EventID FROM Events WHERE EventMasterID = ?)", EventMasterID)
       Next
       For Each T As String In {"Events", "EventsMasterChannels", "EventsMaster"}
         Exec("DELETE FROM " & T & " WHERE EventMasterID = ?", EventMasterID)
       Next
-    Finally
-      If O Then dbCon_Close()
-    End Try
+      Return EventMasterID
+    End Function)
   End Sub
 End Class

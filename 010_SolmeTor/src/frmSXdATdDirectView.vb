@@ -53,8 +53,7 @@ Public Class frmSXdATdDirectView
             Next
         Next
 
-        Bmp = New Bitmap(Math.Max(PictureBox1.Width, 300), Math.Max(PictureBox1.Height, 200))
-        GraphInitBmp(UG, False, Bmp, G, Rect)
+        NewBitmap()
         If ListBox1.Items.Count > 0 Then ListBox1.SelectedIndex = 0
     End Sub
 
@@ -93,6 +92,10 @@ Public Class frmSXdATdDirectView
 
     Private Sub PictureBox1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.Resize
         If Bmp Is Nothing Or Me.WindowState = FormWindowState.Minimized Then Exit Sub
+        NewBitmap()
+    End Sub
+
+    Private Sub NewBitmap()
         Bmp = New Bitmap(Math.Max(PictureBox1.Width, 300), Math.Max(PictureBox1.Height, 200))
         GraphInitBmp(UG, False, Bmp, G, Rect)
         DrawGraph()

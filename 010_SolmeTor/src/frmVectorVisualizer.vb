@@ -51,8 +51,7 @@ Partial Public Class frmVectorVisualizer
         SaverX_Module2.GraphInitBmp(UG, False, Bmp, g, rect)
         For N = 0 To 2
             Bmp1(N) = New Bitmap(PictureBox1.Width, PictureBox1.Height)
-            g1(N) = Graphics.FromImage(Bmp1(N))
-            rect1(N) = New RectangleF(0, 0, Bmp1(N).Width, Bmp1(N).Height)
+            SaverX_Module2.GraphInitBmp(UG, False, Bmp1(N), g1(N), rect1(N))
         Next N
 
         FormIsLoaded = True

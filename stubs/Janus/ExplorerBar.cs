@@ -130,55 +130,41 @@ namespace Janus.Windows.ExplorerBar
     }
 
     /// <summary>Items of a group, found by index or by key.</summary>
-    public class ExplorerBarItemCollection : IEnumerable<ExplorerBarItem>
+    public class ExplorerBarItemCollection : Janus.Windows.GridEX.GridEXKeyedList<ExplorerBarItem>
     {
-        private readonly List<ExplorerBarItem> items = new List<ExplorerBarItem>();
         private readonly ExplorerBarGroup group;
 
-        internal ExplorerBarItemCollection(ExplorerBarGroup group) { this.group = group; }
+        internal ExplorerBarItemCollection(ExplorerBarGroup group) : base(i => i.Key) { this.group = group; }
 
-        public int Count => items.Count;
-        public ExplorerBarItem this[int index] => items[index];
-        public ExplorerBarItem this[string key] =>
-            items.Find(i => string.Equals(i.Key, key, StringComparison.OrdinalIgnoreCase));
+        public ExplorerBarItem this[string key] => Find(key);
 
         public void Add(ExplorerBarItem item)
         {
             item.Group = group;
-            items.Add(item);
+            Items.Add(item);
             group.Changed();
         }
 
         public void AddRange(ExplorerBarItem[] range) { foreach (var item in range) Add(item); }
-
-        public IEnumerator<ExplorerBarItem> GetEnumerator() => items.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();
     }
 
     /// <summary>Groups of the bar, found by index or by key.</summary>
-    public class ExplorerBarGroupCollection : IEnumerable<ExplorerBarGroup>
+    public class ExplorerBarGroupCollection : Janus.Windows.GridEX.GridEXKeyedList<ExplorerBarGroup>
     {
-        private readonly List<ExplorerBarGroup> groups = new List<ExplorerBarGroup>();
         private readonly ExplorerBar bar;
 
-        internal ExplorerBarGroupCollection(ExplorerBar bar) { this.bar = bar; }
+        internal ExplorerBarGroupCollection(ExplorerBar bar) : base(g => g.Key) { this.bar = bar; }
 
-        public int Count => groups.Count;
-        public ExplorerBarGroup this[int index] => groups[index];
-        public ExplorerBarGroup this[string key] =>
-            groups.Find(g => string.Equals(g.Key, key, StringComparison.OrdinalIgnoreCase));
+        public ExplorerBarGroup this[string key] => Find(key);
 
         public void Add(ExplorerBarGroup group)
         {
             group.Bar = bar;
-            groups.Add(group);
+            Items.Add(group);
             bar.LayoutGroups();
         }
 
         public void AddRange(ExplorerBarGroup[] range) { foreach (var group in range) Add(group); }
-
-        public IEnumerator<ExplorerBarGroup> GetEnumerator() => groups.GetEnumerator();
-        IEnumerator IEnumerable.GetEnumerator() => groups.GetEnumerator();
     }
 
     public class ItemEventArgs : EventArgs
