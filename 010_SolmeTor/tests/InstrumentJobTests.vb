@@ -7,10 +7,6 @@ Public Class InstrumentJobTests
     Private ReadOnly Work As String = Path.Combine(Path.GetTempPath, "SolmeTor." & Guid.NewGuid.ToString("N")) & "/"
     Private S As SaverXHardware.SaverXCom
 
-    Private Shared Sub SetG(Name As String, Value As Object)
-        App.GetType("SolmeTor.SaverX_Module1").GetField(Name).SetValue(Nothing, Value)
-    End Sub
-
     Private Sub Start(Units As String)
         Directory.CreateDirectory(Work)
         Environment.SetEnvironmentVariable("SAVER_SIM_UNITS", Units)

@@ -62,15 +62,6 @@ Partial Public Class SolmeTorTests
             Return Format(CSng(V), "f2")
         End Function
 
-        ' The pages a form's PrintDocument gives to the preview (File > Print > Preview).
-        Private Shared Function Preview(F As Form, Doc As String) As Bitmap()
-            Dim D As Printing.PrintDocument = F.GetType.GetProperty(Doc, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F)
-            Dim P As New Printing.PreviewPrintController
-            D.PrintController = P
-            D.Print()
-            Return P.GetPreviewPageInfo.Select(Function(I) DirectCast(I.Image, Bitmap)).ToArray
-        End Function
-
         ' Dark pixels in a band of the page, as a share of the band.
         Private Shared Function Ink(B As Bitmap, Y0 As Integer, Y1 As Integer) As Double
             Dim N As Integer
@@ -209,7 +200,7 @@ Partial Public Class SolmeTorTests
             Try
                 Pump(Function() F.FormIsLoaded)
                 F.GetType.GetMethod("LoadTopLevel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {T.Vib})
-                DirectCast(F.GetType.GetProperty("Mnu_Tool_PhotoOverlay", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F), MenuItem).PerformClick()
+                DirectCast(Member(F, "Mnu_Tool_PhotoOverlay"), MenuItem).PerformClick()
             Finally
                 Environment.CurrentDirectory = Here
                 F.Close()

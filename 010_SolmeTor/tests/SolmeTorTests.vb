@@ -9,18 +9,30 @@ Public Class SolmeTorTests
     ' 010's modules are Friend, so their globals and routines are reached by reflection.
     Private Shared ReadOnly App As Reflection.Assembly = GetType(frmSXdProcessEvents).Assembly
 
-    Private Shared Function G(Name As String) As Object
+    Friend Shared Function G(Name As String) As Object
         Return App.GetType("SolmeTor.SaverX_Module1").GetField(Name).GetValue(Nothing)
     End Function
 
-    Private Shared Sub SetG(Name As String, Value As Object)
+    Friend Shared Sub SetG(Name As String, Value As Object)
         App.GetType("SolmeTor.SaverX_Module1").GetField(Name).SetValue(Nothing, Value)
     End Sub
 
-    Private Shared Function Run(Name As String, ParamArray Args() As Object) As Object
-        Dim M = App.GetTypes.Where(Function(T) T.Name.StartsWith("SaverX_") Or T.Name.StartsWith("Analysis_Module")).
-            SelectMany(Function(T) T.GetMethods).First(Function(X) X.Name = Name And X.GetParameters.Length = Args.Length)
+    ' A module routine by name and argument count; among overloads (FileSetupReadXML), the one whose
+    ' first parameter takes the first argument's type. ByRef arguments come back in Args.
+    Friend Shared Function Run(Name As String, ParamArray Args() As Object) As Object
+        Dim Ms = App.GetTypes.Where(Function(T) T.Name.StartsWith("SaverX_") Or T.Name.StartsWith("Analysis_Module")).
+            SelectMany(Function(T) T.GetMethods).Where(Function(X) X.Name = Name And X.GetParameters.Length = Args.Length).ToList
+        Dim M = If(Ms.Count = 1, Ms(0), Ms.First(Function(X) X.GetParameters(0).ParameterType.Name.TrimEnd("&"c) = Args(0).GetType.Name))
         Return M.Invoke(Nothing, Args)
+    End Function
+
+    ' The pages a form's PrintDocument gives to the preview (File > Print > Preview).
+    Friend Shared Function Preview(F As Form, Doc As String) As Bitmap()
+        Dim D As Printing.PrintDocument = Member(F, Doc)
+        Dim P As New Printing.PreviewPrintController
+        D.PrintController = P
+        D.Print()
+        Return P.GetPreviewPageInfo.Select(Function(I) DirectCast(I.Image, Bitmap)).ToArray
     End Function
 
     ' The start-up of Sub Main (SaverX_Module1), with the files in Work.
@@ -193,7 +205,7 @@ Public Class SolmeTorTests
         SetG("PathGPSmap", Work & "Maps")
         Dim F As New frmGPSmap With {.EventMasterID = Trip(DS, "vib.ATd"), .DB = OpenDB(), .Caption = "vib.ATd GPS"}
         F.Show()
-        Dim Map1 As Object = F.GetType.GetProperty("Map1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F)
+        Dim Map1 As Object = Member(F, "Map1")
         Pump(Function() Map1.MapShapes.Count > 0)
 
         ' The page PrintDoc hands to its PrintPage handler: Letter at 100 dpi, half-inch margins, the

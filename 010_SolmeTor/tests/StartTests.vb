@@ -5,23 +5,6 @@ Public Class StartTests
     Private Shared ReadOnly App As Reflection.Assembly = GetType(frmEventTable).Assembly
     Private ReadOnly Work As String = Path.Combine(Path.GetTempPath, "SolmeTor." & Guid.NewGuid.ToString("N")) & "/"
 
-    Private Shared Function G(Name As String) As Object
-        Return App.GetType("SolmeTor.SaverX_Module1").GetField(Name).GetValue(Nothing)
-    End Function
-
-    Private Shared Sub SetG(Name As String, Value As Object)
-        App.GetType("SolmeTor.SaverX_Module1").GetField(Name).SetValue(Nothing, Value)
-    End Sub
-
-    ' A module routine by name and first argument (FileSetupReadXML has overloads); ByRef
-    ' arguments come back in Args.
-    Private Shared Function Run(Name As String, ParamArray Args() As Object) As Object
-        Dim M = App.GetTypes.Where(Function(T) T.Name.StartsWith("SaverX_")).SelectMany(Function(T) T.GetMethods).
-            First(Function(X) X.Name = Name And X.GetParameters.Length = Args.Length AndAlso
-                      (Args.Length = 0 OrElse X.GetParameters(0).ParameterType.Name.TrimEnd("&"c) = Args(0).GetType.Name))
-        Return M.Invoke(Nothing, Args)
-    End Function
-
     Public Sub New()
         Directory.CreateDirectory(Work & "DefaultStore")
         For Each F In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DefaultStore"))

@@ -12,11 +12,7 @@ Partial Public Class SolmeTorTests
             Find(Of CheckBox)(F, N).Checked = True
         Next
         Find(Of CheckBox)(F, "EventSelect2").Checked = False
-        Dim D As Printing.PrintDocument = F.GetType.GetProperty("PrintDoc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(F)
-        Dim P As New Printing.PreviewPrintController
-        D.PrintController = P
-        D.Print()
-        Assert.NotEmpty(P.GetPreviewPageInfo)
+        Assert.NotEmpty(Preview(F, "PrintDoc"))
         F.Close()
     End Sub
 
