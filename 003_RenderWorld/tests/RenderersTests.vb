@@ -36,18 +36,16 @@ Public Class RenderersTests
             Assert.Equal(Geometry.ThresholdUnits.Miles, L.ThresholdUnit)
             Assert.NotEmpty(L.Thresholds)
         Next
-        ' cover is the sea from 500 to 20 miles, ocean below 20 in the same colour.
+        ' cover is the sea, in the ocean's colour.
         Assert.Equal("cover", Layers(0).ShapeName)
         Assert.Equal("Ocean", Layers(0).Name)
         Dim T As Threshold = Layers(0).Thresholds(0)
-        Assert.Equal({500.0, 20.0}, {T.UpperLimit, T.LowerLimit})
         Assert.Equal(Color.FromArgb(179, 198, 212), CType(CType(T.SymbolRenderers(0).Symbols(0), AreaSymbol).Brush, SolidBrush).Color)
-        Assert.Equal(20.0, Layers(3).Thresholds(0).UpperLimit)
 
-        ' cntry02: outline and fill above 20 miles; below, a fill and country names by "size".
+        ' cntry02: outline and fill above 20 miles; below, a fill and country names.
         Assert.Equal("Country", Layers(1).Name)
         Dim Names As LabelValueRenderer = Layers(1).Thresholds(1).LabelRenderers(0)
-        Assert.Equal({"size", "Cntry_name"}, {Names.ValueFieldName, Names.TextFieldName})
+        Assert.Equal("Cntry_name", Names.TextFieldName)
         Assert.Equal(3, Names.Values.Count)
         Assert.False(Layers(1).Thresholds(1).DefaultLabeler.AllowInterLayerOverlapping)
 

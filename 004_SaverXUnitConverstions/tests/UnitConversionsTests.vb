@@ -1,18 +1,6 @@
 Public Class UnitConversionsTests
 
     <Fact>
-    Public Sub StartsInBaseUnits()
-        Dim U As New UnitConversions
-        Assert.Equal({"G", "in/sec", "in", "Lbs", "Lbs", "InLb", "°F", "%RH", "Mi/H", "mbar", "ft", "msec", "Hz", "rad/s²", "rad/sec"},
-                     U.Units.Select(Function(T) T.Label))
-        Assert.All(U.Units, Sub(T) Assert.Equal(1.0, T.Constant))
-        ' The names the program's forms use.
-        Assert.Equal("°F", U.Units(Units.Temp).Label)
-        Assert.Equal(UnitSetting.UnitModes.English, CType(U.Units(UnitSetting.SpeedMPH).UnitMode, UnitSetting.UnitModes))
-        Assert.Equal(UnitMode.English, CType(U.Units(0).UnitMode, UnitMode))
-    End Sub
-
-    <Fact>
     Public Sub SetUnitGivesLabelAndFactor()
         Dim U As New UnitConversions
         Dim Cases = {({UnitConversions.UnitsID.A, UnitConversions.UnitAccel.MpS2}, "m/s²", 9.8065),

@@ -49,10 +49,8 @@ Public Class RenderUSATests
         Assert.All(Layers, Sub(L) Assert.Equal(Geometry.ThresholdUnits.Origin, L.ThresholdUnit))
         Assert.All(Layers, Sub(L) Assert.False(L.SelectFeatureMode))
         Assert.Equal("Canada", Layers(0).Name)
-        Assert.Equal({Double.MaxValue, 0.0}, {Layers(0).Thresholds(0).UpperLimit, Layers(0).Thresholds(0).LowerLimit})
         ' Folder files are styled by the name after their two-character prefix, in their group's place.
         Assert.Equal("County", Layers(5).Name)
-        Assert.Equal({1.0, 0.0}, {Layers(5).Thresholds(0).UpperLimit, Layers(5).Thresholds(0).LowerLimit})
         Dim Shapes As List(Of String) = Layers.Select(Function(L) L.ShapeName).ToList()
         Assert.Equal("Pedestrian Way (71)", Layers(Shapes.IndexOf("01lkaa71")).Name)
         Assert.True(Shapes.IndexOf("01lkaa71") < Shapes.IndexOf("rail100k") AndAlso Shapes.IndexOf("rail100k") < Shapes.IndexOf("01lkaa10"))

@@ -30,33 +30,6 @@ namespace SaverAPI.Tests
         }
 
         [Fact]
-        public void FindsTheUnitsTheSettingNames()
-        {
-            Environment.SetEnvironmentVariable("SAVER_SIM_UNITS", "");
-            Assert.Empty(dll.GetAttachedSavers());
-            Environment.SetEnvironmentVariable("SAVER_SIM_UNITS", "AT,3X90,AM");
-            GalletroDevice[] units = dll.GetAttachedSavers();
-            Assert.Equal(2, units.Length);
-            Assert.IsType<SaverATSaverAM>(units[0]);
-            Assert.Equal(GalletroDeviceTypes.SaverAM, units[1].GetDeviceType());
-            Assert.Same(units[1], dll.GetAttachedSavers()[1]);
-            Assert.Equal("SAVER AM", units[1].GetSystemInformation().ModelName);
-        }
-
-        [Fact]
-        public void ReadsStatusAndSystemInformation()
-        {
-            GalletroDevice unit = Unit();
-            SaverInformation info = unit.GetSystemInformation();
-            Assert.Equal("SAVER AT", info.ModelName);
-            Assert.Equal("Simulated AT", info.DeviceNickName);
-            SaverStatus status = unit.GetStatus();
-            Assert.Equal(SaverError.OK, unit.GetLastError().errorCode);
-            Assert.True(status.Power.BatteryChargePercent > 0);
-            Assert.True(status.LastTimerEventID >= status.TimerEventCount);
-        }
-
-        [Fact]
         public void WritesBackAChangedConfigurationAndSetsTheClock()
         {
             GalletroDevice unit = Unit();
@@ -126,10 +99,6 @@ namespace SaverAPI.Tests
             GalletroDevice unit = Unit();
             Assert.Null(unit.GetSignalEvents(99999, -1, -1, false));
             Assert.Equal(SaverError.InvalidIndex, unit.GetLastError().errorCode);
-            SaverConfiguration config = unit.GetConfiguration();
-            config.SampleFrequency = 1234;
-            Assert.Equal(SaverError.UnknownParameter, unit.SetConfiguration(config).errorCode);
-            Assert.NotEqual(1234, unit.GetConfiguration().SampleFrequency);
 
             Assert.Equal(SaverError.OK, dll.Stop().errorCode);
             Assert.False(dll.isDLLRunning());

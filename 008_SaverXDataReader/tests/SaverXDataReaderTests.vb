@@ -184,22 +184,6 @@ Public Class EventDatabaseTests
   End Sub
 
   <Fact>
-  Public Sub RunsTheJetStatementsOfTheSummarySelectors()
-    Dim EMid = ImportTrip("SX0042", "trip.SXd")
-    Dim Sel = " (EventMasterID=" & EMid & " ) AND  (TriggerMethodID=0 OR TriggerMethodID=1) "
-    Assert.Equal(3, DB.dbRunNonQuerySQL("UPDATE Events Set Summary=FALSE WHERE " & Sel))
-    ' frmSummarySelect: the speed criterion joins EventsGPS; the date range uses #..# literals.
-    DB.dbEventGPS_Update(1, New SaverXGPS With {.Speed = 50, .FixTime = T0})
-    Assert.Equal(1, DB.dbRunNonQuerySQL("UPDATE EventsGPS INNER JOIN Events ON EventsGPS.EventID = Events.EventID Set Events.Summary=TRUE WHERE " & Sel & " AND (EventsGPS.Speed > 20)"))
-    Dim Range = "EventTime >= #" & Format(T0.AddSeconds(5), "MM/dd/yyyy hh:mm:ss tt") & "# AND EventTime <= #" & Format(T0.AddMinutes(6), "MM/dd/yyyy hh:mm:ss tt") & "# "
-    Assert.Equal(2, DB.dbRunNonQuerySQL("UPDATE Events Set Events.Summary=TRUE WHERE " & Sel & " AND " & Range))
-    Assert.Equal(0, DB.dbRunNonQuerySQL("UPDATE Events Set Summary=True WHERE EventMasterID = " & EMid & " AND EventTime>=#" & Format(T0.AddHours(1), "MM/dd/yyyy hh:mm:ss tt") & "#"))
-    Assert.Equal(New Object() {True, True, True}, DB.dbEvent_ReadTable(False).Rows.Cast(Of DataRow).Select(Function(R) R("Summary")).ToArray)
-    Assert.Equal(1, DB.dbRunNonQuerySQL("UPDATE Events Set Summary=FALSE WHERE " & Sel & " AND QHLevel_A> 8 AND (ImpactDir IS NULL OR ImpactDir LIKE '%- Back%' OR EventClassificationID = 1)"))
-    Assert.Equal(2, DB.dbEvent_ReadSummary(EMid, True).Tables(0).Rows.Count)
-  End Sub
-
-  <Fact>
   Public Sub RefusesWhatIsNoEventDatabase()
     Dim Other As New SaverXEventReaderClass
     Other.OpenDatabase(Data("UploadStream_Master.mdb"))

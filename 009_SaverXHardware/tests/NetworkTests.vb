@@ -22,7 +22,7 @@ Public Class Broker
         Next
     End Sub
 
-    Private Shared Function FreePort() As Integer
+    Public Shared Function FreePort() As Integer
         Dim L As New TcpListener(IPAddress.Loopback, 0)
         L.Start()
         FreePort = CType(L.LocalEndpoint, IPEndPoint).Port
@@ -95,12 +95,13 @@ Public Class NetworkTests
         Return Encoding.UTF8.GetBytes(Json).Concat(New Byte() {1, 0, 2, 0, 3, 0, 255, 255, 0, 1, 0, 0}).ToArray
     End Function
 
-    ' The serial number and event ID of the next message, or Nothing when none comes.
+    ' The serial number, event ID and X samples of the next message, or Nothing when none comes.
     Private Function NextMsg(Wait As Integer) As String
         Dim E As SaverAPI.SaverATAMRxMsgEventArgs = Nothing
         If Not Received.TryTake(E, Wait) Then Return Nothing
         Assert.Equal(SaverAPI.SaverError.OK, E.GetError.errorCode)
-        Return E.GetRxMsg.DeviceInformation.SerialNumber & " " & E.GetRxMsg.SignalEvents.Single.EventID
+        Dim Evt = E.GetRxMsg.SignalEvents.Single
+        Return E.GetRxMsg.DeviceInformation.SerialNumber & " " & Evt.EventID & " " & String.Join(" ", Evt.Data.Select(Function(D) D.X))
     End Function
 
     <Fact>
@@ -109,14 +110,14 @@ Public Class NetworkTests
         Assert.True(S.SaverX_StartNetwork())
         Try
             B.Publish("SAVERSIM", PushPacket("AT00042", 17))
-            Assert.Equal("AT00042 17", NextMsg(5000))
+            Assert.Equal("AT00042 17 1 -1", NextMsg(5000))
 
             S.SaverX_addTopic("OTHER")
             S.SaverX_removeTopic(0)
             Assert.Equal({"OTHER"}, S.SetupTopics.Cast(Of String))
             B.Publish("SAVERSIM", PushPacket("AT00043", 18))
             B.Publish("OTHER", PushPacket("AT00044", 19))
-            Assert.Equal("AT00044 19", NextMsg(5000))
+            Assert.Equal("AT00044 19 1 -1", NextMsg(5000))
 
             S.SaverX_removeTopicAll()
             Assert.Equal(0, S.SetupTopics.Count)
@@ -128,8 +129,11 @@ Public Class NetworkTests
     End Sub
 
     <Fact>
-    Public Sub AWrongPasswordFailsToStart()
+    Public Sub AWrongPasswordOrNoBrokerFailsToStart()
         Setup("wrong")
+        Assert.False(S.SaverX_StartNetwork())
+        Setup("secret")
+        S.SetupNetwork.mqttServerPort = Broker.FreePort()
         Assert.False(S.SaverX_StartNetwork())
     End Sub
 End Class

@@ -203,7 +203,7 @@ Public Class frmTalkToInstrument
         ExplorerBar1.Groups("Group_Talk").Items("TalkToInstrument_DataSave_Park").Enabled = State
 
         ExplorerBar1.Groups("Group_Utility").Items("Utility_ReadBackSetup").Enabled = State
-        ExplorerBar1.Groups("Group_Utility").Items("Utility_RestartInstrument").Enabled = State
+        ExplorerBar1.Groups("Group_Utility").Items("Utility_ReStartInstrument").Enabled = State
         ExplorerBar1.Groups("Group_Utility").Items("Utility_ParkInstrument").Enabled = State
         ExplorerBar1.Groups("Group_Utility").Items("Utility_BatteryUtility").Enabled = State
         ExplorerBar1.Groups("Group_Utility").Items("Utility_UpdateFirmware").Enabled = State

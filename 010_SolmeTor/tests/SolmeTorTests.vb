@@ -184,6 +184,46 @@ Public Class SolmeTorTests
         Assert.Equal(Imported, Events(DB.ReadEventTable(False), Trip1).Select(Function(R) CInt(R("EventClassificationID"))))
     End Sub
 
+    ' Event Table > Summary Selector: DeSelect All, then a time span and a speed range (the GPS join)
+    ' run on the trip's events. By Vib Orientation: the events whose strongest axis is ticked.
+    <Fact>
+    Public Sub SelectsTheSummaryEvents()
+        Dim DS As DataSet = Process("sample.SXd", "vib.ATd")
+        Dim DB = OpenDB(), M As Integer = Trip(DS, "vib.ATd")
+        Dim Second As Date = CDate(Events(DS, M)(1)("EventTime")).ToLocalTime
+        Dim Summary = Function() String.Join(" ", Events(DB.ReadEventTable(False), M).Select(Function(R) R("Summary")))
+        Dim Other = Function() String.Join(" ", Events(DB.ReadEventTable(False), Trip(DS, "sample.SXd")).Select(Function(R) R("Summary")))
+        Dim Before = Other()
+        Using Answer As New Timer With {.Interval = 50, .Enabled = True}
+            AddHandler Answer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name = "MessageBoxForm").
+                SelectMany(Function(X) X.Controls.OfType(Of Button)).FirstOrDefault?.PerformClick()
+            Dim F As New frmSummarySelect With {.db = DB, .EventMasterID = M, .XTimeStart = Second.AddMinutes(-1), .XTimeEnd = Second.AddMinutes(1)}
+            F.Show()
+            Find(Of Button)(F, "Button2").PerformClick()
+            Assert.Equal("False False", Summary())
+            Dim Tabs = Find(Of TabControl)(F, "TabControl1")
+            Tabs.SelectedTab = Find(Of TabPage)(F, "TabPage3")
+            Find(Of Button)(F, "Btn_Add_Time").PerformClick()
+            Tabs.SelectedTab = Find(Of TabPage)(F, "TabPage5")
+            Find(Of Button)(F, "Btn_Add_Speed").PerformClick()
+            Find(Of Button)(F, "btnRunSQL").PerformClick()
+            Assert.Equal("False True", Summary())
+            F.Close()
+
+            Dim V As New frmSummarySelectByVibOrient With {.db = DB, .DS = DB.ReadEventTable(False), .EventMasterID = M}
+            V.Show()
+            Find(Of CheckBox)(V, "CheckBox_VibOnly").Checked = False
+            Find(Of CheckBox)(V, "CheckBox_VibOR_TopBot").Checked = True
+            Find(Of Button)(V, "btn_Run").PerformClick()
+            Assert.Equal("False True", Summary())
+            Find(Of CheckBox)(V, "CheckBox_VibOR_FrontBack").Checked = True
+            Find(Of Button)(V, "btn_Run").PerformClick()
+            Assert.Equal("True True", Summary())
+            V.Close()
+        End Using
+        Assert.Equal(Before, Other())
+    End Sub
+
     ' Event Table > Analysis > GPS Map > Print map: the page carries the caption, the map with the
     ' trip's points as shown, and the legend beside it.
     <Fact>

@@ -7,16 +7,14 @@ using System.Collections.Generic;
 
 namespace Janus.Windows.Common.Layouts
 {
-    /// <summary>An object (an image) a layout string refers to by path; kept, not used.</summary>
+    /// <summary>An object (an image) a layout string refers to by path; the path is not kept.</summary>
     public class JanusLayoutReference
     {
         public JanusLayoutReference(string referencePath, object instance)
         {
-            ReferencePath = referencePath;
             Instance = instance;
         }
 
-        public string ReferencePath { get; }
         public object Instance { get; }
     }
 

@@ -55,15 +55,13 @@ namespace MapSuite
     /// <summary>Raster layers: none are ever added here.</summary>
     public class ImageLayerCollection : Collection<object> { }
 
-    /// <summary>Styles that apply while the map measure lies between LowerLimit and UpperLimit.</summary>
+    /// <summary>Styles for a band of the map measure; the band's limits are not kept.</summary>
     public class Threshold
     {
-        public double UpperLimit { get; set; }
-        public double LowerLimit { get; set; }
         public SymbolRendererCollection SymbolRenderers { get; } = new SymbolRendererCollection();
         public LabelRendererCollection LabelRenderers { get; } = new LabelRendererCollection();
         public DefaultLabeler DefaultLabeler { get; } = new DefaultLabeler();
-        public Threshold(double upperLimit, double lowerLimit) { UpperLimit = upperLimit; LowerLimit = lowerLimit; }
+        public Threshold(double upperLimit, double lowerLimit) { }
     }
 
     public class ThresholdCollection : Collection<Threshold> { }

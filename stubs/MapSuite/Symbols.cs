@@ -138,13 +138,12 @@ namespace MapSuite
 
     public class LabelRendererCollection : Collection<LabelRenderer> { }
 
-    /// <summary>Labels with the text symbols of the LabelValue matching the record's ValueFieldName.</summary>
+    /// <summary>Labels with the text symbols of the LabelValue matching the record's value field (not kept).</summary>
     public class LabelValueRenderer : LabelRenderer
     {
-        public string ValueFieldName { get; }
         public LabelValueCollection Values { get; }
         public LabelValueRenderer(string valueFieldName, string textFieldName, LabelValueCollection values)
-        { ValueFieldName = valueFieldName; TextFieldName = textFieldName; Values = values; }
+        { TextFieldName = textFieldName; Values = values; }
 
         public class LabelValue
         {

@@ -8,7 +8,6 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.Common;
 using System.Globalization;
 using System.IO;
 using System.Text.RegularExpressions;
@@ -18,11 +17,7 @@ namespace OleDb
 {
     public enum OleDbType
     {
-        Empty = 0, SmallInt = 2, Integer = 3, Single = 4, Double = 5, Currency = 6, Date = 7,
-        BSTR = 8, Boolean = 11, Variant = 12, Decimal = 14, TinyInt = 16, UnsignedTinyInt = 17,
-        BigInt = 20, Binary = 128, Char = 129, WChar = 130, Numeric = 131, DBDate = 133,
-        DBTimeStamp = 135, VarChar = 200, LongVarChar = 201, VarWChar = 202, LongVarWChar = 203,
-        VarBinary = 204, LongVarBinary = 205
+        Date = 7
     }
 
     public sealed class OleDbConnection : IDisposable
@@ -75,7 +70,6 @@ namespace OleDb
         public string ParameterName { get; set; }
         public OleDbType OleDbType { get; set; }
         public object Value { get; set; }
-        public OleDbParameter() { }
         public OleDbParameter(string name, OleDbType type) { ParameterName = name; OleDbType = type; }
         public OleDbParameter(string name, object value) { ParameterName = name; Value = value; }
     }
@@ -83,9 +77,7 @@ namespace OleDb
     public sealed class OleDbParameterCollection : List<OleDbParameter>
     {
         public OleDbParameter Add(string name, OleDbType type) { var p = new OleDbParameter(name, type); Add(p); return p; }
-        public OleDbParameter Add(string name, OleDbType type, int size) { return Add(name, type); }
         public OleDbParameter AddWithValue(string name, object value) { var p = new OleDbParameter(name, value); Add(p); return p; }
-        public OleDbParameter this[string name] { get { return Find(p => p.ParameterName == name); } }
     }
 
     public sealed class OleDbCommand : IDisposable
@@ -94,8 +86,6 @@ namespace OleDb
         public OleDbConnection Connection { get; set; }
         public OleDbParameterCollection Parameters { get; } = new OleDbParameterCollection();
 
-        public OleDbCommand() { }
-        public OleDbCommand(string commandText) { CommandText = commandText; }
         public OleDbCommand(string commandText, OleDbConnection connection) { CommandText = commandText; Connection = connection; }
 
         internal SqliteCommand Build()
@@ -113,8 +103,6 @@ namespace OleDb
 
         public object ExecuteScalar() { using (var c = Build()) return JetSql.FromSqlite(c.ExecuteScalar(), null); }
 
-        public DbDataReader ExecuteReader() { return Build().ExecuteReader(); }
-
         public void Dispose() { }
     }
 
@@ -122,12 +110,8 @@ namespace OleDb
     {
         public OleDbCommand SelectCommand { get; set; }
 
-        public OleDbDataAdapter() { }
         public OleDbDataAdapter(OleDbCommand selectCommand) { SelectCommand = selectCommand; }
         public OleDbDataAdapter(string selectCommandText, OleDbConnection connection) { SelectCommand = new OleDbCommand(selectCommandText, connection); }
-        public OleDbDataAdapter(string selectCommandText, string connectionString) : this(selectCommandText, new OleDbConnection(connectionString)) { }
-
-        public int Fill(DataSet dataSet) { return Fill(dataSet, "Table"); }
 
         public int Fill(DataSet dataSet, string srcTable)
         {
