@@ -20,7 +20,7 @@ Public Class RenderUSATests
         For Each Name As String In ("airport.png Interstate_ThinOutline_1.gif Interstate_ThinOutline_2.gif state-oval.gif state-oval-2.gif " &
                 "ushwy-1.gif ushwy-2.gif ushwy-3.gif Small_Interstate_ThinOutline_1.gif Small_Interstate_ThinOutline_2.gif").Split(" "c)
             Using B As New Bitmap(1, 1)
-                B.Save(Data & "\Images\" & Name)
+                B.Save(IO.Path.Combine(Data, "Images", Name))
             End Using
         Next
     End Sub

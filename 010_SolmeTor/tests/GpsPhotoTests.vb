@@ -61,6 +61,39 @@ Partial Public Class SolmeTorTests
         F.Close()
     End Sub
 
+    ' The GPS map opens on the USA map when its data is in place, here placeholders: empty .shp files
+    ' at the paths RenderUSA opens, its three folders, and 1-pixel images for the icons it loads. The
+    ' map folder is named as Sub Main names it (<exe dir>\Maps\).
+    <Fact>
+    Public Sub LoadsTheUSAMapOnPlaceholderFiles()
+        Dim DS As DataSet = Process("gps.ATd")
+        Dim USA As String = Path.Combine(Work, "Maps", "RenderUSAData2")
+        For Each Folder In {"USA", "ctycu", "wat", "tlka", "Images"}
+            Directory.CreateDirectory(Path.Combine(USA, Folder))
+        Next
+        For Each Name In ("canada mexico cntry02_minusna states counties urban_dtl fedlandbia fedlandfs fedlandfws fedlanddod " &
+                "interiorlakesgen interiorlakes lakes countrylakes fedlandnps fedlandnpsclip swamps rivers rail100k ushigh1 " &
+                "HighwayNetwork2_1b HighwayNetwork2_2 highwaynetwork1_50m highwaynetwork1_10m HighwayNetwork1 internationalborders " &
+                "stateborders primaryborders cities_a countrycities cities_b statetext cities_c2 cities_c cities_d cities_e airports " &
+                "countrytext seatext").Split(" "c)
+            File.Create(Path.Combine(USA, "USA", Name & ".shp")).Close()
+        Next
+        For Each Name In ("airport.png Interstate_ThinOutline_1.gif Interstate_ThinOutline_2.gif state-oval.gif state-oval-2.gif " &
+                "ushwy-1.gif ushwy-2.gif ushwy-3.gif Small_Interstate_ThinOutline_1.gif Small_Interstate_ThinOutline_2.gif").Split(" "c)
+            Using B As New Bitmap(1, 1)
+                B.Save(Path.Combine(USA, "Images", Name))
+            End Using
+        Next
+        SetG("PathGPSmap", Work & "Maps\")
+        Dim F As New frmGPSmap With {.EventMasterID = Trip(DS, "gps.ATd"), .DB = OpenDB(), .Caption = "gps.ATd"}
+        F.Show()
+        Dim Map1 As Object = Member(F, "Map1")
+        Pump(Function() Map1.MapShapes.Count > 0)
+        Assert.Equal(39, Map1.Layers.Count)
+        Assert.Contains("Airports", DirectCast(Map1.Layers, IEnumerable(Of MapSuite.Layer)).Select(Function(L) L.Name))
+        F.Close()
+    End Sub
+
     ' Tools > GPS - Import External Data: a track in each format the dialog offers, with one of its
     ' modes, around the middle event E2; latitudes 41-43 mark the track's fixes.
     <Theory>

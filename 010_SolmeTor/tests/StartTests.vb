@@ -64,6 +64,21 @@ Public Class StartTests
         Assert.Equal(DB, G("FNameEventDatabase"))
     End Sub
 
+    ' A fresh install: DefaultStore ships the setup Sub Main reads first, the one Utilities > Read Back
+    ' Setup copies when the unit holds none; it is the program's own default setup (its broker 127.0.0.1).
+    <Fact>
+    Public Sub FreshInstallStartsFromTheShippedDefaultSetup()
+        Start()
+        Assert.True(File.Exists(G("FNameDefaultSetup")))
+        Run("FileSetupSaveXML", Work & "read.SXs", G("S"), G("SHM_BELMEZA"), G("SHM_Gen"), G("SHM_Gen_TRHPressure"))
+        Dim Plain As New SaverXHardware.SaverXCom
+        Plain.SetupCell.serverURL = "127.0.0.1"
+        Plain.SetupCell.serverPort = 1883
+        Run("FileSetupSaveXML", Work & "plain.SXs", Plain, Run("BELMEZA_DefaultSafetyLevels"), Run("Gen_DefaultSafetyLevels"), Run("Gen_DefaultSafetyLevels_TRHPressure"))
+        ' All but the first lines: the declaration and the comments with the time written.
+        Assert.Equal(File.ReadAllLines(Work & "plain.SXs").Skip(3), File.ReadAllLines(Work & "read.SXs").Skip(3))
+    End Sub
+
     ' Analysis > Event Table on a processed unit's data file: the trips, then under an expanded
     ' trip its channels and events, with the columns and child tables of the form's layout.
     <Fact>
