@@ -237,6 +237,7 @@ Partial Public Class frmATdProcessEvents
 
         Me.Cursor = Cursors.Default
         DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.Enabled = True
         Close()
 
     End Sub

@@ -70,7 +70,7 @@ Partial Class frmAnalysisDefaults
         'NUD_FilterFreq
         '
         Me.NUD_FilterFreq.Name = "NUD_FilterFreq"
-        Me.NUD_FilterFreq.Location = New System.Drawing.Point(130, 62)
+        Me.NUD_FilterFreq.Location = New System.Drawing.Point(200, 62)
         Me.NUD_FilterFreq.Size = New System.Drawing.Size(80, 20)
         Me.NUD_FilterFreq.Maximum = New Decimal(10000)
         Me.NUD_FilterFreq.Increment = New Decimal(10)

@@ -158,6 +158,7 @@ Public Class frmExportEvent
             MsgBox(ex.ToString, , "Export Error")
         End Try
         ' The dialog closes after both a finished and a failed export.
+        Enabled = True
         Me.Close()
     End Sub
 

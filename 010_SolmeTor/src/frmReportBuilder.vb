@@ -51,7 +51,7 @@ Public Class frmReportBuilder
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         'Report data for selected event master record....
         Try
-            ' Not re-enabled, because the form always closes at the end of this handler.
+            ' Enabled again just before the form closes at the end of this handler.
             Me.Enabled = False
             If ListBox1.SelectedItems.Count >= 1 Then
                 ' This keeps only one selected ID; the report itself covers every selected trip
@@ -67,6 +67,7 @@ Public Class frmReportBuilder
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "Print Error")
         End Try
+        Me.Enabled = True
         Me.Close()
     End Sub
 

@@ -60,8 +60,8 @@ Public Class frmReportHealthMonitor
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Try
-            ' The form stays disabled for the whole export. It is never re-enabled, because it
-            ' closes below whether the export worked, failed or had nothing selected.
+            ' The form stays disabled for the whole export. It is enabled again just before it
+            ' closes below, whether the export worked, failed or had nothing selected.
             Me.Enabled = False
 
             If ListBox1.SelectedItems.Count >= 1 Then
@@ -85,6 +85,7 @@ Public Class frmReportHealthMonitor
         Catch ex As Exception
             MsgBox(ex.ToString, , "Print Error")
         End Try
+        Me.Enabled = True
         Me.Close()
 
     End Sub
@@ -236,6 +237,7 @@ Public Class frmReportHealthMonitor
         Catch ex As Exception
             MsgBox(ex.ToString, , "Print Error")
         End Try
+        Me.Enabled = True
         Me.Close()
     End Sub
 

@@ -268,6 +268,7 @@ Public Class frmSXdProcessEvents
 
         Cursor = Cursors.Default
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Enabled = True
         Me.Close()
     End Sub
 

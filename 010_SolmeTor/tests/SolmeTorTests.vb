@@ -118,6 +118,21 @@ Public Class SolmeTorTests
         Assert.True(E(1)("QHLevel_A") > E(0)("QHLevel_A"))
     End Sub
 
+    ' Cancel while processing: the form, disabled while it waits for the worker, must still close and
+    ' enable the main window again.
+    <Fact>
+    Public Sub CancelWhileProcessingClosesTheFormAndEnablesTheOwner()
+        Dim Main As New Form With {.Enabled = False}
+        Dim F As New frmSXdProcessEvents
+        F.FileNames = {Path.Combine(Here, "Data", "vib.ATd")}
+        F.Owner = Main
+        F.Show()
+        Find(Of Button)(F, "Btn_OK").PerformClick()
+        Find(Of Button)(F, "Btn_Cancel").PerformClick()
+        Pump(Function() F.IsDisposed)
+        Assert.True(Main.Enabled)
+    End Sub
+
     ' Summary graph of vibration: frmSummaryPSDstatus averages the PSDs of the trip's summary
     ' vibration events (the mean, upper and lower envelopes) and reports them when done.
     <Fact>
