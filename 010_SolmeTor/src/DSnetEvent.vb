@@ -33,12 +33,14 @@ Public Class DSnetEvent
             .Add("Altitude", GetType(String))
             .Add("Speed", GetType(String))
             .Add("Heading", GetType(String))
-            .Add("GPS", GetType(Boolean))
+            .Add("gpsValid", GetType(Boolean))
         End With
         Tables.Add(DTnetUnit)
         Tables.Add(DTnetEvent)
         ' No constraints, so ClearAll can clear the units before their events.
         Relations.Add("DTnetUnit_DTnetEvent", DTnetUnit.Columns("unitID"), DTnetEvent.Columns("unitID"), False)
+        ' unitID holds the unit's nickname; UnitID (the case tells them apart) its serial number.
+        DTnetEvent.Columns.Add("UnitID", GetType(String), "Parent.SerialNumber")
     End Sub
 
 End Class

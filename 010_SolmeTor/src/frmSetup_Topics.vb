@@ -46,12 +46,12 @@ Public Class frmSetup_Topics
         S.SetupNetwork.mqttServerUserName = TB_User.Text
         S.SetupNetwork.mqttServerPassword = TB_Password.Text
 
-        Tx_Topics = Topics
+        Tx_Topics = New DataView(Topics, "topic IS NOT NULL", "", DataViewRowState.CurrentRows).ToTable()
         S.SetupTopics.Clear()
         For Each R As DataRow In Tx_Topics.Rows
             If R("subscribed") Then S.SetupTopics.Add(R("topic"))
         Next
-        MUnitIDs = Units
+        MUnitIDs = New DataView(Units, "unitid IS NOT NULL", "", DataViewRowState.CurrentRows).ToTable()
         S.SetupMonitoredUnits.Clear()
         For Each R As DataRow In MUnitIDs.Rows
             If R("monitored") Then S.SetupMonitoredUnits.Add(R("unitid"))

@@ -173,7 +173,9 @@ Partial Public Class SolmeTorTests
 
     ' The network view (Analysis > Quick View - Network Data, or a double-click on the new-data
     ' banner): one row per unit with its events from the messages received, and the graph of the
-    ' latest. MapPage.html, the map page, is not shipped: the message saying so is answered.
+    ' latest. MapPage.html, the map page, is not shipped: the message saying so is answered. GPS
+    ' writes the KML of the selected unit's events with a fix (Truck1 AT0007: event 1, not 2); the
+    ' message that no program opens it is answered too.
     <Fact>
     Public Sub ShowsTheUnitsAndEventsOfNetworkMessages()
         Dim Msgs = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SaverAPI.SaverATSaverAMDeviceData())(File.ReadAllText(Path.Combine(Here, "Data", "net.json")))
@@ -191,6 +193,10 @@ Partial Public Class SolmeTorTests
             Assert.Equal({"Truck1 1 3.5 45.51", "Truck1 2 7.25 ---", "Truck2 5 1.5 46"},
                          DSnet.DTnetEvent.Rows.Cast(Of DataRow).Select(Function(R) R("unitID") & " " & R("eventID") & " " & R("peakG") & " " & R("Lattitude")))
             Assert.StartsWith("AT0009:  5 - ", Find(Of Label)(F, "Label1").Text)
+            Member(F, "GridEX1").Row = 2
+            Find(Of Button)(F, "btn_GPS").PerformClick()
+            Dim KML = XDocument.Load(Work & "GPS-AT0007.KML").Descendants.Where(Function(X) X.Name.LocalName = "coordinates")
+            Assert.Equal({"-75.51,45.51,"}, KML.Select(Function(X) X.Value.Substring(0, 13)))
             F.Close()
         End Using
     End Sub
