@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Turns an event of an AT/AM unit's data (the JSON of SaverATSaverAMDeviceData) into
-''' Event_Details: channels X, Y and Z (map 7) in g, scaled by the unit's full scale.
+''' Event_Details: channels X, Y and Z (map 7) in g, scaled by the unit's full scale. An event
+''' without samples (the timer events) has no channels (map 0).
 ''' </summary>
 Public Class ATdataReaderClass
 
@@ -29,9 +30,9 @@ Public Class ATdataReaderClass
     ED.SampleRate = C.SampleFrequency.GetValueOrDefault
     ED.DataFormat = 1
     ED.FullScale = {FS, FS, FS}
-    ED.DynamicChannelMap = 7
-    ED.DynamicChannelCount = 3
     ED.SampleCount = If(E.Data Is Nothing, 0, E.Data.Length)
+    ED.DynamicChannelMap = If(ED.SampleCount = 0, 0, 7)
+    ED.DynamicChannelCount = 3
     ReDim ED.DynamicDataAT(2, ED.SampleCount - 1)
     For i As Integer = 0 To ED.SampleCount - 1
       ED.DynamicDataAT(0, i) = E.Data(i).X.GetValueOrDefault * FS / AD

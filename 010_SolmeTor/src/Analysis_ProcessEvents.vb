@@ -144,6 +144,16 @@ Public Class Analysis_ProcessEvents
                     ' Fixed map for AT files: the resultant plus channels 1 to 3.
                     EventMasterCHmap = 15
 
+                    Dim SDD As New SaverATSaverAMDeviceData
+                    Dim T As New SaverATSaverAM
+                    ' AT events are read from the file at FNameDefaultData_AT, not from FName. The
+                    ' read comes after DecodeATD has set the signal and timer counts that index
+                    ' SignalEvents and TimerEvents.
+                    SDD = T.ReadEventDataFromFile(FNameDefaultData_AT)
+                    T = Nothing
+
+                    ' The first signal event finds the trip of an earlier import of this file, as in .sxd.
+                    If EventCount_Signal > 0 Then D = ATReader.ReadEvent(SDD, Mem.Signal, 0)
                     InstrumentID = DBtmp.dbInstrumentCheckExists(UnitDetails.UnitID)
                     If InstrumentID = 0 Then
                         InstrumentID = DBtmp.dbInstrumentCreate(UnitDetails.UnitID, UnitDetails.UnitType)
@@ -166,14 +176,6 @@ Public Class Analysis_ProcessEvents
                             End If
                         End If
                     Next x
-
-                    Dim SDD As New SaverATSaverAMDeviceData
-                    Dim T As New SaverATSaverAM
-                    ' AT events are read from the file at FNameDefaultData_AT, not from FName. The
-                    ' read comes after DecodeATD has set the signal and timer counts that index
-                    ' SignalEvents and TimerEvents.
-                    SDD = T.ReadEventDataFromFile(FNameDefaultData_AT)
-                    T = Nothing
 
                     ' MemType 0 is Signal memory and 1 is Timer memory. The loop writes the public
                     ' field, which ProcessEvent reads.
@@ -255,7 +257,12 @@ Public Class Analysis_ProcessEvents
                 Case ".sxd"
                     ' This runs on the stream before the decode and the event reads below, which
                     ' read from the same stream.
-                    Reader.File_Directory(CType(FileStream, Stream))           '   Trouble shoot: Call RetrivesEvent to read the Direcory to install the current data file
+                    ' A file that is not a data file is left out, as DecodeSXD leaves it.
+                    Try
+                        Reader.File_Directory(CType(FileStream, Stream))           '   Trouble shoot: Call RetrivesEvent to read the Direcory to install the current data file
+                    Catch
+                        Exit Select
+                    End Try
 
                     '------------------------------------------------------
                     '   Decode unitDetails and EventInfoBlock
@@ -946,10 +953,10 @@ Public Class Analysis_ProcessEvents
 
             '   Retrieve GPS Info
             If Not isAT Then
-                ' FirmwareRev must have at least 12 characters, or Substring throws. Val takes
+                ' Characters 6 to 11 of FirmwareRev; text imports have none, so "". Val takes
                 ' only the leading number, and GPS is decoded only when that number is 3 or
                 ' higher.
-                Dim FWVer As String = UnitDetails.FirmwareRev.Substring(6, 6)   'sxc6 code
+                Dim FWVer As String = Mid(UnitDetails.FirmwareRev, 7, 6)   'sxc6 code
                 If Val(FWVer) >= 3 Then
                     If ED.GPSenable Then
                         '   decode GPS info

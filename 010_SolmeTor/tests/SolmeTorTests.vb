@@ -118,6 +118,41 @@ Public Class SolmeTorTests
         Assert.True(E(1)("QHLevel_A") > E(0)("QHLevel_A"))
     End Sub
 
+    ' An .ATd whose timer event has no samples: the import goes through the file and leaves that
+    ' event out, and importing the file again finds the trip made the first time.
+    <Fact>
+    Public Sub ImportsAnATdWithSamplelessEventsTwiceIntoOneTrip()
+        Dim First As Integer = Trip(Process("timer.ATd"), "timer.ATd")
+        Dim DS As DataSet = Process("timer.ATd")
+        Assert.Equal(First, Trip(DS, "timer.ATd"))
+        Assert.Equal({"0 1"}, Events(DS, First).Select(Function(R) R("TriggerMethodID") & " " & R("TriggerNumber")))
+    End Sub
+
+    ' Typed .txt and .csv files (an info line, channel names, rows of time x y z) of 2052 rows, a
+    ' block of 2048 and one of 4: every block is stored.
+    <Fact>
+    Public Sub StoresEveryBlockOfTextFiles()
+        Dim Rows = {"pulse", "Time X Y Z"}.Concat(Enumerable.Range(0, 2052).Select(Function(I) I / 1000 & " 0 " & I Mod 7 & " 0"))
+        File.WriteAllLines(Work & "pulse.txt", Rows.Select(Function(L) L.Replace(" ", vbTab)))
+        File.WriteAllLines(Work & "pulse.csv", Rows.Select(Function(L) L.Replace(" ", ",")))
+        Dim DS As DataSet = Process(Work & "pulse.txt", Work & "pulse.csv")
+        Assert.Equal({2, 2}, DS.Tables("Events").Select().GroupBy(Function(R) R("InstrumentID")).Select(Function(E) E.Count))
+    End Sub
+
+    ' A text file named .SXd: the program says the instrument type is unknown (answered here), and
+    ' OK leaves the event database as it was.
+    <Fact>
+    Public Sub LeavesTheDatabaseAsItWasForAFileThatIsNotADataFile()
+        File.WriteAllText(Work & "bad.SXd", "not a data file")
+        Using Answer As New Timer With {.Interval = 50, .Enabled = True}
+            AddHandler Answer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name = "MessageBoxForm").
+                SelectMany(Function(X) X.Controls.OfType(Of Button)).FirstOrDefault?.PerformClick()
+            Dim DS As DataSet = Process(Work & "bad.SXd")
+            Assert.Empty(DS.Tables("EventsMaster").Rows)
+            Assert.Empty(DS.Tables("Instruments").Rows)
+        End Using
+    End Sub
+
     ' Summary graph of vibration: frmSummaryPSDstatus averages the PSDs of the trip's summary
     ' vibration events (the mean, upper and lower envelopes) and reports them when done.
     <Fact>
