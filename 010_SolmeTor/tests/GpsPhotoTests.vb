@@ -216,9 +216,7 @@ Partial Public Class SolmeTorTests
         M2.GetField("netEvents").SetValue(Nothing, Msgs.Select(Function(X, I) (X, I + 1)).ToDictionary(Function(P) P.Item2, Function(P) P.Item1))
         M2.GetField("netEventID").SetValue(Nothing, Msgs.Length)
         M2.GetField("netEventCnt").SetValue(Nothing, Msgs.Length)
-        Using Answer As New Timer With {.Interval = 50, .Enabled = True}
-            AddHandler Answer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name = "MessageBoxForm").
-                SelectMany(Function(X) X.Controls.OfType(Of Button)).FirstOrDefault?.PerformClick()
+        Using Answer As Timer = AnswerMessages()
             Dim F As New frmNetworkDirectView
             F.Show()
             Dim DSnet As DSnetEvent = Member(F, "DSnetEvent")

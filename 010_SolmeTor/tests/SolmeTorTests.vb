@@ -72,6 +72,14 @@ Public Class SolmeTorTests
         Loop
     End Sub
 
+    ' Answers each message box the code shows (its first button) while the timer runs.
+    Private Shared Function AnswerMessages() As Timer
+        Dim Answer As New Timer With {.Interval = 50, .Enabled = True}
+        AddHandler Answer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name = "MessageBoxForm").
+            SelectMany(Function(X) X.Controls.OfType(Of Button)).FirstOrDefault?.PerformClick()
+        Return Answer
+    End Function
+
     Private Shared Function Find(Of T As Control)(F As Form, Name As String) As T
         Return DirectCast(F.Controls.Find(Name, True)(0), T)
     End Function
@@ -131,6 +139,39 @@ Public Class SolmeTorTests
         Find(Of Button)(F, "Btn_Cancel").PerformClick()
         Pump(Function() F.IsDisposed)
         Assert.True(Main.Enabled)
+    End Sub
+
+    ' An .ATd whose timer event has no samples: the import goes through the file and leaves that
+    ' event out, and importing the file again finds the trip made the first time.
+    <Fact>
+    Public Sub ImportsAnATdWithSamplelessEventsTwiceIntoOneTrip()
+        Dim First As Integer = Trip(Process("timer.ATd"), "timer.ATd")
+        Dim DS As DataSet = Process("timer.ATd")
+        Assert.Equal(First, Trip(DS, "timer.ATd"))
+        Assert.Equal({"0 1"}, Events(DS, First).Select(Function(R) R("TriggerMethodID") & " " & R("TriggerNumber")))
+    End Sub
+
+    ' Typed .txt and .csv files (an info line, channel names, rows of time x y z) of 2052 rows, a
+    ' block of 2048 and one of 4: every block is stored.
+    <Fact>
+    Public Sub StoresEveryBlockOfTextFiles()
+        Dim Rows = {"pulse", "Time X Y Z"}.Concat(Enumerable.Range(0, 2052).Select(Function(I) I / 1000 & " 0 " & I Mod 7 & " 0"))
+        File.WriteAllLines(Work & "pulse.txt", Rows.Select(Function(L) L.Replace(" ", vbTab)))
+        File.WriteAllLines(Work & "pulse.csv", Rows.Select(Function(L) L.Replace(" ", ",")))
+        Dim DS As DataSet = Process(Work & "pulse.txt", Work & "pulse.csv")
+        Assert.Equal({2, 2}, DS.Tables("Events").Select().GroupBy(Function(R) R("InstrumentID")).Select(Function(E) E.Count))
+    End Sub
+
+    ' A text file named .SXd: the program says the instrument type is unknown (answered here), and
+    ' OK leaves the event database as it was.
+    <Fact>
+    Public Sub LeavesTheDatabaseAsItWasForAFileThatIsNotADataFile()
+        File.WriteAllText(Work & "bad.SXd", "not a data file")
+        Using Answer As Timer = AnswerMessages()
+            Dim DS As DataSet = Process(Work & "bad.SXd")
+            Assert.Empty(DS.Tables("EventsMaster").Rows)
+            Assert.Empty(DS.Tables("Instruments").Rows)
+        End Using
     End Sub
 
     ' Summary graph of vibration: frmSummaryPSDstatus averages the PSDs of the trip's summary
@@ -209,9 +250,7 @@ Public Class SolmeTorTests
         Dim Summary = Function() String.Join(" ", Events(DB.ReadEventTable(False), M).Select(Function(R) R("Summary")))
         Dim Other = Function() String.Join(" ", Events(DB.ReadEventTable(False), Trip(DS, "sample.SXd")).Select(Function(R) R("Summary")))
         Dim Before = Other()
-        Using Answer As New Timer With {.Interval = 50, .Enabled = True}
-            AddHandler Answer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name = "MessageBoxForm").
-                SelectMany(Function(X) X.Controls.OfType(Of Button)).FirstOrDefault?.PerformClick()
+        Using Answer As Timer = AnswerMessages()
             Dim F As New frmSummarySelect With {.db = DB, .EventMasterID = M, .XTimeStart = Second.AddMinutes(-1), .XTimeEnd = Second.AddMinutes(1)}
             F.Show()
             Find(Of Button)(F, "Button2").PerformClick()
