@@ -261,9 +261,8 @@ Public Class frmSXdProcessEvents
 
 
         End If
-        ' EventMasterID is copied from P on each status update, so this removes whatever trip the
-        ' worker had started.
-        EventReader.db_RemoveTrip(Me.EventMasterID)
+        ' The worker has ended, so P holds whatever trip it had started, even one no status update reported.
+        EventReader.db_RemoveTrip(P.EventMasterID)
         EventReader.dbCon_Close()
 
         Cursor = Cursors.Default

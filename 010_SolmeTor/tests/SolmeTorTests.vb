@@ -139,6 +139,7 @@ Public Class SolmeTorTests
         Find(Of Button)(F, "Btn_Cancel").PerformClick()
         Pump(Function() F.IsDisposed)
         Assert.True(Main.Enabled)
+        Assert.Empty(OpenDB().ReadEventTable(False).Tables("EventsMaster").Rows)
     End Sub
 
     ' An .ATd whose timer event has no samples: the import goes through the file and leaves that
