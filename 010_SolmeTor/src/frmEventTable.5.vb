@@ -286,6 +286,7 @@ Partial Public Class frmEventTable
             f.Caption = d.Item("OriginalFilename") & " " & d.Item("ProjectID")
 
             f.Status = Status
+            f.DBName = DBName
             f.UDpsd = xUDp
             f.Owner = Me
             f.Show()

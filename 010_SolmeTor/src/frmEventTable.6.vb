@@ -199,6 +199,7 @@ Partial Public Class frmEventTable
                     Dim dr As DataRow
                     dr = dsM.Tables("EventsPhotos").Rows.Find(EventPhotoID)
                     dr.Delete()
+                    myDB.dbEventPhoto_Delete(EventPhotoID)
                 End If
             End If
         End If

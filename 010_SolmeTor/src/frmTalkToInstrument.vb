@@ -390,6 +390,8 @@ Public Class frmTalkToInstrument
             Case "Setup_TripPhotos"
                 Dim frmSetup1 As New frmAttachPhoto
                 frmSetup1.AttachMode = 0
+                frmSetup1.ImageFileName1 = S.TripText.ImageFile1
+                frmSetup1.ImageFileName2 = S.TripText.ImageFile2
                 frmSetup1.ShowDialog()
                 S.TripText.ImageFile1 = frmSetup1.ImageFileName1
                 S.TripText.ImageFile2 = frmSetup1.ImageFileName2
@@ -564,6 +566,8 @@ Public Class frmTalkToInstrument
                 Dim f As New frmAttachPhoto
                 f.AttachMode = 1
                 If CurNDX >= XCount Then f.TargetInstrument = SaverX_InstrumentType.eSaverAT
+                f.ImageFileName1 = S.TripText.ImageFile1
+                f.ImageFileName2 = S.TripText.ImageFile2
                 f.ShowDialog()
 
                 S.TripText.ImageFile1 = f.ImageFileName1

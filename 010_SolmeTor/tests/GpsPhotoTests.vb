@@ -150,6 +150,15 @@ Partial Public Class SolmeTorTests
         V.Show()
         Assert.Equal(New Size(40, 30), Find(Of PictureBox)(V, "PictureBox1").Image.Size)
         V.Close()
+        ' Tools > Event Photo > Remove on the photo's row, its question answered OK: the row leaves
+        ' the database too.
+        Grid.Row = Enumerable.Range(0, Grid.RowCount).Single(Function(I) Grid.GetRow(I).Table.Key = "EventsPhotos")
+        Using Answer As New Timer With {.Interval = 50, .Enabled = True}
+            AddHandler Answer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name = "MessageBoxForm").
+                SelectMany(Function(X) X.Controls.OfType(Of Button)).FirstOrDefault(Function(B) B.Text = "OK")?.PerformClick()
+            DirectCast(Member(F, "mnu_Tool_EventPhoto_Remove"), MenuItem).PerformClick()
+        End Using
+        Assert.Equal(0, OpenDB().ReadEventPhoto(Grid.GetRow(Ev).Cells("EventID").Value).Rows.Count)
         F.Close()
     End Sub
 
