@@ -28,7 +28,8 @@ Public Class frmPhotoViewer
         ' One byte or less counts as no image, so a deleted master photo beeps and closes instead
         ' of showing.
         If ms.Length > 1 Then
-            Dim bmp As Bitmap = New Bitmap(ms)
+            ' A 32-bit copy: Mono draws a 24-bit (JPEG) bitmap unscaled as nothing, so the viewer opened blank.
+            Dim bmp As Bitmap = New Bitmap(New Bitmap(ms))
             PictureBox1.Width = bmp.Width
             PictureBox1.Height = bmp.Height
             PictureBox1.Image = bmp

@@ -186,16 +186,44 @@ Partial Public Class SolmeTorTests
         ' Tools > Event Photo > Remove on the photo's row, its question answered OK: the row leaves
         ' the database too.
         Grid.Row = Enumerable.Range(0, Grid.RowCount).Single(Function(I) Grid.GetRow(I).Table.Key = "EventsPhotos")
-        Using Answer As New Timer With {.Interval = 50, .Enabled = True}
-            AddHandler Answer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name = "MessageBoxForm").
-                SelectMany(Function(X) X.Controls.OfType(Of Button)).FirstOrDefault(Function(B) B.Text = "OK")?.PerformClick()
+        Using Answer As Timer = AnswerMessages()
             DirectCast(Member(F, "mnu_Tool_EventPhoto_Remove"), MenuItem).PerformClick()
         End Using
         Assert.Equal(0, OpenDB().ReadEventPhoto(Grid.GetRow(Ev).Cells("EventID").Value).Rows.Count)
         F.Close()
     End Sub
 
-    ' A trip photo in the photo viewer: shown at its size, zoomed from the Zoom menu, and Delete
+    ' Setup > Trip Photos opened again: the dialog previews the setup's two photos (the copies an
+    ' earlier choice made in the current folder), and OK keeps their names in the setup.
+    <Fact>
+    Public Sub TripPhotosKeepsTheSetupsPhotos()
+        Dim Here = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Work
+        Try
+            Jpg(Work & "ImageFile1.jpg", 40)
+            Jpg(Work & "ImageFile2.jpg", 40)
+            G("S").TripText.ImageFile1 = "a.jpg"
+            G("S").TripText.ImageFile2 = "b.jpg"
+            Dim Previews As Integer = 0
+            Using Answer As New Timer With {.Interval = 50, .Enabled = True}
+                AddHandler Answer.Tick, Sub()
+                                            For Each A In Application.OpenForms.OfType(Of frmAttachPhoto).ToList
+                                                Previews = {"PictureBox3", "PictureBox4"}.Count(Function(N) Find(Of PictureBox)(A, N).Image IsNot Nothing)
+                                                Find(Of Button)(A, "Button4").PerformClick()
+                                            Next
+                                        End Sub
+                Dim F As New frmTalkToInstrument
+                Dim Bar = Find(Of Janus.Windows.ExplorerBar.ExplorerBar)(F, "ExplorerBar1")
+                F.GetType.GetMethod("ExplorerBar1_ItemClick", AnyMember).Invoke(F, {Bar, New Janus.Windows.ExplorerBar.ItemEventArgs(Bar.Groups("Group_Setup").Items("Setup_TripPhotos"))})
+            End Using
+            Assert.Equal(2, Previews)
+            Assert.Equal({"a.jpg", "b.jpg"}, {G("S").TripText.ImageFile1, G("S").TripText.ImageFile2})
+        Finally
+            Environment.CurrentDirectory = Here
+        End Try
+    End Sub
+
+    ' A trip photo in the photo viewer: shown at its size as it opens, zoomed from the Zoom menu, and Delete
     ' clears it in the database.
     <Fact>
     Public Sub ShowsZoomsAndDeletesATripPhoto()
@@ -206,6 +234,13 @@ Partial Public Class SolmeTorTests
         V.Show()
         Dim P = Find(Of PictureBox)(V, "PictureBox1")
         Assert.Equal(New Size(64, 48), P.Size)
+        ' The (black) photo is on the screen as the viewer opens, not the form's grey.
+        Dim Opened As Stopwatch = Stopwatch.StartNew
+        Pump(Function() Opened.ElapsedMilliseconds > 500)
+        Using Shot As New Bitmap(1, 1), Screen As Graphics = Graphics.FromImage(Shot)
+            Screen.CopyFromScreen(P.PointToScreen(New Point(10, 10)), Point.Empty, Shot.Size)
+            Assert.True(Shot.GetPixel(0, 0).GetBrightness < 0.2)
+        End Using
         DirectCast(Member(V, "mnu_200"), MenuItem).PerformClick()
         Assert.Equal(New Size(128, 96), P.Size)
         DirectCast(Member(V, "mnu_Delete"), MenuItem).PerformClick()

@@ -163,16 +163,33 @@ Partial Public Class SolmeTorTests
             F.Close()
         End Sub
 
-        ' Summary graph of vibration > Export: the averaged PSDs of the trip's summary vibration
-        ' events with their envelopes.
+        ' Event Table, the trip's Vibration summary graph > Export: the CSV names the event database,
+        ' then the averaged PSDs of the trip's summary vibration events with their envelopes.
         <Fact>
         Public Sub ExportsThePSDSummary()
-            Dim F As New frmSummaryPSDstatus With {.EventMasterID = T.Vib, .DBName = T.DB.DBName, .ShowStatus = False}
-            Dim UDp() As UDataClass.UData = Nothing
-            AddHandler F.PSDSummaryUpdate, Sub(M, Status, U, Ysf) If Status = 3 Then UDp = U
-            F.Show()
-            Pump(Function() UDp IsNot Nothing)
-            Run("ExportPSDSummary", 14, UDp(0), T.Dir & "psd.csv", T.DB.DBName)
+            Dim Table As New frmEventTable With {.DBName = T.DB.DBName}
+            Table.Show()
+            Pump(Function() Table.FormIsLoaded)
+            Dim Grid = Find(Of Janus.Windows.GridEX.GridEX)(Table, "GridEX1")
+            Grid.Row = Enumerable.Range(0, Grid.RowCount).First(Function(I) Grid.GetRow(I).Cells("EventMasterID").Value = T.Vib)
+            Pump(Function() Member(Table, "PSDstatus") = 3)
+            Table.GetType.GetMethod("Graph_VibSum_MouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(Table, {Nothing, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+            Dim F As frmSummaryPSD = Table.OwnedForms.OfType(Of frmSummaryPSD).Single
+            Pump(Function() Member(F, "FormIsLoaded"))
+            Using Answer As New Timer With {.Interval = 50, .Enabled = True}
+                ' The Save dialog: the file's name, then Save.
+                AddHandler Answer.Tick, Sub()
+                                            For Each D In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name = "DialogForm").ToList
+                                                D.Controls.OfType(Of ComboBox).First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown).Text = T.Dir & "psd.csv"
+                                                D.Controls.OfType(Of Button).First(Function(B) B.Text = "Save").PerformClick()
+                                            Next
+                                        End Sub
+                F.GetType.GetMethod("ToolBar1_ButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                    Invoke(F, {Nothing, New ToolBarButtonClickEventArgs(Member(F, "TB_Export"))})
+            End Using
+            Table.Close()
+            Assert.Equal("Generated From: " & T.DB.DBName, File.ReadAllLines(T.Dir & "psd.csv")(1))
 
             ' The line of the first frequency bin: per channel the upper envelope, ..., the lower envelope.
             Dim PSD = T.Rows(T.Vib).Select(Function(R)
@@ -198,7 +215,7 @@ Partial Public Class SolmeTorTests
             Dim F As New frmEventTable With {.DBName = T.DB.DBName}
             F.Show()
             Try
-                Pump(Function() F.FormIsLoaded)
+                Pump(Function() Member(F, "FormIsLoaded"))
                 F.GetType.GetMethod("LoadTopLevel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {T.Vib})
                 DirectCast(Member(F, "Mnu_Tool_PhotoOverlay"), MenuItem).PerformClick()
             Finally
