@@ -17,6 +17,8 @@ Public Class TXTDataReaderClass
     Dim ChanNames() As String
     Dim SR() As String
 
+    ' From the top, as the importer calls this again after its first read of an event.
+    FS.Seek(0, SeekOrigin.Begin)
     ReadLine(BR) '=== use this for the event, site and bridge info
 
     ChanNames = ReadLine(BR).Split(Separator) '=== use this for the channel names

@@ -153,7 +153,7 @@ Public Class SolmeTorTests
     End Sub
 
     ' Typed .txt and .csv files (an info line, channel names, rows of time x y z) of 2052 rows, a
-    ' block of 2048 and one of 4: every block is stored.
+    ' block of 2048 and one of 4: every block is stored, under the file's channel names.
     <Fact>
     Public Sub StoresEveryBlockOfTextFiles()
         Dim Rows = {"pulse", "Time X Y Z"}.Concat(Enumerable.Range(0, 2052).Select(Function(I) I / 1000 & " 0 " & I Mod 7 & " 0"))
@@ -161,6 +161,7 @@ Public Class SolmeTorTests
         File.WriteAllLines(Work & "pulse.csv", Rows.Select(Function(L) L.Replace(" ", ",")))
         Dim DS As DataSet = Process(Work & "pulse.txt", Work & "pulse.csv")
         Assert.Equal({2, 2}, DS.Tables("Events").Select().GroupBy(Function(R) R("InstrumentID")).Select(Function(E) E.Count))
+        Assert.Equal({"X", "Y", "Z"}, DS.Tables("EventsMasterChannels").Select("Channel > 0", "Channel").Select(Function(R) R("Description")).Distinct)
     End Sub
 
     ' A text file named .SXd: the program says the instrument type is unknown (answered here), and
