@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Turns an event of an AT/AM unit's data (the JSON of SaverATSaverAMDeviceData) into
 ''' Event_Details: channels X, Y and Z (map 7) in g, scaled by the unit's full scale. An event
-''' without samples (the timer events) has no channels (map 0).
+''' without samples (the timer events) has no dynamic channels (map 0); an event with sensor
+''' readings has static channels (the pressure bit, &H2000), read from Sensors_AT.
 ''' </summary>
 Public Class ATdataReaderClass
 
@@ -24,6 +25,7 @@ Public Class ATdataReaderClass
     ED.Temperature = If(S.Temperature1, 1000)
     ED.RH = If(S.Humidity, 1000)
     ED.Pressure = ED.Sensors_AT.Pressure
+    ED.StaticChannelMap = If(E.Sensors Is Nothing, 0, &H2000)
 
     Dim FS As Single = C.FullScaleInGs.GetValueOrDefault
     Dim AD As Single = If(C.FullScaleAtoDValue, 32768)

@@ -245,4 +245,20 @@ Partial Public Class SolmeTorTests
         End Sub
     End Class
 
+    ' File > Print, both Static Orientation / Light boxes ticked > Preview, on an .ATd trip whose
+    ' timer event has sensor readings: overview, the summary's three pages and its tilt/light page,
+    ' the event table, then the tilt/light table.
+    <Fact>
+    Public Sub PrintsTheStaticOrientationPages()
+        Dim DS As DataSet = Process("timer.ATd")
+        Dim F As New frmPrintDialog With {.db = OpenDB(), .DS = DS, .EventMasterID = Trip(DS, "timer.ATd"), .SortOrder = "", .AnalysisType = 1}
+        F.Show()
+        For Each N In {"PrintSel_Summary", "PrintSel_TiltLight_QHView", "PrintSel_TiltLight_Table"}
+            Find(Of CheckBox)(F, N).Checked = True
+        Next
+        Dim Pages = Preview(F, "PrintDoc")
+        Assert.Equal(7, Pages.Length)
+        F.Close()
+    End Sub
+
 End Class

@@ -142,14 +142,17 @@ Public Class SolmeTorTests
         Assert.Empty(OpenDB().ReadEventTable(False).Tables("EventsMaster").Rows)
     End Sub
 
-    ' An .ATd whose timer event has no samples: the import goes through the file and leaves that
-    ' event out, and importing the file again finds the trip made the first time.
+    ' An .ATd whose timer event has sensor readings and no samples: the import stores that event
+    ' with its sensor row and static orientation, and importing the file again finds the trip made
+    ' the first time.
     <Fact>
     Public Sub ImportsAnATdWithSamplelessEventsTwiceIntoOneTrip()
         Dim First As Integer = Trip(Process("timer.ATd"), "timer.ATd")
         Dim DS As DataSet = Process("timer.ATd")
         Assert.Equal(First, Trip(DS, "timer.ATd"))
-        Assert.Equal({"0 1"}, Events(DS, First).Select(Function(R) R("TriggerMethodID") & " " & R("TriggerNumber")))
+        Assert.Equal({"0 1", "1 1"}, Events(DS, First).Select(Function(R) R("TriggerMethodID") & " " & R("TriggerNumber")))
+        Dim S As DataRow = DS.Tables("EventsSensorDataQH").Select("EventMasterID = " & First).Single()
+        Assert.Equal({"1 1 21.5 1 Top face up"}, {S("TriggerMethodID") & " " & S("TriggerNumber") & " " & S("Temperature1") & " " & S("Tilt_Z") & " " & S("StaticDir")})
     End Sub
 
     ' Typed .txt and .csv files (an info line, channel names, rows of time x y z) of 2052 rows, a

@@ -47,9 +47,9 @@ CREATE TABLE EventsSensorData (EventSensorDataID INTEGER PRIMARY KEY AUTOINCREME
   Tilt_X SINGLE, Tilt_Y SINGLE, Tilt_Z SINGLE, Temperature1 SINGLE, Temperature2 SINGLE,
   Pressure SINGLE, Humidity SINGLE, Light INTEGER);
 
--- The sensor readings of each event beside the event's own columns (the Quick History reads it).
+-- The sensor readings of each event beside the event's own columns (the Quick History, the print and the CSV exports read it).
 CREATE VIEW EventsSensorDataQH AS SELECT Events.EventID, Events.EventMasterID, Events.EventTime,
-  Events.TriggerMethodID, Events.Summary, Events.StaticDir, EventsSensorData.Tilt_X,
+  Events.TriggerMethodID, Events.TriggerNumber, Events.Summary, Events.StaticDir, EventsSensorData.Tilt_X,
   EventsSensorData.Tilt_Y, EventsSensorData.Tilt_Z, EventsSensorData.Temperature1,
   EventsSensorData.Temperature2, EventsSensorData.Pressure, EventsSensorData.Humidity,
   EventsSensorData.Light
