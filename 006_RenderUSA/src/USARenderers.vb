@@ -851,7 +851,7 @@ Public Class USARenderers
 
         ' The icon is read from Images\airport.png under the data directory. A missing file makes
         ' the Bitmap constructor throw, and GDI+ keeps the file locked while the Bitmap lives.
-        Dim AirportBitmap As New Drawing.Bitmap((mDataDirectory & "\Images\airport.png").Replace("\"c, IO.Path.DirectorySeparatorChar))
+        Dim AirportBitmap As Drawing.Bitmap = ImagesBitmap("airport.png")
 
         Dim SymRend As New MapSuite.SymbolRenderer(New MapSuite.PointSymbol(AirportBitmap))
         s1.SymbolRenderers.Add(SymRend)
@@ -2020,7 +2020,7 @@ Public Class USARenderers
         ' Setup icon for highways
         Dim hwyTextSymbols As New MapSuite.TextSymbolCollection
         hwyTextSymbols.Add(New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 7, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.White), 0, -6))
-        Dim HighwayIcon As New MapSuite.IconRenderer("fename", hwyTextSymbols, New Drawing.Bitmap((mDataDirectory & "\Images\Interstate_ThinOutline_2.gif").Replace("\"c, IO.Path.DirectorySeparatorChar)))
+        Dim HighwayIcon As New MapSuite.IconRenderer("fename", hwyTextSymbols, ImagesBitmap("Interstate_ThinOutline_2.gif"))
         Return HighwayIcon
     End Function
 
@@ -2038,25 +2038,25 @@ Public Class USARenderers
         TextSymbols.Add(New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.Black), 1, -5))
         TextSymbols.Add(New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.White), 0, -6))
 
-        Dim IconValue1000 As New MapSuite.IconValueRenderer.IconValue("I", New Drawing.Bitmap((mDataDirectory & "\Images\Interstate_ThinOutline_1.gif").Replace("\"c, IO.Path.DirectorySeparatorChar)), TextSymbols)
+        Dim IconValue1000 As New MapSuite.IconValueRenderer.IconValue("I", ImagesBitmap("Interstate_ThinOutline_1.gif"), TextSymbols)
         IconValue1000.TextFieldValueStringLengthMin = 1
         IconValue1000.TextFieldValueStringLengthMax = 2
-        Dim IconValue100 As New MapSuite.IconValueRenderer.IconValue("I", New Drawing.Bitmap((mDataDirectory & "\Images\Interstate_ThinOutline_2.gif").Replace("\"c, IO.Path.DirectorySeparatorChar)), TextSymbols)
+        Dim IconValue100 As New MapSuite.IconValueRenderer.IconValue("I", ImagesBitmap("Interstate_ThinOutline_2.gif"), TextSymbols)
         IconValue100.TextFieldValueStringLengthMin = 3
         IconValue100.TextFieldValueStringLengthMax = 4
-        Dim IconState0 As New MapSuite.IconValueRenderer.IconValue("S", New Drawing.Bitmap((mDataDirectory & "\Images\state-oval.gif").Replace("\"c, IO.Path.DirectorySeparatorChar)), New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.Black), 0, -7))
+        Dim IconState0 As New MapSuite.IconValueRenderer.IconValue("S", ImagesBitmap("state-oval.gif"), New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.Black), 0, -7))
         IconState0.TextFieldValueStringLengthMin = 1
         IconState0.TextFieldValueStringLengthMax = 2
-        Dim IconState1 As New MapSuite.IconValueRenderer.IconValue("S", New Drawing.Bitmap((mDataDirectory & "\Images\state-oval-2.gif").Replace("\"c, IO.Path.DirectorySeparatorChar)), New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.Black), 0, -7))
+        Dim IconState1 As New MapSuite.IconValueRenderer.IconValue("S", ImagesBitmap("state-oval-2.gif"), New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.Black), 0, -7))
         IconState1.TextFieldValueStringLengthMin = 3
         IconState1.TextFieldValueStringLengthMax = 5
-        Dim IconUSA0 As New MapSuite.IconValueRenderer.IconValue("U", New Drawing.Bitmap((mDataDirectory & "\Images\ushwy-1.gif").Replace("\"c, IO.Path.DirectorySeparatorChar)), New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.Black), 0, -7))
+        Dim IconUSA0 As New MapSuite.IconValueRenderer.IconValue("U", ImagesBitmap("ushwy-1.gif"), New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.Black), 0, -7))
         IconUSA0.TextFieldValueStringLengthMin = 1
         IconUSA0.TextFieldValueStringLengthMax = 2
-        Dim IconUSA1 As New MapSuite.IconValueRenderer.IconValue("U", New Drawing.Bitmap((mDataDirectory & "\Images\ushwy-2.gif").Replace("\"c, IO.Path.DirectorySeparatorChar)), New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.Black), 0, -7))
+        Dim IconUSA1 As New MapSuite.IconValueRenderer.IconValue("U", ImagesBitmap("ushwy-2.gif"), New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.Black), 0, -7))
         IconUSA1.TextFieldValueStringLengthMin = 3
         IconUSA1.TextFieldValueStringLengthMax = 3
-        Dim IconUSA10 As New MapSuite.IconValueRenderer.IconValue("U", New Drawing.Bitmap((mDataDirectory & "\Images\ushwy-3.gif").Replace("\"c, IO.Path.DirectorySeparatorChar)), New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.Black), 0, -7))
+        Dim IconUSA10 As New MapSuite.IconValueRenderer.IconValue("U", ImagesBitmap("ushwy-3.gif"), New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 8, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.Black), 0, -7))
         IconUSA10.TextFieldValueStringLengthMin = 4
         IconUSA10.TextFieldValueStringLengthMax = 5
 
@@ -2083,10 +2083,10 @@ Public Class USARenderers
         TextSymbols.Add(New MapSuite.TextSymbol(New System.Drawing.Font("Arial", 7, Drawing.FontStyle.Bold), New System.Drawing.SolidBrush(Drawing.Color.White), 0, -5))
 
         ' Interstate entries only: 1–2 characters use the _1 bitmap and 3–4 characters use _2.
-        Dim IconValue1000 As New MapSuite.IconValueRenderer.IconValue("Interstate", New Drawing.Bitmap((mDataDirectory & "\Images\Small_Interstate_ThinOutline_1.gif").Replace("\"c, IO.Path.DirectorySeparatorChar)), TextSymbols)
+        Dim IconValue1000 As New MapSuite.IconValueRenderer.IconValue("Interstate", ImagesBitmap("Small_Interstate_ThinOutline_1.gif"), TextSymbols)
         IconValue1000.TextFieldValueStringLengthMin = 1
         IconValue1000.TextFieldValueStringLengthMax = 2
-        Dim IconValue100 As New MapSuite.IconValueRenderer.IconValue("Interstate", New Drawing.Bitmap((mDataDirectory & "\Images\Small_Interstate_ThinOutline_2.gif").Replace("\"c, IO.Path.DirectorySeparatorChar)), TextSymbols)
+        Dim IconValue100 As New MapSuite.IconValueRenderer.IconValue("Interstate", ImagesBitmap("Small_Interstate_ThinOutline_2.gif"), TextSymbols)
         IconValue100.TextFieldValueStringLengthMin = 3
         IconValue100.TextFieldValueStringLengthMax = 4
 
@@ -2099,5 +2099,13 @@ Public Class USARenderers
     End Function
 
 #End Region
+
+    ''' <summary>
+    ''' A bitmap of Images\ under the data directory. GDI+ opens the file itself, past
+    ''' MONO_IOMAP, so the path takes the platform's separator.
+    ''' </summary>
+    Private Function ImagesBitmap(ByVal Name As String) As Drawing.Bitmap
+        Return New Drawing.Bitmap((mDataDirectory & "\Images\" & Name).Replace("\"c, IO.Path.DirectorySeparatorChar))
+    End Function
 
 End Class
