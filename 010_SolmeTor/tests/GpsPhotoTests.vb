@@ -11,7 +11,7 @@ Partial Public Class SolmeTorTests
         Return If(P IsNot Nothing, P.GetValue(F), F.GetType.GetField(Name, AnyMember).GetValue(F))
     End Function
 
-    Private Shared Sub ClickTool(F As frmGPSmap, Button As String)
+    Private Shared Sub ClickTool(F As Form, Button As String)
         F.GetType.GetMethod("ToolBar1_ButtonClick", AnyMember).Invoke(F, {Nothing, New ToolBarButtonClickEventArgs(Member(F, Button))})
     End Sub
 

@@ -173,7 +173,7 @@ Partial Public Class SolmeTorTests
             Dim Grid = Find(Of Janus.Windows.GridEX.GridEX)(Table, "GridEX1")
             Grid.Row = Enumerable.Range(0, Grid.RowCount).First(Function(I) Grid.GetRow(I).Cells("EventMasterID").Value = T.Vib)
             Pump(Function() Member(Table, "PSDstatus") = 3)
-            Table.GetType.GetMethod("Graph_VibSum_MouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Table.GetType.GetMethod("Graph_VibSum_MouseClick", AnyMember).
                 Invoke(Table, {Nothing, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
             Dim F As frmSummaryPSD = Table.OwnedForms.OfType(Of frmSummaryPSD).Single
             Pump(Function() Member(F, "FormIsLoaded"))
@@ -185,8 +185,7 @@ Partial Public Class SolmeTorTests
                                                 D.Controls.OfType(Of Button).First(Function(B) B.Text = "Save").PerformClick()
                                             Next
                                         End Sub
-                F.GetType.GetMethod("ToolBar1_ButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                    Invoke(F, {Nothing, New ToolBarButtonClickEventArgs(Member(F, "TB_Export"))})
+                ClickTool(F, "TB_Export")
             End Using
             Table.Close()
             Assert.Equal("Generated From: " & T.DB.DBName, File.ReadAllLines(T.Dir & "psd.csv")(1))
@@ -216,7 +215,7 @@ Partial Public Class SolmeTorTests
             F.Show()
             Try
                 Pump(Function() Member(F, "FormIsLoaded"))
-                F.GetType.GetMethod("LoadTopLevel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {T.Vib})
+                F.GetType.GetMethod("LoadTopLevel", AnyMember).Invoke(F, {T.Vib})
                 DirectCast(Member(F, "Mnu_Tool_PhotoOverlay"), MenuItem).PerformClick()
             Finally
                 Environment.CurrentDirectory = Here
@@ -236,7 +235,7 @@ Partial Public Class SolmeTorTests
                 F.Show()
                 Dim Shown = Stopwatch.StartNew
                 Pump(Function() Shown.ElapsedMilliseconds > 500) ' painted on the screen it is copied from
-                F.GetType.GetMethod("GetFormImage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, Nothing)
+                F.GetType.GetMethod("GetFormImage", AnyMember).Invoke(F, Nothing)
                 Dim Pages = Preview(F, "pd")
                 Assert.Single(Pages)
                 Assert.InRange(Ink(Pages(0), 100, 300), 0.01, 0.5) ' the form's text on its light face

@@ -314,7 +314,7 @@ Public Class SolmeTorTests
         G.Clear(Color.White)
         G.TranslateTransform(50, 50)
         Dim Args As New Printing.PrintPageEventArgs(G, New Rectangle(50, 50, 750, 975), New Rectangle(0, 0, 850, 1100), Nothing)
-        F.GetType.GetMethod("PrintDoc_PrintPage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F, {Nothing, Args})
+        F.GetType.GetMethod("PrintDoc_PrintPage", AnyMember).Invoke(F, {Nothing, Args})
         Assert.False(Args.HasMorePages)
 
         ' Ink (the grey frame aside) in the caption's place right of the logo, among the map's points
