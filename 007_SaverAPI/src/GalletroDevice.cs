@@ -736,22 +736,27 @@ namespace SaverAPI
                         {
                             // Waits at most one second for the shared USB mutex before the
                             // exchange.
-                            myDLL.SaverDeviceMessageExchange(usbPnPDevID, msgToSend, ref response);
-
-                            // Only a non-empty reply is queued. The RX queue holds at most 5
-                            // buffers, so Add blocks this thread while 5 unread replies are
-                            // waiting.
-                            if (response.Length > 0)
+                            try
                             {
-                                usbMsgQueueRX.Add(response.buffer);
-                                SetLastError(SaverError.OK); // just indicating that we didn't have any USB driver errors
-                            }
-                            else
-                            {
-                                SetLastError(SaverError.DriverError);
-                            }
+                                myDLL.SaverDeviceMessageExchange(usbPnPDevID, msgToSend, ref response);
 
-                            usbMutex.ReleaseMutex();
+                                // Only a non-empty reply is queued. The RX queue holds at most 5
+                                // buffers, so Add blocks this thread while 5 unread replies are
+                                // waiting.
+                                if (response != null && response.Length > 0)
+                                {
+                                    usbMsgQueueRX.Add(response.buffer);
+                                    SetLastError(SaverError.OK); // just indicating that we didn't have any USB driver errors
+                                }
+                                else
+                                {
+                                    SetLastError(SaverError.DriverError);
+                                }
+                            }
+                            finally
+                            {
+                                usbMutex.ReleaseMutex();
+                            }
 
                         }
                         else
@@ -1298,7 +1303,7 @@ namespace SaverAPI
         /// <summary>
         /// Turns the JSON part of a reply into the packet object. When trailing binary bytes are
         /// present, it decodes them by the block size the reply announces in EvtInfo.szBlk. A size
-        /// of 6 yields acceleration samples and a size of 128 yields event headers. Any other size,
+        /// of 6 yields acceleration samples and a size of 128 or 58 yields event headers. Any other size,
         /// or a binary length that is not a whole number of blocks, leaves the binary unused. Any
         /// exception, including a null result from empty JSON, is recorded as OperationFailed and
         /// returns null.
@@ -1336,7 +1341,8 @@ namespace SaverAPI
                                 info.SaverAT.EvtInfo.Events[0].Data = fullData;
                             }
                         }
-                        else if (info.SaverAT.EvtInfo.szBlk == SaverEventHeader.SaverAM_BlockSize)
+                        else if (info.SaverAT.EvtInfo.szBlk == SaverEventHeader.SaverAM_BlockSize ||
+                                 info.SaverAT.EvtInfo.szBlk == SaverEventHeader.SaverAL_BlockSize)
                         {                            
                             IList<SaverEventHeader> fullData = new List<SaverEventHeader>();
                             int binLen = binary.Length;
@@ -1783,7 +1789,7 @@ namespace SaverAPI
             public int? Count { get; set; }
             /// <summary>
             /// Size in bytes of each block in the binary part. ParseSaverReplyMessage decodes only
-            /// 6 and 128.
+            /// 6, 128 and 58.
             /// </summary>
             public int? szBlk { get; set; }
             public SaverBinaryAttachmentDescription AttachDesc { get; set; }
