@@ -904,7 +904,7 @@ namespace SaverAPI
 
                     // A block reply that carries no data adds nothing, but the loop carries on to
                     // the next offset.
-                    if (result.SaverAT.Attach.Data != null)
+                    if (result.SaverAT.Attach != null && result.SaverAT.Attach.Data != null)
                     {
                         if (attachFull.Data == null)
                         {
@@ -1009,6 +1009,16 @@ namespace SaverAPI
                 if (eventID == -1 && Count == -1)
                 {
                     SaverStatus status = this.GetStatus();
+
+                    if (status == null)
+                    {
+                        if (GetLastError().errorCode == SaverError.OK)
+                        {
+                            SetLastError(SaverError.InternalError);
+                        }
+
+                        return null;
+                    }
 
                     Count = (status.TimerEventCount == null ? 0 : (int)(status.TimerEventCount));
                     // With no explicit range, the read starts at the oldest stored event, e.g.
@@ -1405,6 +1415,7 @@ namespace SaverAPI
                                     // A failed timer read gives an empty array so the result is
                                     // still built.
                                     timerEvtArray = new SaverEventData[0];
+                                    SetLastError(SaverError.OK);
                                 }
 
                                 signalEvtList = new List<SaverEventData>();
@@ -1652,6 +1663,7 @@ namespace SaverAPI
                                                         if (timerEvtArray == null || this.GetLastError().errorCode != SaverError.OK)
                                                         {
                                                             timerEvtArray = new SaverEventData[0];
+                                                            SetLastError(SaverError.OK);
                                                         }
 
                                                         if (bgw.CancellationPending == false)
