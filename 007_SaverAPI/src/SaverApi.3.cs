@@ -271,6 +271,7 @@ namespace SaverAPI {
                     }
                 } else {
                     repeat = false;
+                    reply = null;
                     // Keep an error already set, such as by deserialization, instead of
                     // overwriting it with Timeout.
                     if (GetLastError().errorCode == SaverError.OK) SetLastError(SaverError.Timeout);
