@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Globalization;
 
 namespace UDataClass
 {
@@ -1714,12 +1715,12 @@ namespace UDataClass
 
         private static string iE5(float value)
         {
-            return value.ToString("E5").PadLeft(13, ' ');
+            return value.ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
         }
 
         private static string iE12(double value)
         {
-            return value.ToString("E12").PadLeft(20, ' ');
+            return value.ToString("E12", CultureInfo.InvariantCulture).PadLeft(20, ' ');
         }
 
         private static void iWriteUffLines(BinaryWriter w, int arrlength, int perLine, Func<int, string> formatSample)
@@ -1909,9 +1910,9 @@ namespace UDataClass
             line = uff58header.L7OrdinateDataType.ToString().PadLeft(10, ' ')
                 + count.ToString().PadLeft(10, ' ')
                 + uff58header.L7AbscissaSpacing.ToString().PadLeft(10, ' ')
-                + uff58header.L7AbscissaMin.ToString("E5").PadLeft(13, ' ')
-                + uff58header.L7AbscissaIncrement.ToString("E5").PadLeft(13, ' ')
-                + uff58header.L7ZaxisValue.ToString("E5").PadLeft(13, ' ');
+                + uff58header.L7AbscissaMin.ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ')
+                + uff58header.L7AbscissaIncrement.ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ')
+                + uff58header.L7ZaxisValue.ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
             writer.Write(line.ToCharArray());
             writer.Write(LineEnd);
 
@@ -1996,9 +1997,9 @@ namespace UDataClass
             uff58header.L7OrdinateDataType = Convert.ToInt32(line.Substring(0, 10).Trim());
             uff58header.L7NumberOfDataPairs = Convert.ToInt32(line.Substring(10, 10).Trim());
             uff58header.L7AbscissaSpacing = Convert.ToInt32(line.Substring(20, 10).Trim());
-            uff58header.L7AbscissaMin = Convert.ToSingle(line.Substring(30, 13).Trim());
-            uff58header.L7AbscissaIncrement = Convert.ToSingle(line.Substring(43, 13).Trim());
-            uff58header.L7ZaxisValue = Convert.ToSingle(line.Substring(56, 13).Trim());
+            uff58header.L7AbscissaMin = Convert.ToSingle(line.Substring(30, 13).Trim(), CultureInfo.InvariantCulture);
+            uff58header.L7AbscissaIncrement = Convert.ToSingle(line.Substring(43, 13).Trim(), CultureInfo.InvariantCulture);
+            uff58header.L7ZaxisValue = Convert.ToSingle(line.Substring(56, 13).Trim(), CultureInfo.InvariantCulture);
 
             line = reader.ReadLine();
             uff58header.L8XSpecificDataType = Convert.ToInt32(line.Substring(0, 10).Trim());
@@ -2102,7 +2103,7 @@ namespace UDataClass
                         line = reader.ReadLine();
                         for (int k = 0; k < onLine; k++)
                         {
-                            ry.SetValue(Convert.ToSingle(line.Substring(k * 13, 13)), i + k);
+                            ry.SetValue(Convert.ToSingle(line.Substring(k * 13, 13), CultureInfo.InvariantCulture), i + k);
                         }
                     }
                 }
@@ -2114,7 +2115,33 @@ namespace UDataClass
                         line = reader.ReadLine();
                         for (int k = 0; k < onLine; k++)
                         {
-                            ry.SetValue(Convert.ToDouble(line.Substring(k * 20, 20)), i + k);
+                            ry.SetValue(Convert.ToDouble(line.Substring(k * 20, 20), CultureInfo.InvariantCulture), i + k);
+                        }
+                    }
+                }
+                if (uff58header.L7OrdinateDataType == 5)
+                {
+                    for (int i = 0; i < count; i += 3)
+                    {
+                        int onLine = Math.Min(3, count - i);
+                        line = reader.ReadLine();
+                        for (int k = 0; k < onLine; k++)
+                        {
+                            ry.SetValue(Convert.ToSingle(line.Substring(k * 26, 13), CultureInfo.InvariantCulture), i + k);
+                            iy.SetValue(Convert.ToSingle(line.Substring(k * 26 + 13, 13), CultureInfo.InvariantCulture), i + k);
+                        }
+                    }
+                }
+                if (uff58header.L7OrdinateDataType == 6)
+                {
+                    for (int i = 0; i < count; i += 2)
+                    {
+                        int onLine = Math.Min(2, count - i);
+                        line = reader.ReadLine();
+                        for (int k = 0; k < onLine; k++)
+                        {
+                            ry.SetValue(Convert.ToDouble(line.Substring(k * 40, 20), CultureInfo.InvariantCulture), i + k);
+                            iy.SetValue(Convert.ToDouble(line.Substring(k * 40 + 20, 20), CultureInfo.InvariantCulture), i + k);
                         }
                     }
                 }
@@ -2129,8 +2156,8 @@ namespace UDataClass
                         line = reader.ReadLine();
                         for (int k = 0; k < onLine; k++)
                         {
-                            x.SetValue(Convert.ToSingle(line.Substring(k * 26, 13)), i + k);
-                            ry.SetValue(Convert.ToSingle(line.Substring(k * 26 + 13, 13)), i + k);
+                            x.SetValue(Convert.ToSingle(line.Substring(k * 26, 13), CultureInfo.InvariantCulture), i + k);
+                            ry.SetValue(Convert.ToSingle(line.Substring(k * 26 + 13, 13), CultureInfo.InvariantCulture), i + k);
                         }
                     }
                 }
@@ -2142,9 +2169,33 @@ namespace UDataClass
                         line = reader.ReadLine();
                         for (int k = 0; k < onLine; k++)
                         {
-                            x.SetValue(Convert.ToSingle(line.Substring(k * 33, 13)), i + k);
-                            ry.SetValue(Convert.ToDouble(line.Substring(k * 33 + 13, 20)), i + k);
+                            x.SetValue(Convert.ToSingle(line.Substring(k * 33, 13), CultureInfo.InvariantCulture), i + k);
+                            ry.SetValue(Convert.ToDouble(line.Substring(k * 33 + 13, 20), CultureInfo.InvariantCulture), i + k);
                         }
+                    }
+                }
+                if (uff58header.L7OrdinateDataType == 5)
+                {
+                    for (int i = 0; i < count; i += 2)
+                    {
+                        int onLine = Math.Min(2, count - i);
+                        line = reader.ReadLine();
+                        for (int k = 0; k < onLine; k++)
+                        {
+                            x.SetValue(Convert.ToSingle(line.Substring(k * 39, 13), CultureInfo.InvariantCulture), i + k);
+                            ry.SetValue(Convert.ToSingle(line.Substring(k * 39 + 13, 13), CultureInfo.InvariantCulture), i + k);
+                            iy.SetValue(Convert.ToSingle(line.Substring(k * 39 + 26, 13), CultureInfo.InvariantCulture), i + k);
+                        }
+                    }
+                }
+                if (uff58header.L7OrdinateDataType == 6)
+                {
+                    for (int i = 0; i < count; i++)
+                    {
+                        line = reader.ReadLine();
+                        x.SetValue(Convert.ToSingle(line.Substring(0, 13), CultureInfo.InvariantCulture), i);
+                        ry.SetValue(Convert.ToDouble(line.Substring(13, 20), CultureInfo.InvariantCulture), i);
+                        iy.SetValue(Convert.ToDouble(line.Substring(33, 20), CultureInfo.InvariantCulture), i);
                     }
                 }
             }
