@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Globalization;
 
 namespace UDataClass
 {
@@ -1961,6 +1962,10 @@ namespace UDataClass
 
                 if (rdescriptor.DataGroupCnt <= iDescriptorGroupCount)
                 {
+                    for (i = 0; i < rdescriptor.DataGroupCnt; i++)
+                    {
+                        rdescriptor.iGroupMapExt[i] = (byte)((rdescriptor.GroupMap >> i) & 1);
+                    }
                     udfFilePos = 56;
                     fs.Seek(udfFilePos, SeekOrigin.Begin);
                     for (i = 0; i < rdescriptor.DataGroupCnt; i++)
@@ -2402,7 +2407,7 @@ namespace UDataClass
             }
             fs.Position = 8;
             groupCnt = r.ReadInt32();
-            if (groupCnt >= iDescriptorGroupCount)
+            if (groupCnt > iDescriptorGroupCount)
             {
                 if (groupCnt > fs.Length)
                 {
@@ -2745,9 +2750,11 @@ namespace UDataClass
                         }
                         if (first == 0)
                         {
-                            tempValue = (float)Vcasting(q.Y, lBound, blockOffset, Group[groupIndex].Header.YType);
+                            tempValue = (float)Vcasting(q.Y, Bndx, blockOffset, Group[groupIndex].Header.YType);
                             arrMax = tempValue;
                             arrMin = tempValue;
+                            maxIndex = Bndx;
+                            minIndex = Bndx;
                             first = 1;
                         }
                         MaxMin(q.Y, blockOffset, ref arrMax, ref arrMin, Bndx, Endx,
@@ -2769,9 +2776,11 @@ namespace UDataClass
                     {
                         Endx = uBound; //reset Endx
                     }
-                    tempValue = (float)Vcasting(Group[groupIndex].CH[chIndex].Y, lBound, blockOffset, Group[groupIndex].Header.YType);
+                    tempValue = (float)Vcasting(Group[groupIndex].CH[chIndex].Y, Bndx, blockOffset, Group[groupIndex].Header.YType);
                     arrMax = tempValue;
                     arrMin = tempValue;
+                    maxIndex = Bndx;
+                    minIndex = Bndx;
                     first = 1;
                     MaxMin(Group[groupIndex].CH[chIndex].Y, blockOffset, ref arrMax, ref arrMin, Bndx, Endx,
                         Group[groupIndex].Header.YType, ref maxIndex, ref minIndex);
@@ -3187,8 +3196,8 @@ namespace UDataClass
                         outputLine = "";
                         for (int j = 0; j < dataPairCnt; j++)
                         {
-                            outputLine += arrx[i + j].ToString("E5").PadLeft(13, ' ');
-                            outputLine += tempy[i + j].ToString("E5").PadLeft(13, ' ');
+                            outputLine += arrx[i + j].ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
+                            outputLine += tempy[i + j].ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
                         }
                         w.Write(outputLine.ToCharArray());
                         w.Write(EOL);
@@ -3209,7 +3218,7 @@ namespace UDataClass
                         outputLine = "";
                         for (int j = 0; j < dataPairCnt; j++)
                         {
-                            outputLine += tempy[i + j].ToString("E5").PadLeft(13, ' ');
+                            outputLine += tempy[i + j].ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
                         }
                         w.Write(outputLine.ToCharArray());
                         w.Write(EOL);
@@ -3236,8 +3245,8 @@ namespace UDataClass
                         outputLine = "";
                         for (int j = 0; j < dataPairCnt; j++)
                         {
-                            outputLine += arrx[i + j].ToString("E5").PadLeft(13, ' ');
-                            outputLine += tempy[i + j].ToString("E12").PadLeft(20, ' ');
+                            outputLine += arrx[i + j].ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
+                            outputLine += tempy[i + j].ToString("E12", CultureInfo.InvariantCulture).PadLeft(20, ' ');
                         }
                         w.Write(outputLine.ToCharArray());
                         w.Write(EOL);
@@ -3258,7 +3267,7 @@ namespace UDataClass
                         outputLine = "";
                         for (int j = 0; j < dataPairCnt; j++)
                         {
-                            outputLine += tempy[i + j].ToString("E12").PadLeft(20, ' ');
+                            outputLine += tempy[i + j].ToString("E12", CultureInfo.InvariantCulture).PadLeft(20, ' ');
                         }
                         w.Write(outputLine.ToCharArray());
                         w.Write(EOL);
@@ -3280,9 +3289,9 @@ namespace UDataClass
                         outputLine = "";
                         for (int j = 0; j < dataPairCnt; j++)
                         {
-                            outputLine += arrx[i + j].ToString("E5").PadLeft(13, ' ');
-                            outputLine += tempry[i + j].ToString("E5").PadLeft(13, ' ');
-                            outputLine += tempiy[i + j].ToString("E5").PadLeft(13, ' ');
+                            outputLine += arrx[i + j].ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
+                            outputLine += tempry[i + j].ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
+                            outputLine += tempiy[i + j].ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
                         }
                         w.Write(outputLine.ToCharArray());
                         w.Write(EOL);
@@ -3296,8 +3305,8 @@ namespace UDataClass
                         outputLine = "";
                         for (int j = 0; j < dataPairCnt; j++)
                         {
-                            outputLine += tempry[i + j].ToString("E5").PadLeft(13, ' ');
-                            outputLine += tempiy[i + j].ToString("E5").PadLeft(13, ' ');
+                            outputLine += tempry[i + j].ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
+                            outputLine += tempiy[i + j].ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
                         }
                         w.Write(outputLine.ToCharArray());
                         w.Write(EOL);
@@ -3315,9 +3324,9 @@ namespace UDataClass
                     for (int i = 0; i < arrlength; i ++)
                     {
                         outputLine = "";
-                        outputLine += arrx[i].ToString("E5").PadLeft(13, ' ');
-                        outputLine += tempry[i].ToString("E12").PadLeft(20, ' ');
-                        outputLine += tempiy[i].ToString("E12").PadLeft(20, ' ');
+                        outputLine += arrx[i].ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
+                        outputLine += tempry[i].ToString("E12", CultureInfo.InvariantCulture).PadLeft(20, ' ');
+                        outputLine += tempiy[i].ToString("E12", CultureInfo.InvariantCulture).PadLeft(20, ' ');
                         w.Write(outputLine.ToCharArray());
                         w.Write(EOL);
                     }
@@ -3337,8 +3346,8 @@ namespace UDataClass
                         outputLine = "";
                         for (int j = 0; j < dataPairCnt; j ++)
                         {
-                            outputLine += tempry[i+j].ToString("E12").PadLeft(20, ' ');
-                            outputLine += tempiy[i+j].ToString("E12").PadLeft(20, ' ');
+                            outputLine += tempry[i+j].ToString("E12", CultureInfo.InvariantCulture).PadLeft(20, ' ');
+                            outputLine += tempiy[i+j].ToString("E12", CultureInfo.InvariantCulture).PadLeft(20, ' ');
                         }
                         w.Write(outputLine.ToCharArray());
                         w.Write(EOL);
@@ -3446,9 +3455,9 @@ namespace UDataClass
             outputline = uff58header.L7OrdinateDataType.ToString().PadLeft(10, ' ');
             outputline += arrlength.ToString().PadLeft(10, ' ');
             outputline += uff58header.L7AbscissaSpacing.ToString().PadLeft(10, ' ');
-            outputline += uff58header.L7AbscissaMin.ToString("E5").PadLeft(13, ' ');
-            outputline += uff58header.L7AbscissaIncrement.ToString("E5").PadLeft(13, ' ');
-            outputline += uff58header.L7ZaxisValue.ToString("E5").PadLeft(13, ' ');
+            outputline += uff58header.L7AbscissaMin.ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
+            outputline += uff58header.L7AbscissaIncrement.ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
+            outputline += uff58header.L7ZaxisValue.ToString("E5", CultureInfo.InvariantCulture).PadLeft(13, ' ');
             w.Write(outputline.ToCharArray());
             w.Write(EOL);
             outputline = uff58header.L8XSpecificDataType.ToString().PadLeft(10, ' ');
@@ -3552,9 +3561,9 @@ namespace UDataClass
             uff58header.L7OrdinateDataType = Convert.ToInt32(inputLine.Substring(0, 10).Trim());
             uff58header.L7NumberOfDataPairs = Convert.ToInt32(inputLine.Substring(10, 10).Trim());
             uff58header.L7AbscissaSpacing = Convert.ToInt32(inputLine.Substring(20, 10).Trim());
-            uff58header.L7AbscissaMin = Convert.ToSingle(inputLine.Substring(30, 13).Trim());
-            uff58header.L7AbscissaIncrement = Convert.ToSingle(inputLine.Substring(43, 13).Trim());
-            uff58header.L7ZaxisValue = Convert.ToSingle(inputLine.Substring(56, 13).Trim());
+            uff58header.L7AbscissaMin = Convert.ToSingle(inputLine.Substring(30, 13).Trim(), CultureInfo.InvariantCulture);
+            uff58header.L7AbscissaIncrement = Convert.ToSingle(inputLine.Substring(43, 13).Trim(), CultureInfo.InvariantCulture);
+            uff58header.L7ZaxisValue = Convert.ToSingle(inputLine.Substring(56, 13).Trim(), CultureInfo.InvariantCulture);
             inputLine = r.ReadLine();
             uff58header.L8XSpecificDataType = Convert.ToInt32(inputLine.Substring(0, 10).Trim());
             uff58header.L8XLengthUnitsExponent = Convert.ToInt32(inputLine.Substring(10, 5).Trim());
@@ -3667,7 +3676,7 @@ namespace UDataClass
                         inputLine = r.ReadLine();
                         for (int j = 0; j < numOfLines; j ++)
                         {
-                            tempValue = Convert.ToSingle(inputLine.Substring(j * 13, 13));
+                            tempValue = Convert.ToSingle(inputLine.Substring(j * 13, 13), CultureInfo.InvariantCulture);
                             ry.SetValue(tempValue, i + j);
                         }
                     }
@@ -3680,8 +3689,38 @@ namespace UDataClass
                         inputLine = r.ReadLine();
                         for (int j = 0; j < numOfLines; j ++)
                         {
-                            tempValue = Convert.ToDouble(inputLine.Substring(j * 20, 20));
+                            tempValue = Convert.ToDouble(inputLine.Substring(j * 20, 20), CultureInfo.InvariantCulture);
                             ry.SetValue(tempValue, i + j);
+                        }
+                    }
+                }
+                if (uff58header.L7OrdinateDataType == (int)Uff58Header.DataType.BiOrdinateComplexSingle)
+                {
+                    for (i = 0; i < totalPair; i += pairPerLineComplex)
+                    {
+                        if (totalPair - i >= pairPerLineComplex) { numOfLines = pairPerLineComplex; } else { numOfLines = totalPair - i; }
+                        inputLine = r.ReadLine();
+                        for (int j = 0; j < numOfLines; j ++)
+                        {
+                            tempValue = Convert.ToSingle(inputLine.Substring(j * 26, 13), CultureInfo.InvariantCulture);
+                            ry.SetValue(tempValue, i + j);
+                            tempValue = Convert.ToSingle(inputLine.Substring(j * 26 + 13, 13), CultureInfo.InvariantCulture);
+                            iy.SetValue(tempValue, i + j);
+                        }
+                    }
+                }
+                if (uff58header.L7OrdinateDataType == (int)Uff58Header.DataType.BiOrdinateComplexDouble)
+                {
+                    for (i = 0; i < totalPair; i += pairPerLineComplexDouble)
+                    {
+                        if (totalPair - i >= pairPerLineComplexDouble) { numOfLines = pairPerLineComplexDouble; } else { numOfLines = totalPair - i; }
+                        inputLine = r.ReadLine();
+                        for (int j = 0; j < numOfLines; j ++)
+                        {
+                            tempValue = Convert.ToDouble(inputLine.Substring(j * 40, 20), CultureInfo.InvariantCulture);
+                            ry.SetValue(tempValue, i + j);
+                            tempValue = Convert.ToDouble(inputLine.Substring(j * 40 + 20, 20), CultureInfo.InvariantCulture);
+                            iy.SetValue(tempValue, i + j);
                         }
                     }
                 }
@@ -3696,9 +3735,9 @@ namespace UDataClass
                         inputLine = r.ReadLine();
                         for (int j = 0; j < numOfLines; j ++)
                         {
-                            tempValue = Convert.ToSingle(inputLine.Substring(j * 26, 13));
+                            tempValue = Convert.ToSingle(inputLine.Substring(j * 26, 13), CultureInfo.InvariantCulture);
                             x.SetValue(tempValue, i + j);
-                            tempValue = Convert.ToSingle(inputLine.Substring(j * 26 + 13, 13));
+                            tempValue = Convert.ToSingle(inputLine.Substring(j * 26 + 13, 13), CultureInfo.InvariantCulture);
                             ry.SetValue(tempValue, i + j);
                         }
                     }
@@ -3711,11 +3750,41 @@ namespace UDataClass
                         inputLine = r.ReadLine();
                         for (int j = 0; j < numOfLines; j ++)
                         {
-                            tempValue = Convert.ToSingle(inputLine.Substring(j * 33, 13));
+                            tempValue = Convert.ToSingle(inputLine.Substring(j * 33, 13), CultureInfo.InvariantCulture);
                             x.SetValue(tempValue, i + j);
-                            tempValue = Convert.ToDouble(inputLine.Substring(j * 33 + 13, 20));
+                            tempValue = Convert.ToDouble(inputLine.Substring(j * 33 + 13, 20), CultureInfo.InvariantCulture);
                             ry.SetValue(tempValue, i + j);
                         }
+                    }
+                }
+                if (uff58header.L7OrdinateDataType == (int)Uff58Header.DataType.BiOrdinateComplexSingle)
+                {
+                    for (i = 0; i < totalPair; i += pairPerLineComplexDouble)
+                    {
+                        if (totalPair - i >= pairPerLineComplexDouble) { numOfLines = pairPerLineComplexDouble; } else { numOfLines = totalPair - i; }
+                        inputLine = r.ReadLine();
+                        for (int j = 0; j < numOfLines; j ++)
+                        {
+                            tempValue = Convert.ToSingle(inputLine.Substring(j * 39, 13), CultureInfo.InvariantCulture);
+                            x.SetValue(tempValue, i + j);
+                            tempValue = Convert.ToSingle(inputLine.Substring(j * 39 + 13, 13), CultureInfo.InvariantCulture);
+                            ry.SetValue(tempValue, i + j);
+                            tempValue = Convert.ToSingle(inputLine.Substring(j * 39 + 26, 13), CultureInfo.InvariantCulture);
+                            iy.SetValue(tempValue, i + j);
+                        }
+                    }
+                }
+                if (uff58header.L7OrdinateDataType == (int)Uff58Header.DataType.BiOrdinateComplexDouble)
+                {
+                    for (i = 0; i < totalPair; i ++)
+                    {
+                        inputLine = r.ReadLine();
+                        tempValue = Convert.ToSingle(inputLine.Substring(0, 13), CultureInfo.InvariantCulture);
+                        x.SetValue(tempValue, i);
+                        tempValue = Convert.ToDouble(inputLine.Substring(13, 20), CultureInfo.InvariantCulture);
+                        ry.SetValue(tempValue, i);
+                        tempValue = Convert.ToDouble(inputLine.Substring(33, 20), CultureInfo.InvariantCulture);
+                        iy.SetValue(tempValue, i);
                     }
                 }
             }

@@ -1,6 +1,8 @@
 using System;
+using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Threading;
 using UDataClass;
 using Xunit;
 
@@ -98,6 +100,37 @@ public class UDataTests
     }
 
     [Fact]
+    public void ReadsTheGroupMapBack()
+    {
+        // 64 groups still fit the descriptor's bit map, so no extended map is written.
+        var ud = NewData();
+        ud.DataGroupCnt = 64;
+        ud.dimData(63, 63, false);
+        var ms = new MemoryStream();
+        ud.WriteDescriptorToFile(ms);
+        Assert.Equal(0, ud.WriteHeaderToFile(ms, 63));
+        var want = Enumerable.Range(0, 64).Select(i => (byte)(i == 63 ? 1 : 0));
+        var rd = new UData();
+        ms.Position = 0;
+        rd.getDescriptorfromFile(ms, out byte[] map);
+        Assert.Equal(want, map);
+        Assert.Equal(long.MinValue, rd.groupMapinFile(ms, out map));
+        Assert.Equal(want, map);
+    }
+
+    [Fact]
+    public void FindsTheMaxWithinARange()
+    {
+        var ud = NewData();
+        ud.Group[0].CH[0].Y = new double[] { 999, 5, 4, 3 };
+        int at;
+        Assert.Equal(5.0f, ud.MaxY(0, 0, 0, out at, 1, 3));
+        Assert.Equal(1, at);
+        Assert.Equal(353.0f, ud.MaxY(0, -1, 0, out at, 1, 3));
+        Assert.Equal(3, at);
+    }
+
+    [Fact]
     public void WritesAndReadsBlocks()
     {
         var ud = NewData(multiBlock: true);
@@ -175,6 +208,41 @@ public class UDataTests
         msc.Position = 0;
         rc.UFF58ReadData(msc);
         Assert.Equal(new[] { x, y, x }, new[] { rc.uffx, rc.uffry, rc.uffiy });
+    }
+
+    [Fact]
+    public void ReadsUff58TextOfBothComplexTypesInAnyCulture()
+    {
+        var x = new float[] { 1, 2, 4, 8, 16 };
+        var re = new double[] { -1.5, 2.25, 3, 4, 5 };
+        var im = new double[] { 0.5, -6, 7, 8.125, 9 };
+        var ud = new UData();
+        ud.uff58header.L7AbscissaMin = 0.5f;
+        ud.uff58header.L7AbscissaIncrement = 0.25f;
+        // Written on a comma-decimal machine and read elsewhere, and the other way round.
+        foreach (var (writeIn, readIn) in new[] { ("de-DE", ""), ("", "de-DE") })
+            foreach (var type in new[] { Uff58Header.DataType.BiOrdinateComplexSingle, Uff58Header.DataType.BiOrdinateComplexDouble })
+                foreach (var spacing in new[] { Uff58Header.AbscissaSpacingType.Even, Uff58Header.AbscissaSpacingType.Uneven })
+                {
+                    ud.uff58header.L7OrdinateDataType = (int)type;
+                    ud.uff58header.L7AbscissaSpacing = (int)spacing;
+                    var ms = new MemoryStream();
+                    var rd = new UData();
+                    var culture = Thread.CurrentThread.CurrentCulture;
+                    try
+                    {
+                        Thread.CurrentThread.CurrentCulture = new CultureInfo(writeIn);
+                        Assert.Equal(0, ud.UFF58WriteComplex(ms, x, re, im));
+                        Thread.CurrentThread.CurrentCulture = new CultureInfo(readIn);
+                        ms.Position = 0;
+                        Assert.Equal(0, rd.UFF58ReadData(ms));
+                    }
+                    finally { Thread.CurrentThread.CurrentCulture = culture; }
+                    Assert.Equal(re, rd.uffry.Cast<object>().Select(Convert.ToDouble));
+                    Assert.Equal(im, rd.uffiy.Cast<object>().Select(Convert.ToDouble));
+                    Assert.Equal(spacing == Uff58Header.AbscissaSpacingType.Even ? null : x, rd.uffx);
+                    Assert.Equal(new[] { 0.5f, 0.25f }, new[] { rd.uff58header.L7AbscissaMin, rd.uff58header.L7AbscissaIncrement });
+                }
     }
 
     [Fact]
