@@ -100,6 +100,7 @@ namespace JaldeTro
             {
                 // Both spans must be non-zero before the scale factor below divides by them; 3
                 // tells the caller nothing was drawn to the grid.
+                if (mode != 1) { cGraph.Dispose(); }
                 return 3;
             }
             iToLogScale();
@@ -133,7 +134,7 @@ namespace JaldeTro
                             // drawing to a zero-origin preview image.
                             cyposI = r1.Bottom - ((cyposR - sc.Ymin) * s);
                             yposT = plotB_off - (float)((cyposR - sc.Ymin) * s);
-                            cGraph.SetClip(r1);
+                            cGraph.SetClip(((mode != 1) && (BMType == 1)) ? new System.Drawing.RectangleF(0, 0, Chart.Width, Chart.Height) : r1);
                             // Only decade lines (1, 10, 100...) span the grid width wd. The 2..9
                             // lines are short ticks of GridTickL.
                             if (g2 == 1)
@@ -171,7 +172,7 @@ namespace JaldeTro
             // linear Yaxis
             if (LogYOn == 0)
             {
-                cGraph.SetClip(r1);
+                cGraph.SetClip(((mode != 1) && (BMType == 1)) ? new System.Drawing.RectangleF(0, 0, Chart.Width, Chart.Height) : r1);
                 System.Drawing.Pen pLine1 = new System.Drawing.Pen(Properties.Grid.Color, (float)Properties.Grid.Width);
                 // Lines step out from GridYref in both directions, so the grid lines up with the
                 // reference level and not with Ymin. GridYperDiv must be positive for both loops
@@ -271,6 +272,7 @@ namespace JaldeTro
             sfmt.Dispose();
             bTxt.Dispose();
             pLine.Dispose();
+            if (mode != 1) { cGraph.Dispose(); }
             return 0L;
         }
 
