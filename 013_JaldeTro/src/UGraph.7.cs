@@ -221,7 +221,7 @@ public partial class UGraph{
                 iG = Graphics.FromImage(Chart);
                 sy = (long)Rect.Bottom; //yoffset
             }
-            iG.SetClip(Rect);
+            iG.SetClip((mode != 1 && BMType == 1) ? new RectangleF(0, 0, Chart.Width, Chart.Height) : Rect);
             Pen symbolpen = new Pen(trace.Series[seriesN].Color, trace.SymbolWidth);
             symbolpen.DashStyle = DashStyle.Solid;
             switch (trace.Series[seriesN].SymbolStyle)
@@ -720,7 +720,7 @@ public partial class UGraph{
 
             Pen tracepen = new Pen(marker.Color, marker.Width); 
             tracepen.DashStyle = marker.LineStyle;
-            iG.SetClip(Rect1);
+            iG.SetClip(new RectangleF(0, 0, g.Width, g.Height));
             // Marker type 0 draws both hairs, 1 only the horizontal and 2 only the vertical. Any
             // other value is reset to 0, which changes the shared marker setting.
             if ((marker.Type > 2) || (marker.Type < 0)) marker.Type = 0;
@@ -847,7 +847,7 @@ public partial class UGraph{
 
             Pen tracepen = new Pen(marker.Color, marker.Width); 
             tracepen.DashStyle = marker.LineStyle;
-            iG.SetClip(Rect1);
+            iG.SetClip((mode != 1 && BMType == 1) ? new RectangleF(0, 0, Rect1.Width, Rect1.Height) : Rect1);
             if ((marker.Type > 2) || (marker.Type < 0)) marker.Type = 0;
             if ((marker.Type == 2)|| (marker.Type == 0))
             {
