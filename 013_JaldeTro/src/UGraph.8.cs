@@ -907,9 +907,10 @@ namespace JaldeTro
 
 			// The clip keeps corners outside the plot area from drawing into the margins. It is
 			// reset at the end, so a Graphics supplied by the caller in mode 1 is left unclipped.
-			tempGraphics.SetClip(r);
+			tempGraphics.SetClip((mode != 1 && BMType == 1) ? new RectangleF(0, 0, r.Width, r.Height) : r);
 
 			Pen pen = new Pen(lineColor, lineWidth);
+			pen.DashStyle = lineStyle;
 			// Values are truncated to whole pixels, so a rectangle narrower than one pixel would
 			// collapse to zero; the checks below force at least one pixel on each side.
 			Rectangle drawRectangle = new Rectangle((int)xy[0].X, (int)xy[0].Y, (int)(xy[1].X - xy[0].X), (int)(xy[1].Y - xy[0].Y));
