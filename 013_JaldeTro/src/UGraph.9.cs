@@ -315,7 +315,8 @@ namespace JaldeTro
 
 			// The clip keeps curves and fills inside the plot area. It is reset at the end so
 			// later drawing on the same surface is not clipped.
-			G.SetClip(Rect);
+			if (mode!=1 && BMType==1) G.SetClip(new RectangleF(0,0,Rect.Width,Rect.Height));
+			else G.SetClip(Rect);
 
 			Pen pen = new Pen(lineColor,lineWidth);
 			pen.DashStyle=lineStyle;
@@ -371,6 +372,7 @@ namespace JaldeTro
 			pen.Dispose();
 
 			G.ResetClip();
+			if (mode!=1) G.Dispose();
 
 
 		}
