@@ -723,6 +723,7 @@ namespace JaldeTro
             sc = gs;
             if (!iScaleCheck())
             {
+                if (mode != BMP.Graph) GMod.Dispose();
                 return 3;
             }
 
@@ -757,7 +758,7 @@ namespace JaldeTro
                         {
                             yb = (xval - sc.Xmin) * Ks + rectMargin.Left;
                             right = (xval - sc.Xmin) * Ks + left;
-                            GMod.SetClip(rectMargin);
+                            GMod.SetClip(new RectangleF(left, bottom - rectMargin.Height, rectMargin.Width, rectMargin.Height));
                             GMod.DrawLine(gridPen, right, bottom - height, right, bottom);
                             GMod.ResetClip();
                             if (KeyOn > 0)
@@ -801,7 +802,7 @@ namespace JaldeTro
 
             if (LogXOn == 0)
             {
-                GMod.SetClip(rectMargin);
+                GMod.SetClip(new RectangleF(left, bottom - rectMargin.Height, rectMargin.Width, rectMargin.Height));
                 // Linear grid lines start at GridXStart and step outward in both directions, so
                 // lines line up with GridXStart rather than with Xmin. The clip set above hides
                 // lines that fall outside the plot.
@@ -917,6 +918,7 @@ namespace JaldeTro
             gridPen.Dispose();
             fontBrush.Dispose();
             outline.Dispose();
+            if (mode != BMP.Graph) GMod.Dispose();
 
             return 0;
         }
