@@ -223,7 +223,10 @@ namespace JaldeTro
             // Return here only after the saved plot area has been refreshed, so turning cursors
             // off still clears the old ones on the next call.
             if (cursorOnOff != 1)
+            {
+                gfx.Dispose();
                 return (0);
+            }
 
             Int64 ccode = 0;
             // Each X gets its own vertical cursor at y 0. Only the code from the last iDrawCursor
@@ -232,6 +235,7 @@ namespace JaldeTro
             {
                 ccode = iDrawCursor(0, gfx, rect, X2[i], cursor_y);
             }
+            gfx.Dispose();
 
             return (ccode);
         } //end of iPlotCursorM

@@ -134,9 +134,15 @@ namespace JaldeTro
 					}
 				}
 			}
+			// With BMType 1 the bitmap is the plot area from 0,0, so the clip is the whole bitmap.
+			RectangleF clipRect = (mode != 1 && BMType == 1) ? new RectangleF(0, 0, Chart.Width, Chart.Height) : rectInner;
 			this.sc = gs;
 			if (!iScaleCheck())
 			{
+				if (graphics != g)
+				{
+					graphics.Dispose();
+				}
 				return 3L;
 			}
 			iToLogScale();
@@ -159,7 +165,7 @@ namespace JaldeTro
 							{
 								float labelY = rectInner.Bottom - (logValue - this.sc.Ymin) * yScale;
 								float y = bottom - (logValue - this.sc.Ymin) * yScale;
-								graphics.SetClip(rectInner);
+								graphics.SetClip(clipRect);
 								if (j == 1)
 								{
 									graphics.DrawLine(pen2, (float)left, y, (float)(left + pgridtl), y);
@@ -190,7 +196,7 @@ namespace JaldeTro
 				}
 				if (LogYOn == 0)
 				{
-					graphics.SetClip(rectInner);
+					graphics.SetClip(clipRect);
 					Pen pen3 = new Pen(GProperties.Grid.Color, (float)GProperties.Grid.Width);
 					for (double yUp = GridYref; yUp <= this.sc.Ymax; yUp += GProperties.GridYperDiv)
 					{
@@ -280,7 +286,7 @@ namespace JaldeTro
 							{
 								float labelY = rectInner.Bottom - (logValue - this.sc.Ymin) * yScale;
 								float y = bottom - (logValue - this.sc.Ymin) * yScale;
-								graphics.SetClip(rectInner);
+								graphics.SetClip(clipRect);
 								if (k == 1)
 								{
 									graphics.DrawLine(pen4, (float)left, y, (float)(left - pgridtl), y);
@@ -311,7 +317,7 @@ namespace JaldeTro
 				}
 				if (LogYOn == 0)
 				{
-					graphics.SetClip(rectInner);
+					graphics.SetClip(clipRect);
 					Pen pen5 = new Pen(GProperties.Grid.Color, (float)GProperties.Grid.Width);
 					for (double yUp = GridYref; yUp <= this.sc.Ymax; yUp += GProperties.GridYperDiv)
 					{
@@ -390,6 +396,10 @@ namespace JaldeTro
 			if (mode == 1)
 			{
 				PlotRectangleF(g, rectInner);
+			}
+			if (graphics != g)
+			{
+				graphics.Dispose();
 			}
 			stringFormat.Dispose();
 			brush.Dispose();
@@ -504,6 +514,10 @@ namespace JaldeTro
 			}
 			location.Y = (rect.Top + Margin.Top + rect.Bottom - Margin.Bottom) / 2f;
 			graphics.DrawString(GProperties.YKey, textFont, brush, location, stringFormat);
+			if (graphics != g)
+			{
+				graphics.Dispose();
+			}
 			stringFormat.Dispose();
 			brush.Dispose();
 			pen.Dispose();
@@ -705,7 +719,7 @@ namespace JaldeTro
 			{
 				if (isOctave)
 				{
-					cursorX[i] = cursorX[i - 1] * (2f * cursorSpacing);
+					cursorX[i] = cursorX[i - 1] * (float)Math.Pow(2.0, cursorSpacing);
 				}
 				else
 				{
@@ -814,6 +828,7 @@ namespace JaldeTro
 			Vcursor = OChart.Clone(Vrect, pixelFormat);
 			if (cursorOnOff != 1)
 			{
+				graphics.Dispose();
 				return 0L;
 			}
 			long result = 0L;
@@ -821,6 +836,7 @@ namespace JaldeTro
 			{
 				result = iDrawCursor(0, graphics, rect, xs[m], ys[m]);
 			}
+			graphics.Dispose();
 			return result;
 		}
 	}

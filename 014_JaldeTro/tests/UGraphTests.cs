@@ -284,4 +284,17 @@ public class UGraphTests
         });
         Assert.Equal(zone > 3 ? 0 : zone, ug.overlay.Zone);
     }
+
+    [Fact]
+    public void OctaveCursorsStepByPowersOfTwo()
+    {
+        var ug = new UGraph { CursorOnOff = 1, cursorIndex = 2 };
+        ug.cursor.LineStyle = DashStyle.Solid;
+        OnBitmap(g => ug.PlotBackGround(1, g, Rect, 0), b =>
+        {
+            ug.PlotCursorMX(b, Rect, 1f, 11, Scale(0, 10, 0, 10), 3, 0.5f, true); // half octaves from X 2: 2.83 and 4
+            Assert.Equal(Color.Gray.ToArgb(), Argb(b, 196, 200));
+            Assert.Equal(Color.Gray.ToArgb(), Argb(b, 292, 200));
+        });
+    }
 }
