@@ -270,9 +270,13 @@ namespace JaldeTro {
 				else
 					h = Properties.GridTickL ;
 			}
+			// With BMType 1 the bitmap is the plot area from 0,0, so the clip is the whole bitmap.
+			RectangleF rclip = (mode != 1 && BMType == 1) ? new RectangleF(0, 0, Chart.Width, Chart.Height) : rplot;
 			sc = gs ;
-			if (!iScaleCheck())
+			if (!iScaleCheck()) {
+				if (mode != 1) gr.Dispose();
 				return 3 ;
+			}
 			iToLogScale();
 			scrnx = (float)rplot.Width/(sc.Xmax-sc.Xmin);
 			PointF pt = new PointF(0f,0f);
@@ -292,7 +296,7 @@ namespace JaldeTro {
 							// xline from xorg, the origin of the drawing surface.
 							scrny = (fy-sc.Xmin)*scrnx+rplot.Left;
 							xline = (fy-sc.Xmin)*scrnx+xorg;
-							gr.SetClip(rplot);
+							gr.SetClip(rclip);
 							gr.DrawLine(gridPen,xline,(float)(lower-h),xline,(float)lower);
 							gr.ResetClip();
 							if(KeyOn>0) {
@@ -326,7 +330,7 @@ namespace JaldeTro {
 			}
 			if(LogXOn==0)
 			{
-				gr.SetClip(rplot);
+				gr.SetClip(rclip);
 				// Lines run out from GridXStart in both directions, so GridXStart itself is drawn
 				// twice. GridXperDiv must be positive; with zero or less one of the loops never
 				// ends.
@@ -399,6 +403,7 @@ namespace JaldeTro {
 			gridPen.Dispose();
 			sBrush.Dispose();
 			txtPen.Dispose();
+			if (mode != 1) gr.Dispose();
 			return 0;
 		}
 		private long iPlotGridX(AreaGroup areagroup, RectangleF rect, GraphScale gs,int KeyOn) {
