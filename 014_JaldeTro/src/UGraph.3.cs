@@ -60,9 +60,17 @@ namespace JaldeTro
                 }
             }
 
+            // Clip in the coordinates OGraph draws in: the whole bitmap when it covers only the
+            // plot area, otherwise the plot area itself.
+            RectangleF clipRect = (mode != 1 && BMType == 1) ? new RectangleF(0, 0, Chart.Width, Chart.Height) : xrect;
+
             sc = gs;
             // Returns 3 before any grid line is drawn when the scale check fails.
-            if (!iScaleCheck()) return (3);
+            if (!iScaleCheck())
+            {
+                if (mode != 1) OGraph.Dispose();
+                return (3);
+            }
             iToLogScale();
 
             // Pixels per data unit. Example: height 200 over Ymin -10 to Ymax 10 gives 10. Ymax
@@ -93,7 +101,7 @@ namespace JaldeTro
                             y1 = xrect.Bottom - (x1 - sc.Ymin) * my;
                             y2 = y_ref - (x1 - sc.Ymin) * my;
 
-                            OGraph.SetClip(xrect);
+                            OGraph.SetClip(clipRect);
                             // Decade lines run the full length lx2, while the eight in-between
                             // values get only a GridTickL tick.
                             if (q == 1)
@@ -127,7 +135,7 @@ namespace JaldeTro
             // LogYOn values other than 0 and 1 draw no grid and no labels.
             if (LogYOn == 0)
             {
-                OGraph.SetClip(xrect);
+                OGraph.SetClip(clipRect);
                 Pen penGrid = new Pen(Properties.Grid.Color, (float)Properties.Grid.Width);
                 double j;
                 // Lines step outward from GridYref in both directions, so one always lies on
@@ -221,6 +229,7 @@ namespace JaldeTro
             {
                 PlotRectangleF(g, xrect);
             }
+            if (mode != 1) OGraph.Dispose();
 
             sf.Dispose();
             br.Dispose();
@@ -755,11 +764,11 @@ namespace JaldeTro
                 // this call.
                 System.Drawing.Graphics og = System.Drawing.Graphics.FromImage(MChart);
                 if (Chart != null) og.DrawImage(Chart, 0, 0, xrect.Width, xrect.Height);
+                og.Dispose();
                 g.DrawImage(MChart, xrect);
             }
             else if (Chart != null)
             {
-                System.Drawing.Graphics og = System.Drawing.Graphics.FromImage(Chart);
                 g.DrawImage(Chart, xrect);
             }
         }
