@@ -395,9 +395,11 @@ namespace JaldeTro
 
             // Strips are saved even when the cursor is off, so that switching the cursor on later
             // still has a background to restore.
-            if (cursorOnOff != 1) return 0;
+            if (cursorOnOff != 1) { g.Dispose(); return 0; }
 
-            return iDrawCursor(0, g, rect, x, y);
+            long result = iDrawCursor(0, g, rect, x, y);
+            g.Dispose();
+            return result;
         }
 
         /// <summary>
@@ -502,9 +504,11 @@ namespace JaldeTro
                 Vcursor = OChart.Clone(Vrect, PF);
             }
 
-            if (cursorOnOff != 1) return 0;
+            if (cursorOnOff != 1) { g.Dispose(); return 0; }
 
-            return iDrawCursor(0, g, rect, Xscreen, Yscreen);
+            long result = iDrawCursor(0, g, rect, Xscreen, Yscreen);
+            g.Dispose();
+            return result;
         }
 
         /// <summary>
@@ -759,7 +763,7 @@ namespace JaldeTro
 
         /// <summary>
         /// On a bitmap the position is measured from the bitmap's own left and bottom edges, not
-        /// from the margins. Only the clip uses the margin rectangle.
+        /// from the margins, and the clip is the plot-area size from 0,0.
         /// </summary>
         private long iDrawMarker(int mode, Bitmap g, RectangleF drect, float Xi, float Yi)
         {
@@ -805,7 +809,7 @@ namespace JaldeTro
             Pen Pen1 = new Pen(marker.Color, marker.Width);
             Pen1.DashStyle = marker.LineStyle;
 
-            g2.SetClip(rect);
+            g2.SetClip(new RectangleF(0, 0, rect.Width, rect.Height));
 
             if (marker.Type > 2 || marker.Type < 0) marker.Type = 0;
 
@@ -835,6 +839,7 @@ namespace JaldeTro
 
             Pen1.Dispose();
             g2.ResetClip();
+            g2.Dispose();
 
             return 0;
         }
@@ -954,7 +959,8 @@ namespace JaldeTro
             Pen Pen1 = new Pen(marker.Color, marker.Width);
             Pen1.DashStyle = marker.LineStyle;
 
-            g2.SetClip(rect);
+            if (mode != 1 && BMType == 1) g2.SetClip(new RectangleF(0, 0, rect.Width, rect.Height));
+            else g2.SetClip(rect);
 
             if (marker.Type > 2 || marker.Type < 0) marker.Type = 0;
 
@@ -983,6 +989,7 @@ namespace JaldeTro
 
             Pen1.Dispose();
             g2.ResetClip();
+            if (mode != 1) g2.Dispose();
 
             return 0;
         }
