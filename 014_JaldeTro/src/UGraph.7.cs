@@ -757,6 +757,7 @@ namespace JaldeTro
                 {
                     gg = Graphics.FromImage(Chart);
                     buttom = Chart.Height;
+                    Rect = new RectangleF(0, 0, Rect.Width, Rect.Height);
                 }
                 else
                 {
@@ -832,6 +833,7 @@ namespace JaldeTro
             }
 			pen.Dispose();
 			gg.ResetClip();
+			if (mode != 1) gg.Dispose();
 		}
 
         private void iDrawXY(AreaGroup areagroup, RectangleF Rect, Int32 seriesN, PointF[] xy, Int32 length)
@@ -1040,6 +1042,7 @@ namespace JaldeTro
                     _Left = 0;
                     _Bottom = Chart.Height;
                     gg = Graphics.FromImage(Chart);
+                    Rect = new RectangleF(0, 0, Rect.Width, Rect.Height);
                 }
                 else
                 {
@@ -1055,6 +1058,7 @@ namespace JaldeTro
             sc = gs;
             if (!iScaleCheck())
             {
+                if (mode != 1) gg.Dispose();
                 return 3;
             }
             iToLogScale();
@@ -1135,6 +1139,7 @@ namespace JaldeTro
                 gg.FillRectangle(b, area);
             }
             gg.ResetClip();
+            if (mode != 1) gg.Dispose();
 
             return 0;
         }
