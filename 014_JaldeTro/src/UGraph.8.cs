@@ -716,6 +716,8 @@ namespace JaldeTro
 			p.Dispose();
 			pth.Dispose();
 			thisgraph.ResetClip();
+			if(mode!=1)
+				thisgraph.Dispose();
 		}
 		/// <summary>
 		/// Builds the slice as one closed PDF path: arc, line to the centre, and back to the start.
@@ -833,6 +835,8 @@ namespace JaldeTro
 			sb.Dispose();
 			pth.Dispose();
 			thisgraph.ResetClip();
+			if(mode!=1)
+				thisgraph.Dispose();
 		}
 		/// <summary>
 		/// PDF version of the rim band: the reversed top arc, a drop by pieDepth, the lowered arc

@@ -114,6 +114,10 @@ namespace JaldeTro
             linePen.Dispose();
             pieGraphicPath.Dispose();
             gg.ResetClip();
+            if (mode != 1)
+            {
+                gg.Dispose();
+            }
     
         }
 
@@ -411,11 +415,12 @@ private void iDrawLines(int mode, Graphics g,
     }
     else
     {
-        // Both branches draw on the cached Chart bitmap; BMType only affects how iPlotLines set up
-        // the origin.
+        // Both branches draw on the cached Chart bitmap; with BMType 1 the bitmap covers only the
+        // plot area, so the clip starts at 0,0.
         if (BMType == 1)
         {
             gg = Graphics.FromImage(Chart);
+            Rect = new RectangleF(0, 0, Rect.Width, Rect.Height);
         }
         else
         {
@@ -483,6 +488,10 @@ private void iDrawLines(int mode, Graphics g,
     path.Dispose();
     pen.Dispose();
     gg.ResetClip();
+    if (mode != 1)
+    {
+        gg.Dispose();
+    }
 }
         
 //--------------------8/30/2003 2:49PM--------------------

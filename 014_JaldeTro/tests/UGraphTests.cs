@@ -285,6 +285,48 @@ public class UGraphTests
         Assert.Equal(zone > 3 ? 0 : zone, ug.overlay.Zone);
     }
 
+    // BMType 1: the buffer covers only the plot area, from 0,0, and UnBuffered puts it at 100,20. Nothing that is
+    // drawn into its left 100 or top 20 pixels may be clipped away. gs gives 48 px per X unit and 30 per Y unit.
+    [Theory]
+    [InlineData(false)]
+    [InlineData(true)]
+    public void PlotAreaBufferKeepsItsLeftAndTopStrips(bool labelSideOverload)
+    {
+        var ug = new UGraph { BMType = 1 };
+        ug.Properties.GridXStart = 1;
+        ug.Properties.GridXperDiv = 4;
+        ug.Properties.GridYStart = 10.5f;
+        ug.Properties.GridYperDiv = 5;
+        GraphScale gs = Scale(0, 10, 0, 11);
+        OnBitmap(g =>
+        {
+            ug.PlotBackGround(0, g, Rect, 0);
+            ug.PlotGridX(0, g, Rect, gs, 0);
+            if (labelSideOverload) ug.PlotGridY(0, g, Rect, gs, 0, 0); else ug.PlotGridY(0, g, Rect, gs, 0);
+            ug.PlotTraces(0, g, Rect, Series(11, i => i), gs);
+            ug.PlotLines(0, g, Rect, 1f, new float[] { 8, 8, 8 }, gs, Color.Purple, 1, DashStyle.Solid, 0, 2, false, Color.Purple);
+            ug.PlotRectangleF(0, g, Rect, 1.5f, 3, 2, 4, gs, Color.Orange, 1, DashStyle.Solid, true, Color.Orange);
+            ug.PlotMarker(0, g, Rect, 0.5f, 10.7f, gs, -1);
+            ug.UnBuffered(g, Rect);
+        }, b =>
+        {
+            Assert.Equal(Color.Green.ToArgb(), Argb(b, 148, 250));  // X grid at 1
+            Assert.Equal(Color.Green.ToArgb(), Argb(b, 450, 35));   // Y grid at 10.5
+            Assert.Equal(Color.Blue.ToArgb(), Argb(b, 148, 320));   // trace at (1, 1)
+            Assert.Equal(Color.Purple.ToArgb(), Argb(b, 110, 110)); // line at Y 8
+            Assert.Equal(Color.Orange.ToArgb(), Argb(b, 184, 245)); // rectangle 1.5..2 x 3..4
+            Assert.Equal(Color.Red.ToArgb(), Argb(b, 124, 250));    // marker at (0.5, 10.7)
+            Assert.Equal(Color.Red.ToArgb(), Argb(b, 450, 29));
+        });
+        // A marker on a caller's plot-area bitmap is placed the same way.
+        using (var plot = new Bitmap(480, 330))
+        {
+            ug.PlotMarker(1, plot, Rect, 0.5f, 10.7f, gs, -1);
+            Assert.Equal(Color.Red.ToArgb(), Argb(plot, 24, 230));
+            Assert.Equal(Color.Red.ToArgb(), Argb(plot, 350, 9));
+        }
+    }
+
     [Fact]
     public void OctaveCursorsStepByPowersOfTwo()
     {
