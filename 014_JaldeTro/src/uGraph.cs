@@ -415,6 +415,7 @@ namespace JaldeTro
                     }
                 }
             }
+            if (tg != g) tg.Dispose();
             gridPen.Dispose();
             graphColorBrush.Dispose();
             return 0;
@@ -630,6 +631,7 @@ namespace JaldeTro
             vP.X = (Margin.Left + rect.Left + rect.Right - Margin.Right) / 2;
             vP.Y = rect.Bottom - Margin.Bottom + Properties.HlblOffset;
             tg.DrawString(Properties.XKey, textFont, textBrush, vP, sf);
+            if (tg != g) tg.Dispose();
             sf.Dispose();
             textBrush.Dispose();
             textPen.Dispose();
@@ -742,6 +744,7 @@ namespace JaldeTro
             vP.X = rect.Left + Margin.Left - Properties.VlblOffset;
             vP.Y = (rect.Top + Margin.Top + rect.Bottom - Margin.Bottom) / 2;
             tg.DrawString(Properties.YKey, textFont, textBrush, vP, sf);
+            if (tg != g) tg.Dispose();
             sf.Dispose();
             textBrush.Dispose();
             textPen.Dispose();
