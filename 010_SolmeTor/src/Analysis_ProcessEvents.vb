@@ -259,7 +259,7 @@ Public Class Analysis_ProcessEvents
                     ' read from the same stream.
                     ' A file that is not a data file is left out, as DecodeSXD leaves it.
                     Try
-                        Reader.File_Directory(CType(FileStream, Stream))           '   Trouble shoot: Call RetrivesEvent to read the Direcory to install the current data file
+                        Reader.File_Directory(FileStream)           '   Trouble shoot: Call RetrivesEvent to read the Direcory to install the current data file
                     Catch
                         Exit Select
                     End Try

@@ -484,7 +484,7 @@ Partial Module SaverX_Module2
         Try
             ' Errors anywhere below are swallowed, so the ByRef outputs may come back partly
             ' filled.
-            SXD_Obj.File_Directory(CType(FS, Stream))
+            SXD_Obj.File_Directory(FS)
             With UnitDetails
                 .UnitID = SXD_Obj.Instrument.UnitID
                 .UnitType = SXD_Obj.Instrument.UnitType

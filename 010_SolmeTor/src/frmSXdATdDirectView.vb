@@ -35,7 +35,7 @@ Public Class frmSXdATdDirectView
         Else
             FS = New FileStream(FName, FileMode.Open, FileAccess.Read)
             Reader = New SaverXDataReaderClass
-            Reader.File_Directory(CType(FS, Stream))
+            Reader.File_Directory(FS)
             DecodeSXD(FS, UnitDetails, Counts(0), Counts(1), ISet, Img1, Img2)
         End If
 
