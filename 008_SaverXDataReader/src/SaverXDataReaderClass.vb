@@ -159,7 +159,7 @@ End Structure
 '    7   1  SubSecondOrder
 '    8   1  Valid
 '    9   1  GPSenable (0 or 1)
-'   10   1  GSPFixStatus (0 = fix, 255 = no fix)
+'   10   1  GPSFixStatus (0 = fix, 255 = no fix)
 '   11   1  DataFormat
 '   12   4  Single SampleRate (samples per second)
 '   16   4  Int32  SampleCount (samples per dynamic channel)
@@ -204,7 +204,7 @@ Public Class SaverXDataReaderClass
     Dim SubSecondOrder As Byte
     Dim Valid As Byte
     Dim GPSenable As Byte
-    Dim GSPFixStatus As Byte
+    Dim GPSFixStatus As Byte
     Dim GPSLocation As String
     Dim DataFormat As Byte
     Dim SampleRate As Single
@@ -282,7 +282,7 @@ Public Class SaverXDataReaderClass
     ED.SubSecondOrder = BR.ReadByte
     ED.Valid = BR.ReadByte
     ED.GPSenable = BR.ReadByte
-    ED.GSPFixStatus = BR.ReadByte
+    ED.GPSFixStatus = BR.ReadByte
     ED.DataFormat = BR.ReadByte
     ED.SampleRate = BR.ReadSingle
     ED.SampleCount = BR.ReadInt32

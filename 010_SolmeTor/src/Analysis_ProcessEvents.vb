@@ -962,12 +962,12 @@ Public Class Analysis_ProcessEvents
                         '   decode GPS info
 
                         Dim G1 As New SaverXGPS
-                        G1.FixStatus = ED.GSPFixStatus
+                        G1.FixStatus = ED.GPSFixStatus
                         ' A GPS row is written only for fix status 0 or 255, and only when a
                         ' location is present.
                         If G1.FixStatus = 0 Or G1.FixStatus = 255 Then
                             G1.EventID = EventID
-                            Call DecodeGPSLocation(ED.GPSLocation, ED.GSPFixStatus, G1)
+                            Call DecodeGPSLocation(ED.GPSLocation, ED.GPSFixStatus, G1)
                             If ED.GPSLocation IsNot Nothing Then
                                 GPSInfo = DBtmp.dbEventGPS_Update(EventID, G1)
                             End If
