@@ -1112,6 +1112,7 @@ namespace JaldeTro
 
             gg.SetClip(Rect);
             Pen p = new Pen(lineColor, lineWidth);
+            p.DashStyle = lineStyle;
 
             //  弱点. 必ず指定した矩形より小さくなる.
             Rectangle area = new Rectangle((Int32)(xy[0].X)       //左上x 小数点以下切り捨て
