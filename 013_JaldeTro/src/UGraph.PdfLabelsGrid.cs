@@ -14,8 +14,8 @@ namespace JaldeTro
             // Labels are drawn for slices Bndx through Endx of percent. The result is 0 when done,
             // -3 when the clamped range is empty, and 1 when label has fewer entries than Endx
             // needs. Each label is placed at the middle angle of its slice.
-            Int32 Onedx, Twondx, i;
-            Double startangle, midangle, anglestep, r0, sini;
+            Int32 LBnd, UBnd, i;
+            Double startangle, midangle, anglestep, r0, tangle;
 
             Label LBL;
 
@@ -38,16 +38,16 @@ namespace JaldeTro
             simpleRec.Width = Math.Min(rec.Width,rec.Height);
             simpleRec.Height=simpleRec.Width;
 
-            Onedx=0;
-            Twondx = percent.GetUpperBound(0);
+            LBnd=0;
+            UBnd = percent.GetUpperBound(0);
 
             // Bounds may be passed in either order. They are swapped and then clamped to the
             // percent array, so out-of-range input is trimmed rather than rejected.
             if (Bndx > Endx) { i = Bndx; Bndx = Endx; Endx = i; }
 
-            if (Bndx < Onedx) { Bndx = Onedx; }
+            if (Bndx < LBnd) { Bndx = LBnd; }
 
-            if (Endx > Twondx) { Endx = Twondx; }
+            if (Endx > UBnd) { Endx = UBnd; }
 
             if(Endx < Bndx) { return (-3); }
 
@@ -60,25 +60,25 @@ namespace JaldeTro
 
             startangle = pieProperties.StartAngle;
 
-            // For a tilted pie, cos(sini) equals the short side over the long side, and r0 is half
-            // the long side. Example: 200 wide by 100 high gives cos(sini) = 0.5 and r0 = 100, so
+            // For a tilted pie, cos(tangle) equals the short side over the long side, and r0 is half
+            // the long side. Example: 200 wide by 100 high gives cos(tangle) = 0.5 and r0 = 100, so
             // vertical offsets are halved and the circle is drawn as an ellipse.
             if (rec.Height <= rec.Width)
             {
-                sini = Math.Acos(rec.Height / rec.Width);
+                tangle = Math.Acos(rec.Height / rec.Width);
                 r0 = rec.Width / 2;
             }
             else
             {
-                sini = Math.Acos(rec.Width / rec.Height);
+                tangle = Math.Acos(rec.Width / rec.Height);
                 r0 = rec.Height / 2;
             }
 
-            // A flat pie ignores the tilt: sini = 0 makes cos(sini) = 1, and the radius comes from
+            // A flat pie ignores the tilt: tangle = 0 makes cos(tangle) = 1, and the radius comes from
             // the square.
             if (pieProperties.pieType==0)
             {
-                sini = 0;
+                tangle = 0;
                 r0 = simpleRec.Height / 2;
             }
 
@@ -108,18 +108,18 @@ namespace JaldeTro
                 anglestep = 3.6 * percent[i];
                 midangle = startangle + anglestep / 2;
 
-                // The slice's middle direction is squashed along the short axis by cos(sini).
+                // The slice's middle direction is squashed along the short axis by cos(tangle).
                 // midangle is then recomputed from the squashed point, so the depth test below
                 // uses the angle as it appears on the page.
                 if (rec.Height <= rec.Width)
                 {
                     r0x = r0 * Math.Cos(midangle * Math.PI / 180);
-                    r0y = r0 * Math.Sin(midangle * Math.PI / 180) * Math.Cos(sini);
+                    r0y = r0 * Math.Sin(midangle * Math.PI / 180) * Math.Cos(tangle);
                     midangle = Math.Atan2(r0y, r0x) * 180 / Math.PI;
                 }
                 else
                 {
-                    r0x = r0 * Math.Cos(midangle * Math.PI / 180) * Math.Cos(sini);
+                    r0x = r0 * Math.Cos(midangle * Math.PI / 180) * Math.Cos(tangle);
                     r0y = r0 * Math.Sin(midangle * Math.PI / 180);
                     midangle = Math.Atan2(r0y, r0x) * 180 / Math.PI;
                 }
