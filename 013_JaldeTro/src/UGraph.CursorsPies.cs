@@ -32,14 +32,11 @@ namespace JaldeTro
          if (yc < mr.Top || mr.Bottom < yc) {
             return 0;
          }
-         float xcf = xc;
-         float ycf = yc;
-
          // The buffered chart is redrawn first to cover the previous cursor, since a Graphics
          // gives no pixels to save and restore.
          UnBuffered(g, rect);
 
-         return iDrawCursor(0, g, rect, xcf, ycf);
+         return iDrawCursor(0, g, rect, xc, yc);
       }
 
       /// <summary>
@@ -72,9 +69,6 @@ namespace JaldeTro
          if (mr.Width > OChart.Width || mr.Height > OChart.Height) {
             return 0;
          }
-         float xcf = xc;
-         float ycf = yc;
-
          Graphics g = Graphics.FromImage(OChart);
 
          // バッファがあったら転送し、バッファを開放
@@ -129,7 +123,7 @@ namespace JaldeTro
             return 0;
          }
 
-         return iDrawCursor(0, g, rect, xcf, ycf);
+         return iDrawCursor(0, g, rect, xc, yc);
       }
 
       /// <summary>

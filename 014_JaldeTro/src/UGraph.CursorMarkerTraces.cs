@@ -248,13 +248,10 @@ namespace JaldeTro
             if (xc < PlotArea.Left || PlotArea.Right < xc) return 0;
             if (yc < PlotArea.Top || PlotArea.Bottom < yc) return 0;
 
-            float x = xc;
-            float y = yc;      // To avoid "Use of unassigned local variable" warning on the line "iDrawCursor(0, g, rect, x, y)"
-
             // The screen is refreshed from the buffer first, so the previous cursor is erased
             // before the new one is drawn.
             UnBuffered(g, rect);
-            return iDrawCursor(0, g, rect, x, y);
+            return iDrawCursor(0, g, rect, xc, yc);
         }
 
         /// <summary>
@@ -338,9 +335,6 @@ namespace JaldeTro
         if (PlotArea.Width < Len || PlotArea.Height < Len) return 0;
         if (PlotArea.Width > OChart.Width || PlotArea.Height > OChart.Height) return 0;
         
-            float x = xc;
-            float y = yc;      // To avoid "Use of unassigned local variable" warning on the line "iDrawCursor(0, g, rect, x, y)"
-
             // The old strips must be written back before new ones are copied. Otherwise the saved
             // pixels would contain the previous cursor.
             Graphics g = Graphics.FromImage(OChart);
@@ -397,7 +391,7 @@ namespace JaldeTro
             // still has a background to restore.
             if (cursorOnOff != 1) { g.Dispose(); return 0; }
 
-            long result = iDrawCursor(0, g, rect, x, y);
+            long result = iDrawCursor(0, g, rect, xc, yc);
             g.Dispose();
             return result;
         }
