@@ -154,7 +154,7 @@ Public Class LineCombo
 
     Private Sub DrawHighlight(ByVal IsSelected As Boolean, ByVal ItemGraphics As System.Drawing.Graphics, ByVal ItemRectangle As System.Drawing.Rectangle)
         If IsSelected = False Then
-            ItemGraphics.FillRectangle(New SolidBrush(SystemColors.Window), ItemRectangle.Left, ItemRectangle.Top, ItemRectangle.Width, ItemRectangle.Height)
+            ItemGraphics.FillRectangle(SystemBrushes.Window, ItemRectangle.Left, ItemRectangle.Top, ItemRectangle.Width, ItemRectangle.Height)
         Else
             Dim BackBrush As New SolidBrush(Color.FromKnownColor(KnownColor.Highlight))
 
