@@ -1224,7 +1224,7 @@ Public Class Renderers
     End Sub
 
     Private Sub RenderIndustry(ByRef Layer As Layer)
-        Layer.Name = "Extract Spot"
+        Layer.Name = "Industry"
         ' From 6 to 2 miles only the brown circle shows. Below 2 the Txt label is added.
         Dim newThreshold1 As New Threshold(6, 2)
         Dim newThreshold2 As New Threshold(2, 0)
@@ -1306,7 +1306,7 @@ Public Class Renderers
 
     Private Sub RenderElevPoint2(ByRef Layer As Layer)
         Layer.Name = "Elevation Point (2000 to 3000 m)"
-        Dim threshold2 As New Threshold(360, 60)
+        Dim threshold2 As New Threshold(MAXTHRESHOLD, 60)
         Dim threshold1 As New Threshold(60, 6)
         Dim threshold As New Threshold(6, 0)
 
@@ -1321,6 +1321,7 @@ Public Class Renderers
         threshold.DefaultLabeler.AllowInterLayerOverlapping = False
         threshold.SymbolRenderers.Add(spot)
 
+        Layer.Thresholds.Add(threshold2)
         Layer.Thresholds.Add(threshold1)
         Layer.Thresholds.Add(threshold)
     End Sub
