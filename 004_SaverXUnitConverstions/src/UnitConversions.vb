@@ -161,7 +161,7 @@ Public Class UnitConversions
                     Case UnitAccel.MpS2
                         UnitLabel = "m/s²"
                         ' Metres per second squared per G.
-                        UnitConstant = 9.8065
+                        UnitConstant = 9.80665
                     ' Modes that are not recognised get the base label and factor 1. UnitMode
                     ' still keeps the value it was given.
                     Case Else

@@ -3,7 +3,7 @@ Public Class UnitConversionsTests
     <Fact>
     Public Sub SetUnitGivesLabelAndFactor()
         Dim U As New UnitConversions
-        Dim Cases = {({UnitConversions.UnitsID.A, UnitConversions.UnitAccel.MpS2}, "m/s²", 9.8065),
+        Dim Cases = {({UnitConversions.UnitsID.A, UnitConversions.UnitAccel.MpS2}, "m/s²", 9.80665),
                      ({UnitConversions.UnitsID.V, UnitConversions.UnitVel.kmPH}, "km/h", 0.09144),
                      ({UnitConversions.UnitsID.D, UnitConversions.UnitDisp.mm}, "mm", 25.4),
                      ({UnitConversions.UnitsID.E, UnitConversions.UnitEnergy.Joules}, "J", 0.112984833),
