@@ -238,9 +238,9 @@ Partial Public Class Renderers
 
         Dim bExists As Boolean
 
-        ' Each pass of the outer loop removes at most one layer. One call therefore removes up to
-        ' Shapefiles.Count stale tiles, and none when Shapefiles is empty.
-        For i As Integer = 0 To Shapefiles.Count - 1
+        ' Each pass of the outer loop removes at most one layer. There is one pass per loaded
+        ' tile, so every stale tile is removed, including when Shapefiles is empty.
+        For i As Integer = 0 To Layers.Count - 1
             For j As Integer = 0 To Layers.Count - 1
                 bExists = False
 
@@ -320,36 +320,39 @@ Partial Public Class Renderers
     Private Sub BuildSpatialIndex()
 
         Dim spw As New StreamWriter(mSpatialIndexDirectory & "\SpatialIndex.txt", False)
-        Dim dirs As String() = Directory.GetDirectories(mShapefileDataDirectory)
-        Dim subdirs As String()
-        Dim files As String()
-        Dim strFeature As String
-        Dim pos As String
-        Dim lay As Layer
-        For i As Integer = 0 To dirs.Length - 1
-            subdirs = Directory.GetDirectories(dirs(i))
-            For j As Integer = 0 To subdirs.Length - 1
-                ' The type suffix in the pattern limits the scan to one file per tile.
-                files = Directory.GetFiles(subdirs(j), "*trtcu.shp")
-                For k As Integer = 0 To files.Length - 1
-                    lay = New Layer(files(k))
-                    ' The extent is written as "ulx,uly,lrx,lry" and follows the stem after a "|".
-                    strFeature = lay.Extent.UpperLeftPoint.X & "," & lay.Extent.UpperLeftPoint.Y & "," & lay.Extent.LowerRightPoint.X & "," & lay.Extent.LowerRightPoint.Y
-                    ' Disposed right after the extent is read, so only one shapefile is open at a
-                    ' time during the scan.
-                    lay.Dispose()
-                    ' Only the first 8 characters of the file name are kept. This drops the type
-                    ' suffix and extension and leaves the tile prefix.
-                    pos = subdirs(j) & "\" & Mid(System.IO.Path.GetFileName(files(k)), 1, 8)
-                    ' Strips the data directory so the stem is relative and starts with "\".
-                    ' Example: data directory "D:\data" and tile "D:\data\A\B\12345678trtcu.shp"
-                    ' give the line "\A\B\12345678|ulx,uly,lrx,lry".
-                    pos = Mid(pos, Len(mShapefileDataDirectory) + 1, Len(pos) - Len(mShapefileDataDirectory) + 1)
-                    spw.WriteLine(pos & "|" & strFeature)
+        Try
+            Dim dirs As String() = Directory.GetDirectories(mShapefileDataDirectory)
+            Dim subdirs As String()
+            Dim files As String()
+            Dim strFeature As String
+            Dim pos As String
+            Dim lay As Layer
+            For i As Integer = 0 To dirs.Length - 1
+                subdirs = Directory.GetDirectories(dirs(i))
+                For j As Integer = 0 To subdirs.Length - 1
+                    ' The type suffix in the pattern limits the scan to one file per tile.
+                    files = Directory.GetFiles(subdirs(j), "*trtcu.shp")
+                    For k As Integer = 0 To files.Length - 1
+                        lay = New Layer(files(k))
+                        ' The extent is written as "ulx,uly,lrx,lry" and follows the stem after a "|".
+                        strFeature = lay.Extent.UpperLeftPoint.X & "," & lay.Extent.UpperLeftPoint.Y & "," & lay.Extent.LowerRightPoint.X & "," & lay.Extent.LowerRightPoint.Y
+                        ' Disposed right after the extent is read, so only one shapefile is open at a
+                        ' time during the scan.
+                        lay.Dispose()
+                        ' Only the first 8 characters of the file name are kept. This drops the type
+                        ' suffix and extension and leaves the tile prefix.
+                        pos = subdirs(j) & "\" & Mid(System.IO.Path.GetFileName(files(k)), 1, 8)
+                        ' Strips the data directory so the stem is relative and starts with "\".
+                        ' Example: data directory "D:\data" and tile "D:\data\A\B\12345678trtcu.shp"
+                        ' give the line "\A\B\12345678|ulx,uly,lrx,lry".
+                        pos = Mid(pos, Len(mShapefileDataDirectory) + 1, Len(pos) - Len(mShapefileDataDirectory) + 1)
+                        spw.WriteLine(pos & "|" & strFeature)
+                    Next
                 Next
             Next
-        Next
-        spw.Close()
+        Finally
+            spw.Close()
+        End Try
 
     End Sub
 
@@ -1106,13 +1109,14 @@ Partial Public Class Renderers
         Dim ClassBLabelTextSymbol As New TextSymbol(New Font("Arial", 10, FontStyle.Bold), New SolidBrush(Color.Black), 4, 0)
         ClassBLabelTextSymbol.Mask = New AreaSymbol(New Pen(Color.Transparent), New SolidBrush(Color.FromArgb(242, 236, 223)))
         ClassBLabelTextSymbol.HasMask = False
-        Dim ClassBLabelRenderer As New LabelRenderer("areaname", ClassALabelTextSymbol)
+        Dim ClassBLabelRenderer As New LabelRenderer("areaname", ClassBLabelTextSymbol)
 
         BThreshold.SymbolRenderers.Add(USCitiesBSymbolRenderer)
         BThreshold.LabelRenderers.Add(ClassBLabelRenderer)
         BThreshold.DefaultLabeler.AllowInterLayerOverlapping = False
 
         InLayer.Thresholds.Add(AThreshold)
+        InLayer.Thresholds.Add(BThreshold)
     End Sub
 
     ''' <summary>
@@ -1144,7 +1148,7 @@ Partial Public Class Renderers
         Dim ClassBLabelTextSymbol As New TextSymbol(New Font("Arial", 8, FontStyle.Bold), New SolidBrush(Color.Black), 4, 0)
         ClassBLabelTextSymbol.Mask = New AreaSymbol(New Pen(Color.Transparent), New SolidBrush(Color.FromArgb(242, 236, 223)))
         ClassBLabelTextSymbol.HasMask = False
-        Dim ClassBLabelRenderer As New LabelRenderer("name", ClassALabelTextSymbol)
+        Dim ClassBLabelRenderer As New LabelRenderer("name", ClassBLabelTextSymbol)
 
         BThreshold.SymbolRenderers.Add(USCitiesBSymbolRenderer)
         BThreshold.LabelRenderers.Add(ClassBLabelRenderer)
