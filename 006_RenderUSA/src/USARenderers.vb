@@ -617,6 +617,7 @@ Public Class USARenderers
         Dim CNTRWATERFEATPNameRenderer As New MapSuite.LabelRenderer("LandName", CNTRWATERFEATPNameSymbol)
         CNTRWATERFEATPName.DefaultLabeler.AllowInterLayerOverlapping = False
         CNTRWATERFEATPName.DefaultLabeler.AllowOverlapping = False
+        CNTRWATERFEATPName.LabelRenderers.Add(CNTRWATERFEATPNameRenderer)
         Layer.Thresholds.Add(CNTRWATERFEATPName)
 
         Dim lakesThresholdLayer As New MapSuite.Threshold(Threshold12UpperLimit, Threshold13LowerLimit)
