@@ -2493,6 +2493,7 @@ Public Class SaverXCom
         Dim Results As Integer = -1
         Dim attach As New SaverAPI.SaverAttachment(1, Bytes)
         Dim ret As SaverAPI.ErrorInformation = cSaver.SetAttachment(attach)  'update only attachment 
+        If Not (ret.errorCode = 0) Then Results = 0
         Return Results
     End Function
     Public Function SaverX_Com_SetupSend_AT_note(ByVal fname As String) As Integer
