@@ -66,8 +66,8 @@ Module Analysis_Module1
             RMSSum += Y(Ndx) * Y(Ndx)
         Next Ndx
 
-        ChanResults.Mean = MeanSum / (ENdx - BNdx)
-        ChanResults.RMS = Math.Sqrt(RMSSum / (ENdx - BNdx))
+        ChanResults.Mean = MeanSum / (ENdx - BNdx + 1)
+        ChanResults.RMS = Math.Sqrt(RMSSum / (ENdx - BNdx + 1))
 
     End Sub
 
@@ -80,7 +80,7 @@ Module Analysis_Module1
             MeanSum += Y(Ndx)
         Next Ndx
 
-        Mean = MeanSum / (ENdx - BNdx)
+        Mean = MeanSum / (ENdx - BNdx + 1)
 
         Return Mean
 
@@ -94,7 +94,7 @@ Module Analysis_Module1
             RMSSum += Y(Ndx) * Y(Ndx)
         Next Ndx
 
-        RMS = Math.Sqrt(RMSSum / (ENdx - BNdx))
+        RMS = Math.Sqrt(RMSSum / (ENdx - BNdx + 1))
 
         Return RMS
 
@@ -834,8 +834,8 @@ Module Analysis_Module1
             ' The last sample gets no substeps because there is no next value.
             If Steps > 1 And Ndx < Endx Then
                 Slpi = (IData(Ndx + 1) - IData(Ndx)) / SampleInterval
-                For Ndx1 = 1 To Steps
-                    StepSize = SampleInterval / Ndx1
+                For Ndx1 = 1 To Steps - 1
+                    StepSize = SampleInterval * Ndx1 / Steps
                     CurPntVal = IData(Ndx) + (Slpi * StepSize)
                     CurVal = (CurPntVal - OPrevVal) * WT
                     OPrevVal += SampleInterval / Steps * CurVal
@@ -874,8 +874,8 @@ Module Analysis_Module1
             OData(Ndx) = OPrevPrevVal
             If Steps > 1 And Ndx < Endx Then
                 Slpi = (IData(Ndx + 1) - IData(Ndx)) / SampleInterval
-                For Ndx1 = 1 To Steps
-                    StepSize = SampleInterval / Ndx1
+                For Ndx1 = 1 To Steps - 1
+                    StepSize = SampleInterval * Ndx1 / Steps
                     CurPntVal = IData(Ndx) + (Slpi * StepSize)
                     CurVal = WT * (CurPntVal - FreqTerm * OPrevVal - OPrevPrevVal)
                     OPrevVal += CurVal * (SampleInterval / Steps)
@@ -946,7 +946,7 @@ Module Analysis_Module1
             B1 = Ca * IData(Bndx)
             B2 = Ca * IData(Bndx + 1) + Cv * IData(Bndx) - Bv * B1
 
-            For Ndx = Bndx + 3 To Endx
+            For Ndx = Bndx + 2 To Endx
                 B0 = Ca * IData(Ndx) + Cv * IData(Ndx - 1) + Cd * IData(Ndx - 2) - _
                     Bv * B2 - Bd * B1
                 B1 = B2 : B2 = B0
@@ -1162,8 +1162,8 @@ Module Analysis_Module1
                 CX0 = CX : CY0 = CY
                 CX = UDGin.CH(0).X(Ndx + 1) : CY = UDGin.CH(0).Y(Ndx + 1)
                 ' For the points (1, 75) and (3, 100) and PcntIn 90, the result is 1 + 2·15/25 =
-                ' 2.2. A PcntIn at or above the last value never passes CY > PcntIn and returns 0.
-                If (CY0 <= PcntIn And CY > PcntIn) Then
+                ' 2.2. A PcntIn above the last value never passes CY >= PcntIn and returns 0.
+                If (CY0 <= PcntIn And CY >= PcntIn) Then
                     Dim Pinterp As Single
 
                     Pinterp = (PcntIn - CY0) / (CY - CY0)
