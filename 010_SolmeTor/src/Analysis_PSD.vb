@@ -329,7 +329,7 @@ EndCompute:
                 'Process Z-Axis
                 For CH = 1 To UDin(TM).Group(3).DataCHCnt - 1
                     If (UDin(TM).Group(3).DataCHMap And 2 ^ CH) Then
-                        For Z = 0 To UDe.Group(3).DataLength - 1
+                        For Z = 0 To UDin(TM).Group(3).DataLength - 1
                             'Z-axis - Maximum
                             If UDin(TM).Group(1).CH(CH).Y(Z) > UDin(2).Group(1).CH(CH).Y(Z) Then
                                 UDin(2).Group(1).CH(CH).Y(Z) = UDin(TM).Group(1).CH(CH).Y(Z)
