@@ -131,7 +131,6 @@ Partial Module SaverX_Module2
         br = Nothing
         ms = Nothing
 
-        Q = True
         Return Q
 
     End Function
@@ -144,8 +143,11 @@ Partial Module SaverX_Module2
         If IO.File.Exists(FName) = False Then Exit Sub
 
         fs = New FileStream(FName, FileMode.Open)
-        FileSetupReadXML(fs, SetupIn, SHM_BELMEZA_DS, SHM_Gen_DS, SHM_Gen_TRHP)
-        fs.Close()
+        Try
+            FileSetupReadXML(fs, SetupIn, SHM_BELMEZA_DS, SHM_Gen_DS, SHM_Gen_TRHP)
+        Finally
+            fs.Close()
+        End Try
         fs = Nothing
 
     End Sub
@@ -445,6 +447,7 @@ Partial Module SaverX_Module2
         G.DrawString(aStr, aFont, Brushes.Black, X + 5, Y + iupshift)
         X = X + TextRenderer.MeasureText(aStr, aFont).Width + 5
 
+        aPen(0).Dispose()
         aPen(0) = New Pen(Color.LightGoldenrodYellow, 5)
         G.DrawLine(aPen(0), X, Y + iupshift, X, Y + iupshift + 8)
         aStr = "Light"
@@ -483,6 +486,11 @@ Partial Module SaverX_Module2
 
             iCnt = iCnt + 1
         Loop
+
+        aFont.Dispose()
+        For iCnt = 0 To aPen.Length - 1
+            If aPen(iCnt) IsNot Nothing Then aPen(iCnt).Dispose()
+        Next
 
 
     End Sub
