@@ -326,6 +326,10 @@ Partial Module SaverX_Module2
             G.DrawLine(Pen(3), xoff + 5, yoff + orient + 0, xoff + 5, yoff + orient + 10)
             G.DrawLine(Pen(2), xoff + 0, yoff + orient + 15, xoff + 5, yoff + orient + 10)
         End If
+        For Ch = 0 To UG.trace.SeriesCnt - 1
+            Pen(Ch).Dispose()
+        Next Ch
+        MyFont.Dispose()
     End Sub
 
     Public Sub GraphKeyQH(ByVal UG As JaldeTro.UGraph, ByVal G As Graphics, ByVal Rect As RectangleF, ByVal KeyMap As Integer)
@@ -372,6 +376,10 @@ Partial Module SaverX_Module2
                 orient = orient + 12
             End If
         Next Ch
+        For Ch = 0 To UG.trace.SeriesCnt - 1
+            Pen(Ch).Dispose()
+        Next Ch
+        MyFont.Dispose()
     End Sub
 
     Public Sub GraphKeyDistribution(ByVal UG As JaldeTro.UGraph, ByVal G As Graphics, ByVal Rect As RectangleF, ByVal KeyMap As Integer)
@@ -406,6 +414,9 @@ Partial Module SaverX_Module2
                 orient = orient + 12
             End If
         Next Ch
+        Pen(0).Dispose()
+        Pen(1).Dispose()
+        MyFont.Dispose()
     End Sub
 
     ''' <summary>
@@ -496,9 +507,9 @@ Partial Module SaverX_Module2
             If UG.trace.Series(Ch).OnOff Then
                 ' This scales the time axis to milliseconds, matching Xmax in GraphTimeBackground.
                 UG.trace.Series(Ch).XConst = 1000
-                ' A YConst of exactly -1 marks an inverted trace and is replaced by the negated
+                ' A negative YConst marks an inverted trace and is replaced by the negated
                 ' unit constant. Any other value is replaced by the plain constant.
-                If UG.trace.Series(Ch).YConst = -1 Then
+                If UG.trace.Series(Ch).YConst < 0 Then
                     UG.trace.Series(Ch).YConst = U.Units(0).Constant * -1
                 Else
                     UG.trace.Series(Ch).YConst = U.Units(0).Constant
