@@ -330,7 +330,7 @@ Partial Module SaverX_Module2
 
     End Sub
     Public Sub ExportPSDSummary(ByVal ChanMap As Integer, ByVal UDin As UData, ByVal FName As String, ByVal Head1 As String)
-        Dim FStream As FileStream
+        Dim FStream As FileStream = Nothing
         Dim SWrite As StreamWriter
         Dim BinaryWrite As BinaryWriter
         Dim ChanNo As Short
@@ -395,11 +395,12 @@ Partial Module SaverX_Module2
             FStream = Nothing
         Catch
             MsgBox(Err.Description)
+            If FStream IsNot Nothing Then FStream.Dispose()
         End Try
 
     End Sub
     Public Sub ExportProbabilitySpectra(ByVal ChanMap As Integer, ByVal UDin As DataGroup, ByVal PSDBins() As Single, ByVal ECnt(,) As Integer, ByVal FName As String, ByVal FMode As FileMode, ByVal Head1 As String, ByVal Head2 As String)
-        Dim FStream As FileStream
+        Dim FStream As FileStream = Nothing
         Dim SWrite As StreamWriter
         Dim ChanNo As Short
         Dim Cnt As Integer
@@ -432,17 +433,17 @@ Partial Module SaverX_Module2
             SWrite.Write("Freq (Hz)/ PSD (G^2/Hz)")
             For Cnt = 1 To UDin.DataLength - 1
                 SWrite.Write(",")
-                SWrite.Write((Cnt * UDin.XSpacing), FSpec)
+                SWrite.Write((Cnt * UDin.XSpacing).ToString(FSpec, System.Globalization.CultureInfo.InvariantCulture))
             Next
             SWrite.Write(vbCrLf)
             ' Rows are fixed at bins 1 to 130. PSDBins needs indices up to 130, and ECnt needs a
             ' first dimension up to 130 and a second up to DataLength - 1.
             For Spec = 1 To 130
 
-                SWrite.Write(PSDBins(Spec))
+                SWrite.Write(PSDBins(Spec).ToString(System.Globalization.CultureInfo.InvariantCulture))
                 For Cnt = 1 To UDin.DataLength - 1
                     SWrite.Write(",")
-                    SWrite.Write(ECnt(Spec, Cnt), FSpec)
+                    SWrite.Write(ECnt(Spec, Cnt).ToString(FSpec, System.Globalization.CultureInfo.InvariantCulture))
                 Next
                 SWrite.Write(vbCrLf)
             Next
@@ -451,11 +452,12 @@ Partial Module SaverX_Module2
             FStream = Nothing
         Catch
             MsgBox(Err.Description)
+            If FStream IsNot Nothing Then FStream.Dispose()
         End Try
 
     End Sub
     Public Sub ExportSRS(ByVal ChanMap As Integer, ByVal UDin As DataGroup, ByVal FName As String, ByVal FMode As FileMode, ByVal Head1 As String, ByVal Head2 As String)
-        Dim FStream As FileStream
+        Dim FStream As FileStream = Nothing
         Dim SWrite As StreamWriter
         Dim BinaryWrite As BinaryWriter
         Dim ChanNo As Short
@@ -509,6 +511,7 @@ Partial Module SaverX_Module2
             FStream = Nothing
         Catch
             MsgBox(Err.Description)
+            If FStream IsNot Nothing Then FStream.Dispose()
         End Try
 
     End Sub
