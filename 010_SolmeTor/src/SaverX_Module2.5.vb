@@ -15,11 +15,11 @@ Partial Module SaverX_Module2
         Dim FormatE As String = "E"
         Dim Format2 As String = "f2"
         Dim Format0 As String = "f0"
+        Dim fs1 As FileStream = Nothing
 
         Try
 
 
-            Dim fs1 As FileStream
             Dim sw1 As StreamWriter
             Dim bw As BinaryWriter
 
@@ -195,25 +195,25 @@ Partial Module SaverX_Module2
                 sw1.Write(EventRow("SubSecondOrder") & ",")
                 sw1.Write(EventRow("EventClassificationID") & ",")
 
-                ' "E" gives scientific notation, e.g. 12.5 as 1.250000E+001. Format and & on
-                ' numbers follow the current culture, not cult.
-                sw1.Write(Format(Data(0), FormatE) & ",")
-                sw1.Write(Format(Data(1), FormatE) & ",")
-                sw1.Write(Format(Data(2), FormatE) & ",")
-                sw1.Write(Format(Data(3), FormatE) & ",")
+                ' "E" gives scientific notation, e.g. 12.5 as 1.250000E+001. These numbers are
+                ' written with cult.
+                sw1.Write(Data(0).ToString(FormatE, cult) & ",")
+                sw1.Write(Data(1).ToString(FormatE, cult) & ",")
+                sw1.Write(Data(2).ToString(FormatE, cult) & ",")
+                sw1.Write(Data(3).ToString(FormatE, cult) & ",")
 
 
                 sw1.Write(EventRow("DropTypeID") & ",")
                 sw1.Write(EventRow("ImpactDir") & ",")
 
                 ' Temperature and RH use default Single text, with no fixed number of digits.
-                sw1.Write(Data(4) & ",")
-                sw1.Write(Data(5) & ",")
+                sw1.Write(Data(4).ToString(cult) & ",")
+                sw1.Write(Data(5).ToString(cult) & ",")
 
                 ' Pressure keeps two decimals and altitude none: 101.325 becomes 101.33 and 123.6
                 ' becomes 124.
-                sw1.Write(Format(Data(6), Format2) & ",")
-                sw1.Write(Format(Data(7), Format0) & ",")
+                sw1.Write(Data(6).ToString(Format2, cult) & ",")
+                sw1.Write(Data(7).ToString(Format0, cult) & ",")
 
                 ''''''''''''''''''''''''''''''''''
                 ' GPS Details
@@ -234,14 +234,14 @@ Partial Module SaverX_Module2
                         End If
 
                         sw1.Write(eventTimeStr)
-                        sw1.Write(.Item("Lat") & ",")
-                        sw1.Write(.Item("Lon") & ",")
+                        sw1.Write(Convert.ToString(.Item("Lat"), cult) & ",")
+                        sw1.Write(Convert.ToString(.Item("Lon"), cult) & ",")
                         Data(8) = CType(.Item("Speed"), Single)
                         If UnitsAsDisplayed Then
                             Data(8) = Data(8) * U.Units(8).Constant
                         End If
-                        sw1.Write(Data(8) & ",")
-                        sw1.Write(.Item("Heading"))
+                        sw1.Write(Data(8).ToString(cult) & ",")
+                        sw1.Write(Convert.ToString(.Item("Heading"), cult))
                     End With
                 Else
                     ' Five commas stand in for FixStatus through Speed and leave Heading empty, so
@@ -250,7 +250,7 @@ Partial Module SaverX_Module2
                 End If
                 ''''''''''''''''''''''''
 
-                OutputX = ",,,,"
+                OutputX = ",,,,,"
 
 
                 Dim Events_QH As New DataView
@@ -259,7 +259,7 @@ Partial Module SaverX_Module2
                 Dim EventID As String
 
                 ' Only trigger method 1 looks up orientation and light. Other events keep the
-                ' ",,,," placeholder, which is five empty fields.
+                ' ",,,,," placeholder, which is five empty fields.
                 Select Case EventRow("TriggerMethodID")
                     Case 1
                         EventID = EventRow("EventID")
@@ -268,9 +268,9 @@ Partial Module SaverX_Module2
                             ' Each value carries a leading comma, so these five values fill the
                             ' same five columns as the placeholder. Only the first matching sensor
                             ' row is used.
-                            OutputX = "," & Events_QH.Item(0)("Tilt_X")
-                            OutputX = OutputX & "," & Events_QH.Item(0)("Tilt_Y")
-                            OutputX = OutputX & "," & Events_QH.Item(0)("Tilt_Z")
+                            OutputX = "," & Convert.ToString(Events_QH.Item(0)("Tilt_X"), cult)
+                            OutputX = OutputX & "," & Convert.ToString(Events_QH.Item(0)("Tilt_Y"), cult)
+                            OutputX = OutputX & "," & Convert.ToString(Events_QH.Item(0)("Tilt_Z"), cult)
                             OutputX = OutputX & "," & Events_QH.Item(0)("StaticDir")
 
                             ' The raw Light reading is compared, and a value of exactly -28000
@@ -298,6 +298,7 @@ Partial Module SaverX_Module2
         Catch
             ' Any failure, including a missing table, column or relation, is shown to the user and
             ' not rethrown.
+            If fs1 IsNot Nothing Then fs1.Close()
             MsgBox(Err.Description)
         End Try
 
@@ -318,11 +319,11 @@ Partial Module SaverX_Module2
         Dim FormatE As String = "E"
         Dim Format2 As String = "f2"
         Dim Format0 As String = "f0"
+        Dim fs1 As FileStream = Nothing
 
         Try
 
 
-            Dim fs1 As FileStream
             Dim sw1 As StreamWriter
             Dim bw As BinaryWriter
 
@@ -410,9 +411,9 @@ Partial Module SaverX_Module2
 
                 sw1.Write(EventRow("SubSecondOrder") & ",")
 
-                sw1.Write(Data(0) & ",")
+                sw1.Write(Data(0).ToString(cult) & ",")
                 ' RH is the last column, so it has no trailing comma.
-                sw1.Write(Data(1))
+                sw1.Write(Data(1).ToString(cult))
 
 
                 sw1.Write(vbCrLf)
@@ -425,6 +426,7 @@ Partial Module SaverX_Module2
             fs1 = Nothing
 
         Catch
+            If fs1 IsNot Nothing Then fs1.Close()
             MsgBox(Err.Description)
         End Try
 
@@ -437,6 +439,7 @@ Partial Module SaverX_Module2
                             ByVal AnalysisType As Integer, _
                             ByVal ShowLocalTime As Boolean, _
                             ByVal UnitsAsDisplayed As Boolean)
+        Dim fs1 As FileStream = Nothing
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
         '  export events table one line per channel, EventMaster level fields are repeated for each channel
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -448,7 +451,6 @@ Partial Module SaverX_Module2
         Try
 
 
-            Dim fs1 As FileStream
             Dim sw1 As StreamWriter
             Dim bw As BinaryWriter
 
@@ -631,9 +633,9 @@ Partial Module SaverX_Module2
                     End Select
 
                     sw1.Write(eventSavFileString & ",")
-                    sw1.Write(Format(Data(0), FormatE) & ",")
-                    sw1.Write(Format(Data(1), FormatE) & ",")
-                    sw1.Write(Format(Data(2), FormatE) & ",")
+                    sw1.Write(Data(0).ToString(FormatE, cult) & ",")
+                    sw1.Write(Data(1).ToString(FormatE, cult) & ",")
+                    sw1.Write(Data(2).ToString(FormatE, cult) & ",")
 
                 Next
                 If detailLookupRows.Count = 0 Then
@@ -655,11 +657,11 @@ Partial Module SaverX_Module2
                     Data(7) = Data(7) * U.Units(10).Constant
                 End If
 
-                sw1.Write(Data(4) & ",")
-                sw1.Write(Data(5) & ",")
+                sw1.Write(Data(4).ToString(cult) & ",")
+                sw1.Write(Data(5).ToString(cult) & ",")
 
-                sw1.Write(Format(Data(6), Format2) & ",")
-                sw1.Write(Format(Data(7), Format0) & ",")
+                sw1.Write(Data(6).ToString(Format2, cult) & ",")
+                sw1.Write(Data(7).ToString(Format0, cult) & ",")
 
                 ''''''''''''''''''''''''''''''''''
                 ' GPS Details
@@ -678,22 +680,22 @@ Partial Module SaverX_Module2
                         End If
 
                         sw1.Write(eventTimeStr)
-                        sw1.Write(.Item("Lat") & ",")
-                        sw1.Write(.Item("Lon") & ",")
+                        sw1.Write(Convert.ToString(.Item("Lat"), cult) & ",")
+                        sw1.Write(Convert.ToString(.Item("Lon"), cult) & ",")
                         Data(8) = CType(.Item("Speed"), Single)
                         If UnitsAsDisplayed Then
                             Data(8) = Data(8) * U.Units(8).Constant
                         End If
 
-                        sw1.Write(Data(8) & ",")
-                        sw1.Write(.Item("Heading"))
+                        sw1.Write(Data(8).ToString(cult) & ",")
+                        sw1.Write(Convert.ToString(.Item("Heading"), cult))
                     End With
                 Else
                     sw1.Write(",,,,,")
                 End If
                 ''''''''''''''''''''''''
 
-                OutputX = ",,,,"
+                OutputX = ",,,,,"
 
 
                 Dim Events_QH As New DataView
@@ -706,9 +708,9 @@ Partial Module SaverX_Module2
                         EventID = EventRow("EventID")
                         Events_QH.RowFilter = "EventID = " & EventID
                         If Events_QH.Count > 0 Then
-                            OutputX = "," & Events_QH.Item(0)("Tilt_X")
-                            OutputX = OutputX & "," & Events_QH.Item(0)("Tilt_Y")
-                            OutputX = OutputX & "," & Events_QH.Item(0)("Tilt_Z")
+                            OutputX = "," & Convert.ToString(Events_QH.Item(0)("Tilt_X"), cult)
+                            OutputX = OutputX & "," & Convert.ToString(Events_QH.Item(0)("Tilt_Y"), cult)
+                            OutputX = OutputX & "," & Convert.ToString(Events_QH.Item(0)("Tilt_Z"), cult)
                             OutputX = OutputX & "," & Events_QH.Item(0)("StaticDir")
 
                             If Events_QH.Item(0)("Light") < -28000 Then
@@ -731,6 +733,7 @@ Partial Module SaverX_Module2
             fs1 = Nothing
 
         Catch
+            If fs1 IsNot Nothing Then fs1.Close()
             MsgBox(Err.Description)
         End Try
 
