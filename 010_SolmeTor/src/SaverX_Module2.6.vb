@@ -1,6 +1,7 @@
 Imports System.Xml
 Imports System.IO
 Imports System.Text
+Imports System.Globalization
 Partial Module SaverX_Module2
 
 #Region "KML Export"
@@ -298,11 +299,11 @@ Partial Module SaverX_Module2
         ' The view is taken from the last event written. Heading is that event's heading plus
         ' SideAngle; for example, 90 plus 30 gives 120.
         XW.WriteStartElement("LookAt")
-        XW.WriteElementString("longitude", CStr(ThisLon))
-        XW.WriteElementString("latitude", CStr(ThisLat))
-        XW.WriteElementString("range", CStr(TrailRange))
-        XW.WriteElementString("tilt", CStr(VerticalAngle))
-        XW.WriteElementString("heading", CStr(ThisAngle + SideAngle))
+        XW.WriteElementString("longitude", ThisLon.ToString(CultureInfo.InvariantCulture))
+        XW.WriteElementString("latitude", ThisLat.ToString(CultureInfo.InvariantCulture))
+        XW.WriteElementString("range", TrailRange.ToString(CultureInfo.InvariantCulture))
+        XW.WriteElementString("tilt", VerticalAngle.ToString(CultureInfo.InvariantCulture))
+        XW.WriteElementString("heading", (ThisAngle + SideAngle).ToString(CultureInfo.InvariantCulture))
         XW.WriteEndElement()
 
         ' Closes ScreenOverlay and then the main Folder. The LookAt above sits inside the overlay.
@@ -561,11 +562,11 @@ Partial Module SaverX_Module2
         XW.WriteEndElement()
 
         XW.WriteStartElement("LookAt")
-        XW.WriteElementString("longitude", CStr(ThisLon))
-        XW.WriteElementString("latitude", CStr(ThisLat))
-        XW.WriteElementString("range", CStr(TrailRange))
-        XW.WriteElementString("tilt", CStr(VerticalAngle))
-        XW.WriteElementString("heading", CStr(ThisAngle + SideAngle))
+        XW.WriteElementString("longitude", ThisLon.ToString(CultureInfo.InvariantCulture))
+        XW.WriteElementString("latitude", ThisLat.ToString(CultureInfo.InvariantCulture))
+        XW.WriteElementString("range", TrailRange.ToString(CultureInfo.InvariantCulture))
+        XW.WriteElementString("tilt", VerticalAngle.ToString(CultureInfo.InvariantCulture))
+        XW.WriteElementString("heading", (ThisAngle + SideAngle).ToString(CultureInfo.InvariantCulture))
         XW.WriteEndElement()
 
         XW.WriteEndElement()
@@ -707,18 +708,20 @@ Partial Module SaverX_Module2
         XW.WriteElementString("extrude", "1")
         XW.WriteElementString("altitudeMode", "relativeToGround")
         ' KML requires the order longitude, latitude, altitude.
-        Coordinates = CStr(R.Item("Lon") & "," & R.Item("Lat") & "," & Elevation)
+        Coordinates = Convert.ToString(R.Item("Lon"), CultureInfo.InvariantCulture) & "," & _
+                      Convert.ToString(R.Item("Lat"), CultureInfo.InvariantCulture) & "," & _
+                      Elevation.ToString(CultureInfo.InvariantCulture)
         XW.WriteElementString("coordinates", Coordinates)
         XW.WriteEndElement()
         '
         XW.WriteStartElement("LookAt")
-        XW.WriteElementString("longitude", CStr(R.Item("Lon")))
-        XW.WriteElementString("latitude", CStr(R.Item("Lat")))
-        XW.WriteElementString("range", CStr(TrailRange))
-        XW.WriteElementString("tilt", CStr(VerticalAngle))
+        XW.WriteElementString("longitude", Convert.ToString(R.Item("Lon"), CultureInfo.InvariantCulture))
+        XW.WriteElementString("latitude", Convert.ToString(R.Item("Lat"), CultureInfo.InvariantCulture))
+        XW.WriteElementString("range", TrailRange.ToString(CultureInfo.InvariantCulture))
+        XW.WriteElementString("tilt", VerticalAngle.ToString(CultureInfo.InvariantCulture))
         ' Each placemark's view uses the event's own heading plus SideAngle, at the same range and
         ' tilt as the final view.
-        XW.WriteElementString("heading", CStr(R.Item("Heading") + SideAngle))
+        XW.WriteElementString("heading", Convert.ToString(R.Item("Heading") + SideAngle, CultureInfo.InvariantCulture))
         XW.WriteEndElement()
 
 
