@@ -229,7 +229,7 @@ Partial Module SaverX_Module2
         ReDim Buf((filestream.Length - 1) / 4)
         Dim index As Integer
         filestream.Seek(0, SeekOrigin.Begin)
-        While filestream.Position < filestream.Length - 4
+        While filestream.Position <= filestream.Length - 4
             Buf(index) = myBinaryReader.ReadSingle
             index += 1
         End While
@@ -431,7 +431,7 @@ Partial Module SaverX_Module2
         myBinaryReader = Nothing
         AttachStream = Nothing
 
-        Return True
+        Return AttachOK
     End Function
 
     Public Sub GetInstrumentAttachment()
