@@ -255,7 +255,7 @@ END_PROC:
                             If SaverAR Is Nothing Then
                                 GotAttach = False
                             Else
-                                BytesToFile("ImageFile1.jpg", SaverAR.fileContent)
+                                BytesToFile("ImageFile1." & S.TripText.ImageFile1.Substring(S.TripText.ImageFile1.Length - 3, 3), SaverAR.fileContent)
                                 GotAttach = True
                             End If
                         End If
@@ -265,7 +265,7 @@ END_PROC:
                             If SaverAR Is Nothing Then
                                 GotAttach = False
                             Else
-                                BytesToFile("ImageFile2.jpg", SaverAR.fileContent)
+                                BytesToFile("ImageFile2." & S.TripText.ImageFile2.Substring(S.TripText.ImageFile2.Length - 3, 3), SaverAR.fileContent)
                                 GotAttach = True
                             End If
                         End If
@@ -438,7 +438,7 @@ ISGOOD:
 
     Public Sub DecodeATD(ByVal FName As String, ByRef UnitDetails As Instrument_Details, ByRef EventCount_Sig As Integer, ByRef EventCount_Timer As Integer, ByRef ISet() As Byte, ByRef Img1() As Byte, ByRef Img2() As Byte)
 
-        Dim ft As FileStream
+        Dim ft As FileStream = Nothing
 
         Try
             ft = New FileStream(FName, FileMode.Open, FileAccess.Read)
@@ -447,12 +447,13 @@ ISGOOD:
             ft.Close()
             ft = Nothing
         Catch
+            If ft IsNot Nothing Then ft.Close()
         End Try
 
     End Sub
 
     Public Sub DecodeATD(ByVal FName As String)
-        Dim ft As FileStream
+        Dim ft As FileStream = Nothing
 
         Try
             ft = New FileStream(FName, FileMode.Open, FileAccess.Read)
@@ -461,6 +462,7 @@ ISGOOD:
             ft.Close()
             ft = Nothing
         Catch
+            If ft IsNot Nothing Then ft.Close()
         End Try
 
     End Sub
@@ -523,7 +525,7 @@ ISGOOD:
                     ReDim Img1(FNlen - 1)
                     ii = ii + 4
                     FS.Read(Img1, 0, Img1.Length)
-                    BytesToFile("ImageFile1." & FName.Substring(FName.Length - 3, 3), Img1)
+                    If FNlen > 0 Then BytesToFile("ImageFile1." & FName.Substring(FName.Length - 3, 3), Img1)
                     ii = ii + Img1.Length
                 End If
             End If
@@ -534,7 +536,7 @@ ISGOOD:
                     ReDim Img2(FNlen - 1)
                     ii = ii + 4
                     FS.Read(Img2, 0, Img2.Length)
-                    BytesToFile("ImageFile2." & FName.Substring(FName.Length - 3, 3), Img2)
+                    If FNlen > 0 Then BytesToFile("ImageFile2." & FName.Substring(FName.Length - 3, 3), Img2)
                     ii = ii + Tbuf.Length
                 End If
             End If
@@ -651,7 +653,7 @@ ISGOOD:
                     ReDim Tbuf(FNlen - 1)
                     ii = ii + 4
                     FS.Read(Tbuf, 0, Tbuf.Length)
-                    BytesToFile("ImageFile1." & FName.Substring(FName.Length - 3, 3), Tbuf)
+                    If FNlen > 0 Then BytesToFile("ImageFile1." & FName.Substring(FName.Length - 3, 3), Tbuf)
                     ii = ii + Tbuf.Length
                 End If
             End If
@@ -662,7 +664,7 @@ ISGOOD:
                     ReDim Tbuf(FNlen - 1)
                     ii = ii + 4
                     FS.Read(Tbuf, 0, Tbuf.Length)
-                    BytesToFile("ImageFile2." & FName.Substring(FName.Length - 3, 3), Tbuf)
+                    If FNlen > 0 Then BytesToFile("ImageFile2." & FName.Substring(FName.Length - 3, 3), Tbuf)
                     ii = ii + Tbuf.Length
                 End If
             End If
@@ -703,9 +705,9 @@ ISGOOD:
 
     ''' <summary>
     ''' Writes the combined file. It starts with bytes 0..9 as a marker, then an Int32 length and
-    ''' the setup XML. Each image file that exists follows as an Int32 length and its bytes. The AT
-    ''' event data comes last with no length and runs to end of file. ATdDecodeToFiles reads this
-    ''' layout back.
+    ''' the setup XML. Each image the setup names follows as an Int32 length and its bytes, length 0
+    ''' when its file is missing. The AT event data comes last with no length and runs to end of
+    ''' file. ATdDecodeToFiles reads this layout back.
     ''' </summary>
     Public Sub Atd_BuildFromFiles(ByVal AtdName As String)
         Dim ms As MemoryStream = New MemoryStream()
@@ -738,6 +740,8 @@ ISGOOD:
                 bufLen = bytes.Length
                 bw.Write(bufLen)
                 ms.Write(bytes, 0, bytes.Length)
+            Else
+                bw.Write(CInt(0))
             End If
         End If
 
@@ -749,6 +753,8 @@ ISGOOD:
                 bufLen = bytes.Length
                 bw.Write(bufLen)
                 ms.Write(bytes, 0, bytes.Length)
+            Else
+                bw.Write(CInt(0))
             End If
         End If
 
@@ -817,7 +823,7 @@ ISGOOD:
         '
         'Decode the ReadBytes....
         '
-        If mode Then
+        If mode = 1 Then
             FS.Seek(10, SeekOrigin.Begin)
             Dim FNlen As Integer = ReadBlockLength(BR, FS)
             Dim Tbuf(FNlen - 1) As Byte
