@@ -106,7 +106,7 @@ Partial Module SaverX_PDF
             Case -15
                 P = 11
             Case -20
-                P = 11
+                P = 12
         End Select
         Return P
     End Function
