@@ -101,7 +101,7 @@ Partial Module SaverX_PDF
         IndexingTable.Columns.Add(InToPT(0.75))
         IndexingTable.Columns.Add(InToPT(0.75))
         IndexingTable.Columns.Add(InToPT(0.75))
-        IndexingTable.Columns.Add(PW - InToPT(1.25 + 7 * 0.75))
+        IndexingTable.Columns.Add(PW - InToPT(1.25 + 9 * 0.75))
 
         '---------------------------- Header -------------------
         DefaultColor = ceTe.DynamicPDF.RgbColor.Navy
