@@ -55,6 +55,7 @@ Partial Module SaverX_PDF
         Dim FormatTemp As String = "f2"
         Dim FormatTime As String = "f0"
         Dim FeetOrMeters As Boolean = True
+        Dim fs As FileStream = Nothing
 
         Try
             ' Any existing file is deleted first, so the report is always written from
@@ -63,7 +64,7 @@ Partial Module SaverX_PDF
                 IO.File.Delete(fName)
             End If
 
-            Dim fs As FileStream = New FileStream(fName, FileMode.Create)
+            fs = New FileStream(fName, FileMode.Create)
             Dim sw As StreamWriter = New StreamWriter(fs)
             Dim bw As BinaryWriter = New BinaryWriter(fs)
             Dim xx(0 To 1) As String
@@ -692,7 +693,7 @@ Partial Module SaverX_PDF
             If gencom.SetupGen.TimerMemoryProtection = 1 Or gencom.SetupGen.TimerMemoryProtection = 2 Then
                 sw.Write("Maximum Temperature Change Rate (" & temperatureUnit & "/hour)")
                 sw.Write("," & Format(MaxTempRate, FormatTemp))
-                If MaxTempRate > healthdefaults.MaxTemperatureRate Then
+                If MaxTempRate > SaverX_Module1.U.TempIncreamentConv_Out(healthdefaults.MaxTemperatureRate) Then
                     sw.Write(",red")
                 Else
                     sw.Write(",")
@@ -1159,6 +1160,7 @@ Partial Module SaverX_PDF
         Catch ex As Exception
             ' Errors are shown to the user and not rethrown, so the caller cannot tell that
             ' the report failed.
+            If fs IsNot Nothing Then fs.Close()
             MsgBox(Err.Description)
         End Try
     End Sub
