@@ -23,13 +23,14 @@ Partial Module SaverX_PDF
         Dim f_0 As String = "f0" 'Format used to display floats, use "0" for integers
         Dim Use_Standardized_Units As Boolean = True
 
+        Dim sw As StreamWriter = Nothing
         Try
             If File.Exists(fName) Then
                 File.Delete(fName)
             End If
 
             Dim fs As New FileStream(fName, FileMode.Create)
-            Dim sw As New StreamWriter(fs)
+            sw = New StreamWriter(fs)
             Dim bw As New BinaryWriter(fs)
 
             '*******************************************
@@ -200,8 +201,8 @@ Partial Module SaverX_PDF
                 sw.Write(First_Event_Time.ToLocalTime & ",")
                 sw.Write(Last_Event_Time.ToLocalTime & ",")
 
-                sw.Write(eventMasterView(0).Item("ShipFrom") & ",")
-                sw.Write(eventMasterView(0).Item("ShipTo") & ",")
+                sw.Write("""" & Replace(eventMasterView(0).Item("ShipFrom") & "", """", """""") & """,")
+                sw.Write("""" & Replace(eventMasterView(0).Item("ShipTo") & "", """", """""") & """,")
 
                 'The setup temperature limits are converted to absolute values in Deg C,
                 'that is the way we always store these values internally in the database.
@@ -567,9 +568,9 @@ Partial Module SaverX_PDF
                     Next
 
                     ' If no channel is in a dynamic group, Item5, Item6 and Item7 stay empty, and
-                    ' an empty RowFilter matches every row. All three counts then equal the event
-                    ' count, and the status comes out GREEN.
-                    NewTempViewSortedByChannelMaxDesc.RowFilter = Item5
+                    ' an empty RowFilter matches every row. The alarm and warning filters then
+                    ' match no row, and every event counts as acceptable.
+                    NewTempViewSortedByChannelMaxDesc.RowFilter = IIf(Item5.Length > 0, Item5, "1 = 0")
                     NumAlarms = NewTempViewSortedByChannelMaxDesc.Count
 
 
@@ -579,7 +580,7 @@ Partial Module SaverX_PDF
                     ' The filters are evaluated per event across channels, so an event with one
                     ' channel in warning and another in alarm matches both Item5 and Item6. These
                     ' counts can overlap.
-                    NewTempViewSortedByChannelMaxDesc.RowFilter = Item6
+                    NewTempViewSortedByChannelMaxDesc.RowFilter = IIf(Item6.Length > 0, Item6, "1 = 0")
                     NumWarnings = NewTempViewSortedByChannelMaxDesc.Count
 
 
@@ -630,6 +631,7 @@ Partial Module SaverX_PDF
         Catch
             ' Any failure above, including the row-0 and Find lookups, ends here. The user then
             ' sees only the error text.
+            If sw IsNot Nothing Then sw.Close()
             MsgBox(Err.Description)
         End Try
 
