@@ -126,7 +126,7 @@ Partial Module SaverX_PDF
         DataTable.Columns.Add(InToPT(0.75))                 ' Channel 7
         DataTable.Columns.Add(InToPT(0.75))                 ' Channel 8
         DataTable.Columns.Add(InToPT(0.75))                 ' Channel 9
-        DataTable.Columns.Add(PageWidth - InToPT(6.5))      ' need to neutralize width
+        DataTable.Columns.Add(PageWidth - InToPT(8))      ' need to neutralize width
 
         ' Add table headings
         BColor = RgbColor.Navy
