@@ -163,7 +163,7 @@ Partial Module SaverX_PDF
         SumTable.Columns.Add(InToPT(0.75))
         SumTable.Columns.Add(InToPT(0.75))
         ' The last column takes whatever page width is left.
-        SumTable.Columns.Add(PageWidth - InToPT(6.5))
+        SumTable.Columns.Add(PageWidth - InToPT(8.0))
         rColor = RgbColor.Navy
         SumRow = Table_AddRow(SumTable, rColor)
         SumRow.CellDefault.TextColor = RgbColor.White
