@@ -99,7 +99,7 @@ Partial Module SaverX_PDF
 
         title = "Acceleration Max"
         collect(0) = title
-        collect(1) = Format(LevelValue, "f2") + " " + U.Units(0).Label
+        collect(1) = Format(LevelValue * U.Units(0).Constant, "f2") + " " + U.Units(0).Label
         If DMethodID = 0 Then
             ' SIGNAL
             collect(2) = "Signal "
@@ -135,7 +135,7 @@ Partial Module SaverX_PDF
 
         title = "PSD RMS Max"
         collect(0) = title
-        collect(1) = Format(LevelValue, "f2") + " " + U.Units(0).Label
+        collect(1) = Format(LevelValue * U.Units(0).Constant, "f2") + " " + U.Units(0).Label
         If DMethodID = 0 Then
             collect(2) = "Signal " ' SIGNAL
         Else
@@ -188,8 +188,9 @@ Partial Module SaverX_PDF
 
         rowh = tempRow.ActualRowHeight
 
-        ' In an ascending DataView sort, null values come first, so Item(0) is a null row if any
-        ' matching row lacks a Temperature. The same holds for RH below.
+        ' An ascending DataView sort puts null values first, so rows without a Temperature are
+        ' left out here. The same holds for RH below.
+        DefaultView.RowFilter = Filter + " AND Temperature IS NOT NULL "
         DefaultView.Sort = "Temperature Asc"
         LevelValue = DefaultView.Item(0)("Temperature")
         DTime = DefaultView.Item(0)("EventTime")
@@ -221,6 +222,7 @@ Partial Module SaverX_PDF
 
         'Relative Humidity
 
+        DefaultView.RowFilter = Filter + " AND RH IS NOT NULL "
         DefaultView.Sort = "RH Desc"
         LevelValue = DefaultView.Item(0)("RH")
         DTime = DefaultView.Item(0)("EventTime")
@@ -345,6 +347,11 @@ Partial Module SaverX_PDF
         tempRow.Cells.Add(collect(0))
         tempRow.Cells.Add(collect(1))
         tempRow.Cells.Add(collect(2))
+
+        If tc = 0 Then
+            PDF_TableToPage(myPDF, LogoImage, "Report - Impact Intensity", PNumber, th, t)
+            Exit Sub
+        End If
 
         If color Is ceTe.DynamicPDF.RgbColor.White Then
             color = ceTe.DynamicPDF.RgbColor.WhiteSmoke
