@@ -76,8 +76,7 @@ Partial Module SaverX_PDF
         Table1.Columns.Add(PageWidth - InToPT(4.25))
 
         ' EvMax is the count under the base filter alone, and every percentage below divides by
-        ' it. With no events, Count / EvMax is 0 / 0 in Double, which gives NaN rather than an
-        ' exception.
+        ' it. With no events the divisor is taken as 1, so every share shows as zero.
         EvMax = ImpactDV.Count
 
         '   Table 1.1 : Header Row for Table 1.1 Impact Direction Overview
@@ -101,17 +100,17 @@ Partial Module SaverX_PDF
         ' Events whose ImpactDir starts with none of the three words still count in EvMax. The
         ' shares can then sum below 100, and rounding with "f0" can also keep the shown total off
         ' 100.
-        Items(0) = CSng(ImpactDV.Count / EvMax * 100)
+        Items(0) = CSng(ImpactDV.Count / Math.Max(EvMax, 1) * 100)
         ' Stats_AccVel reads whatever the view currently selects, so RowFilter must be set before
         ' each call. Results(0) to (2) line up with the Flat, Edge and Corner columns.
         Stats_AccVel(DS, ImpactDV, Results(0), StatsAcc, StatsVel)
 
         ImpactDV.RowFilter = ImpactFilter & " AND ImpactDir LIKE 'Edge%'"
-        Items(1) = CSng(ImpactDV.Count / EvMax * 100)
+        Items(1) = CSng(ImpactDV.Count / Math.Max(EvMax, 1) * 100)
         Stats_AccVel(DS, ImpactDV, Results(1), StatsAcc, StatsVel)
 
         ImpactDV.RowFilter = ImpactFilter & " AND ImpactDir LIKE 'Corner%'"
-        Items(2) = CSng(ImpactDV.Count / EvMax * 100)
+        Items(2) = CSng(ImpactDV.Count / Math.Max(EvMax, 1) * 100)
         Stats_AccVel(DS, ImpactDV, Results(2), StatsAcc, StatsVel)
 
         ' Data rows fill only the first four columns. The fifth column is taken by the chart cell
@@ -299,6 +298,7 @@ Partial Module SaverX_PDF
         TG.PlotPieLabel(PlotType, G, NR, LegendArray, Items, 0, 2)
 
         Dim p1 As New Image(MyBMP, 0, 0)
+        G.Dispose()
 
         ' Rows(0) is the header and Rows(1) is the Number of Events row. That row already has four
         ' cells, so the image becomes Cells(4). Adding cells to that row earlier would shift this
@@ -352,27 +352,27 @@ Partial Module SaverX_PDF
         ImpactDV.RowFilter = ImpactFilter & " AND (ImpactDir LIKE 'Flat - Bottom%' OR ImpactDir LIKE 'Edge - Bottom%' OR ImpactDir LIKE 'Corner - Bottom%')"
         ' Table1 already holds its values as formatted text, and p1 holds the first chart.
         ' Overwriting Items and Results from here on does not change Table1.
-        Items(0) = CSng(ImpactDV.Count / EvMax * 100)
+        Items(0) = CSng(ImpactDV.Count / Math.Max(EvMax, 1) * 100)
         Stats_AccVel(DS, ImpactDV, Results(0), StatsAcc, StatsVel)
 
         ImpactDV.RowFilter = ImpactFilter & " AND (ImpactDir LIKE 'Flat - Top%' OR ImpactDir LIKE 'Edge - Top%' OR ImpactDir LIKE 'Corner - Top%')"
-        Items(1) = CSng(ImpactDV.Count / EvMax * 100)
+        Items(1) = CSng(ImpactDV.Count / Math.Max(EvMax, 1) * 100)
         Stats_AccVel(DS, ImpactDV, Results(1), StatsAcc, StatsVel)
 
         ImpactDV.RowFilter = ImpactFilter & " AND (ImpactDir LIKE 'Flat - Front%' OR ImpactDir LIKE 'Edge - Front%' OR ImpactDir LIKE 'Corner - Front%')"
-        Items(2) = CSng(ImpactDV.Count / EvMax * 100)
+        Items(2) = CSng(ImpactDV.Count / Math.Max(EvMax, 1) * 100)
         Stats_AccVel(DS, ImpactDV, Results(2), StatsAcc, StatsVel)
 
         ImpactDV.RowFilter = ImpactFilter & " AND (ImpactDir LIKE 'Flat - Back%' OR ImpactDir LIKE 'Edge - Back%' OR ImpactDir LIKE 'Corner - Back%')"
-        Items(3) = CSng(ImpactDV.Count / EvMax * 100)
+        Items(3) = CSng(ImpactDV.Count / Math.Max(EvMax, 1) * 100)
         Stats_AccVel(DS, ImpactDV, Results(3), StatsAcc, StatsVel)
 
         ImpactDV.RowFilter = ImpactFilter & " AND (ImpactDir LIKE 'Flat - Left%' OR ImpactDir LIKE 'Edge - Left%' OR ImpactDir LIKE 'Corner - Left%')"
-        Items(4) = CSng(ImpactDV.Count / EvMax * 100)
+        Items(4) = CSng(ImpactDV.Count / Math.Max(EvMax, 1) * 100)
         Stats_AccVel(DS, ImpactDV, Results(4), StatsAcc, StatsVel)
 
         ImpactDV.RowFilter = ImpactFilter & " AND (ImpactDir LIKE 'Flat - Right%' OR ImpactDir LIKE 'Edge - Right%' OR ImpactDir LIKE 'Corner - Right%')"
-        Items(5) = CSng(ImpactDV.Count / EvMax * 100)
+        Items(5) = CSng(ImpactDV.Count / Math.Max(EvMax, 1) * 100)
         Stats_AccVel(DS, ImpactDV, Results(5), StatsAcc, StatsVel)
 
 
@@ -582,6 +582,7 @@ Partial Module SaverX_PDF
         TG.PlotPieLabel(PlotType, G, NR, LegendArray, Items, 0, 5)
 
         Dim p2 As New Image(MyBMP, 0, 0)
+        G.Dispose()
 
 
         ' Rows(1) already has seven cells (label plus six faces), so the image becomes Cells(7).
