@@ -76,8 +76,8 @@ Partial Module SaverX_PDF
         ' with a trailing % matches on the prefix.
         dv.RowFilter = MyEventFilter & " AND ImpactDir LIKE 'Flat%'"
         ' This is a share of all filtered events; for example, 12 flat events out of 48 gives 25.
-        ' With Depth = 0 the floating division gives NaN, not an exception. The three shares total
-        ' 100 only when every ImpactDir starts with Flat, Edge or Corner.
+        ' With Depth = 0 the floating division gives NaN, so the shares are then set to 0. The
+        ' three shares total 100 only when every ImpactDir starts with Flat, Edge or Corner.
         Pct(0) = dv.Count / Depth * 100
         ' Stats_Drop runs against the current filter, so it must be called before RowFilter
         ' changes again.
@@ -88,6 +88,7 @@ Partial Module SaverX_PDF
         dv.RowFilter = MyEventFilter & " AND ImpactDir LIKE 'Corner%'"
         Pct(2) = dv.Count / Depth * 100
         Call Stats_Drop(DS, dv, Sum(2), aUData)
+        If Depth = 0 Then Array.Clear(Pct, 0, Pct.Length)
 
         rr0 = Table_AddRow(tabA, WhiteSmoke)
         rr0.Cells.Add("Number of Events")
@@ -271,6 +272,7 @@ Partial Module SaverX_PDF
         dv.RowFilter = MyEventFilter & " AND (ImpactDir LIKE 'Flat - Right%' OR ImpactDir LIKE 'Edge - Right%' OR ImpactDir LIKE 'Corner - Right%')"
         Pct(5) = dv.Count / Depth * 100
         Call Stats_Drop(DS, dv, Sum(5), aUData)
+        If Depth = 0 Then Array.Clear(Pct, 0, Pct.Length)
 
         rr0 = Table_AddRow(tabB, WhiteSmoke)
         rr0.Cells.Add("Number of Events")
@@ -370,6 +372,7 @@ Partial Module SaverX_PDF
 
         ' At the same 240 dpi, 320 x 240 px measures about 1.33 x 1 in, half the overview chart in
         ' each direction.
+        gr.Dispose()
         Bmp = New Bitmap(320, 240)
 
         Call GraphInitBmp(g, False, Bmp, gr, ImageBounds)
@@ -397,6 +400,7 @@ Partial Module SaverX_PDF
         g.PlotPie(FieldType, gr, ImageBounds, PieColors, Pct, 0, 5)
         g.PlotPieLabel(FieldType, gr, ImageBounds, PieLabels, Pct, 0, 5)
         curImage = New Image(Bmp, 0, 0)
+        gr.Dispose()
         tabB.Rows(1).Cells.Add(curImage)
         ' This uses the same placement as the overview chart. Row 1 holds the label and six
         ' counts, so the chart is cell index 7.
