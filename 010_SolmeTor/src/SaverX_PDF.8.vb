@@ -296,6 +296,7 @@ Partial Module SaverX_PDF
         ' Only rPercent(0) to rPercent(2) are filled, so the other entries stay at 0.
         GW.PlotPie(p, g, r_bounds, colors, rPercent, 0, 2)
         GW.PlotPieLabel(p, g, r_bounds, legend_text, rPercent, 0, 2)
+        g.Dispose()
 
         img = New ceTe.DynamicPDF.PageElements.Image(bmp, 0, 0)
 
