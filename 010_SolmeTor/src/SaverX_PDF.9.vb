@@ -327,9 +327,6 @@ Partial Module SaverX_PDF
                 Dim sc1 As GraphScale
 
                 myIMG_Table = New Image(img, 0, 0)
-                myRow.Cells.Add(myIMG_Table)
-
-                myIMG_Table = New Image(img, 0, 0)
                 ' Rows(1) is the "Number of Events" row. A span of 8 covers it through the 95%
                 ' row, so the span must change if statistic rows are added or removed.
                 Col3_header.Rows(1).Cells.Add(myIMG_Table)
@@ -662,7 +659,7 @@ Partial Module SaverX_PDF
                     Dim sc2 As GraphScale
 
                     sc2.Xmin = MapDataE.Group(0).XSpacing
-                    sc2.Xmax = MapDataE.Group(0).XSpacing * MapDataE.Group(0).DataLength - 1
+                    sc2.Xmax = MapDataE.Group(0).XSpacing * (MapDataE.Group(0).DataLength - 1)
                     sc2.Ymin = Scale_PSD.Min
                     sc2.Ymax = Scale_PSD.Max
 
