@@ -1,5 +1,6 @@
 Imports ceTe.DynamicPDF
 Imports ceTe.DynamicPDF.PageElements
+Imports System.Globalization
 
 Partial Module SaverX_PDF
 
@@ -401,27 +402,27 @@ Partial Module SaverX_PDF
 
             'Eng Max
 
-            DVMax.RowFilter = "(CHMax" & X & " > " & DR("Eng_Pos") & ")"
+            DVMax.RowFilter = "(CHMax" & X & " > " & Convert.ToString(DR("Eng_Pos"), CultureInfo.InvariantCulture) & ")"
             Summary(2, X, 0) = DVMax.Count
 
             'Stat Max
-            DVMax.RowFilter = "(CHMax" & X & " > " & DR("Stat_Pos") & ") and (CHMax" & X & " <= " & DR("Eng_Pos") & ")"
+            DVMax.RowFilter = "(CHMax" & X & " > " & Convert.ToString(DR("Stat_Pos"), CultureInfo.InvariantCulture) & ") and (CHMax" & X & " <= " & Convert.ToString(DR("Eng_Pos"), CultureInfo.InvariantCulture) & ")"
             Summary(1, X, 0) = DVMax.Count
 
             'Okay Max
-            DVMax.RowFilter = "(CHMax" & X & " <= " & DR("Stat_Pos") & ")"
+            DVMax.RowFilter = "(CHMax" & X & " <= " & Convert.ToString(DR("Stat_Pos"), CultureInfo.InvariantCulture) & ")"
             Summary(0, X, 0) = DVMax.Count
 
             'Okay Min
-            DVMin.RowFilter = "(CHMin" & X & " >= " & DR("Stat_Neg") & ")"
+            DVMin.RowFilter = "(CHMin" & X & " >= " & Convert.ToString(DR("Stat_Neg"), CultureInfo.InvariantCulture) & ")"
             Summary(0, X, 1) = DVMin.Count
 
             'Stat Min
-            DVMin.RowFilter = "(CHMin" & X & " < " & DR("Stat_Neg") & ") and (CHMin" & X & " >= " & DR("Eng_Neg") & ")"
+            DVMin.RowFilter = "(CHMin" & X & " < " & Convert.ToString(DR("Stat_Neg"), CultureInfo.InvariantCulture) & ") and (CHMin" & X & " >= " & Convert.ToString(DR("Eng_Neg"), CultureInfo.InvariantCulture) & ")"
             Summary(1, X, 1) = DVMin.Count
 
             'Eng Min
-            DVMin.RowFilter = "(CHMin" & X & " < " & DR("Eng_Neg") & ")"
+            DVMin.RowFilter = "(CHMin" & X & " < " & Convert.ToString(DR("Eng_Neg"), CultureInfo.InvariantCulture) & ")"
             Summary(2, X, 1) = DVMin.Count
 
         Next
