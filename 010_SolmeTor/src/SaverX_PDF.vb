@@ -235,7 +235,7 @@ Partial Module SaverX_PDF
         table_1.Columns.Add(SaverX_PDF.InToPT(0.75))
         table_1.Columns.Add(SaverX_PDF.InToPT(0.75))
         table_1.Columns.Add(SaverX_PDF.InToPT(0.75))
-        table_1.Columns.Add(PageWidth - SaverX_PDF.InToPT(6.5))
+        table_1.Columns.Add(PageWidth - SaverX_PDF.InToPT(7.25))
 
         ' Set the default color
         table_color = ceTe.DynamicPDF.RgbColor.Navy
@@ -494,21 +494,21 @@ Partial Module SaverX_PDF
             CHState_dr = ch_dv.Item(ss_rowindex)
 
             'Positives
-            accel_dv.RowFilter = "(CHMax" & CStr(SearchCH) & " > " & CHState_dr.Item("Eng_Pos") & ")"
+            accel_dv.RowFilter = "(CHMax" & CStr(SearchCH) & " > " & Convert.ToString(CHState_dr.Item("Eng_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
             testarr(2, SearchCH, 0) = accel_dv.Count
 
-            accel_dv.RowFilter = "(CHMax" & CStr(SearchCH) & " > " & CHState_dr.Item("Stat_Pos") & ") and (CHMax" & SearchCH & " <= " & CHState_dr.Item("Eng_Pos") & ")"
+            accel_dv.RowFilter = "(CHMax" & CStr(SearchCH) & " > " & Convert.ToString(CHState_dr.Item("Stat_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ") and (CHMax" & SearchCH & " <= " & Convert.ToString(CHState_dr.Item("Eng_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
             testarr(1, SearchCH, 0) = accel_dv.Count
-            accel_dv.RowFilter = "(CHMax" & CStr(SearchCH) & " <= " & CHState_dr.Item("Stat_Pos") & ")"
+            accel_dv.RowFilter = "(CHMax" & CStr(SearchCH) & " <= " & Convert.ToString(CHState_dr.Item("Stat_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
             testarr(0, SearchCH, 0) = accel_dv.Count
 
             'Negatives
-            accel_dv.RowFilter = "(CHMin" & CStr(SearchCH) & " >= " & CHState_dr.Item("Stat_Neg") & ")"
+            accel_dv.RowFilter = "(CHMin" & CStr(SearchCH) & " >= " & Convert.ToString(CHState_dr.Item("Stat_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
             testarr(0, SearchCH, 1) = accel_dv.Count
 
-            accel_dv.RowFilter = "(CHMin" & CStr(SearchCH) & " < " & CHState_dr.Item("Stat_Neg") & ") and (CHMin" & SearchCH & " >= " & CHState_dr.Item("Eng_Neg") & ")"
+            accel_dv.RowFilter = "(CHMin" & CStr(SearchCH) & " < " & Convert.ToString(CHState_dr.Item("Stat_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ") and (CHMin" & SearchCH & " >= " & Convert.ToString(CHState_dr.Item("Eng_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
             testarr(1, SearchCH, 1) = accel_dv.Count
-            accel_dv.RowFilter = "(CHMin" & CStr(SearchCH) & " < " & CHState_dr.Item("Eng_Neg") & ")"
+            accel_dv.RowFilter = "(CHMin" & CStr(SearchCH) & " < " & Convert.ToString(CHState_dr.Item("Eng_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
             testarr(2, SearchCH, 1) = accel_dv.Count
 
         Next
