@@ -22,6 +22,8 @@ Partial Module SaverX_PDF
         Dim fmat As String = "f2"
         Dim fmat0 As String = "f0"
         Dim noMultiSheets As Boolean = True
+        Dim s As FileStream = Nothing
+        Dim SW As StreamWriter = Nothing
 
 
         Try
@@ -31,7 +33,6 @@ Partial Module SaverX_PDF
             Dim burstLevel As String
             Dim idx As Integer
             Dim str As String
-            Dim s As FileStream
             Dim bin As BinaryWriter
             Dim r As DataRow
             Dim dt As DataTable
@@ -76,7 +77,6 @@ Partial Module SaverX_PDF
             Dim DV_Max As DataView
             Dim dvEvent As DataView
             Dim filter As String
-            Dim SW As StreamWriter
 
             Dim SensorWord As String
             Dim EventID As Integer
@@ -727,6 +727,12 @@ Partial Module SaverX_PDF
         Catch
 
             MsgBox(Err.Description)
+
+            If SW IsNot Nothing Then
+                SW.Close()
+            ElseIf s IsNot Nothing Then
+                s.Close()
+            End If
 
         End Try
 
