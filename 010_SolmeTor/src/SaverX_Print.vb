@@ -77,6 +77,8 @@ Module SaverX_Print
         End If
 
         'Free up resources.
+        CompLogo.Dispose()
+        MyStream.Dispose()
         CompLogo = Nothing
         font = Nothing
 
@@ -454,6 +456,7 @@ Module SaverX_Print
             End If
 
             G.DrawImage(Image, PrnR(0).X, PrnR(0).Y, ImgWidth, ImgHeight)
+            Image.Dispose()
 
         End If
 
@@ -485,6 +488,7 @@ Module SaverX_Print
             End If
 
             G.DrawImage(Image, PrnR(0).X, PrnR(0).Y, ImgWidth, ImgHeight)
+            Image.Dispose()
 
         End If
 
@@ -1556,8 +1560,8 @@ Module SaverX_Print
                                 PrintC.Col(1).Text = "Combined"
                         End Select
 
-                        Dim AvgValue As Single = Analysis_PSDrms(QHUD(UDndx).Group(0).CH(PrnCh).Y, QHUD(UDndx).Group(1).XSpacing) * U.Units(0).Constant
-                        Dim UEValue As Single = Analysis_PSDrms(QHUD(UDndx).Group(1).CH(PrnCh).Y, QHUD(UDndx).Group(0).XSpacing) * U.Units(0).Constant
+                        Dim AvgValue As Single = Analysis_PSDrms(QHUD(UDndx).Group(0).CH(PrnCh).Y, QHUD(UDndx).Group(0).XSpacing) * U.Units(0).Constant
+                        Dim UEValue As Single = Analysis_PSDrms(QHUD(UDndx).Group(1).CH(PrnCh).Y, QHUD(UDndx).Group(1).XSpacing) * U.Units(0).Constant
                         Dim LEValue As Single = Analysis_PSDrms(QHUD(UDndx).Group(2).CH(PrnCh).Y, QHUD(UDndx).Group(2).XSpacing) * U.Units(0).Constant
 
                         PrintC.Col(2).Text = AvgValue.ToString("f3") & " " & U.Units(0).Label & " rms"      'Column 2
@@ -2030,6 +2034,7 @@ Module SaverX_Print
         Dv_DropType.Table = DS.Tables("DropTypes")
 
         Dim CompXY As System.Drawing.PointF
+        Dim FirstRow As Integer = StartRow
 
         ' Paging: StartRow comes in as the first row to print on this page and leaves as the first
         ' row not yet printed, or -1 once every row is done. Example: 25 events with 10 fitting
@@ -2066,7 +2071,7 @@ Module SaverX_Print
 
             '-- Now check that the row and its details will not exceed the bottom margin.
             '***
-            If CurXY.Y + CompXY.Y > MB.Height Then
+            If CurXY.Y + CompXY.Y > MB.Height AndAlso i > FirstRow Then
                 Exit For
             End If
 
@@ -2502,7 +2507,9 @@ Module SaverX_Print
                     Dim ImageGraph As System.Drawing.Bitmap
 
                     If EventPhoto.Length > 1 Then
-                        ImageGraph = New System.Drawing.Bitmap(System.Drawing.Image.FromStream(New System.IO.MemoryStream(EventPhoto)))
+                        Using SrcImage As System.Drawing.Image = System.Drawing.Image.FromStream(New System.IO.MemoryStream(EventPhoto))
+                            ImageGraph = New System.Drawing.Bitmap(SrcImage)
+                        End Using
                         ' The frame width follows the photo's own aspect at the shared height.
                         ' Example: a 1000 x 500 photo at height 160 is 320 wide.
                         PrnR(0).Width = (EventRowHeight / ImageGraph.Height) * ImageGraph.Width
@@ -2512,6 +2519,7 @@ Module SaverX_Print
                     End If
 
                     G.DrawImage(ImageGraph, PrnR(0))
+                    ImageGraph.Dispose()
 
                     G.DrawRectangles(Drawing.Pens.LightGray, PrnR)
                 End If
@@ -2844,6 +2852,7 @@ Module SaverX_Print
                                 End If
                             End If
                             G.FillRectangle(b, r)
+                            b.Dispose()
                         End If
 
                         '** Draw the outline around the cell if requested.
