@@ -344,5 +344,11 @@ Partial Public Class frmATdProcessEvents
         Owner.Enabled = True
     End Sub
 
+    Private Sub frmSXdProcessEvents_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        FormIsLoaded = False
+        If G IsNot Nothing Then G.Dispose()
+        If Bmp IsNot Nothing Then Bmp.Dispose()
+    End Sub
+
 
 End Class
