@@ -24,7 +24,7 @@ Public Class frmAccVel
 
         Me.Text = "Summary - Shock: " & Caption
 
-        UG = New JaldeTro.UGraph
+        If UG Is Nothing Then UG = New JaldeTro.UGraph
         Bmp = New Bitmap(Me.PictureBox1.Width, Me.PictureBox1.Height)
         GraphInitBmp(UG, False, Bmp, g, rect)
 
@@ -76,6 +76,8 @@ Public Class frmAccVel
             If Height < 200 Then Height = 200
             If Width < 300 Then Width = 300
 
+            If g IsNot Nothing Then g.Dispose()
+            If Bmp IsNot Nothing Then Bmp.Dispose()
             Bmp = New Bitmap(Width, Height)
             GraphInitBmp(UG, False, Bmp, g, rect)
             DisplayGraph()
@@ -84,6 +86,7 @@ Public Class frmAccVel
     End Sub
 
     Public Sub SetTraceOnOff(ByVal Chan As Byte, ByVal OnOff As Boolean)
+        If UG Is Nothing Then UG = New JaldeTro.UGraph
         UG.trace.Series(Chan).OnOff = OnOff
 
         ' Before Load finishes, only the flag is stored, and Load's own timer start draws it.
