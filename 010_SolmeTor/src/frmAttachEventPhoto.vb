@@ -90,7 +90,9 @@ Public Class frmAttachEventPhoto
             ' shapes are clipped by CenterImage.
             Dim Scale As Single = .Width / S.Width
             Dim Dummy As IntPtr = Nothing   ' no support to be assigned
+            Dim OldImage As Image = .Image
             .Image = S.GetThumbnailImage(S.Width * Scale, S.Height * Scale, Nothing, Dummy)
+            If OldImage IsNot Nothing Then OldImage.Dispose()
             S.Dispose()
         End With
     End Sub
