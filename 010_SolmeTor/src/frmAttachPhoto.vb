@@ -71,15 +71,15 @@ Public Class frmAttachPhoto
         Dim AttachFFname As String
         If PhotoFName <> "" Then
             ' The stored name only supplies the extension: "trip.jpg" previews "ImageFile1.jpg",
-            ' which must already exist from an earlier selection.
+            ' the copy an earlier selection left, when it is still there.
             AttachFFname = BaseFName & "1." & PhotoFName.Substring(PhotoFName.Length - 3, 3)
-            DisplayPhoto(1, AttachFFname)
+            If System.IO.File.Exists(AttachFFname) Then DisplayPhoto(1, AttachFFname)
         End If
 
         PhotoFName = ImageFileName2
         If PhotoFName <> "" Then
             AttachFFname = BaseFName & "2." & PhotoFName.Substring(PhotoFName.Length - 3, 3)
-            DisplayPhoto(2, AttachFFname)
+            If System.IO.File.Exists(AttachFFname) Then DisplayPhoto(2, AttachFFname)
         End If
 
     End Sub
@@ -136,26 +136,27 @@ Public Class frmAttachPhoto
     End Sub
 
     Private Sub BrowseFiles(ByRef fName As String)
-        Dim openFile As New OpenFileDialog
-        With openFile
-            .AddExtension = True
-            .DefaultExt = "jpg"
-            .Multiselect = False
-            .Filter = "Photo files (*.jpg)|*.jpg"
-            .RestoreDirectory = True
-            If fName <> "" Then
-                .FileName = fName
-            End If
-
-            Dim status As DialogResult = .ShowDialog
-            If status = Windows.Forms.DialogResult.OK Then
-                If System.IO.File.Exists(.FileName) Then
-                    fName = .FileName
-                Else
-                    ' no file  -- do nothing
+        Using openFile As New OpenFileDialog
+            With openFile
+                .AddExtension = True
+                .DefaultExt = "jpg"
+                .Multiselect = False
+                .Filter = "Photo files (*.jpg)|*.jpg"
+                .RestoreDirectory = True
+                If fName <> "" Then
+                    .FileName = fName
                 End If
-            End If
-        End With
+
+                Dim status As DialogResult = .ShowDialog
+                If status = Windows.Forms.DialogResult.OK Then
+                    If System.IO.File.Exists(.FileName) Then
+                        fName = .FileName
+                    Else
+                        ' no file  -- do nothing
+                    End If
+                End If
+            End With
+        End Using
     End Sub
 
     ''' <summary>
@@ -182,7 +183,9 @@ Public Class frmAttachPhoto
             ' thumbnail.
             Dim Scale As Single = .Width / S.Width
             Dim Dummy As IntPtr = Nothing   ' no support to be assigned
+            Dim OldImage As Image = .Image
             .Image = S.GetThumbnailImage(S.Width * Scale, S.Height * Scale, Nothing, Dummy)
+            If OldImage IsNot Nothing Then OldImage.Dispose()
             ' Disposing releases the hold the Bitmap keeps on the copy, which a later File.Copy
             ' over the same name needs.
             S.Dispose()
@@ -233,6 +236,7 @@ Public Class frmAttachPhoto
                         Rslt = S.SaverX_Com_SetupSend_AT_note(ByteArray)
                         If Rslt <> 0 Then Exit For
                     Next
+                    Dim SetupRslt As Integer = Rslt
                     ' Did any photo come with it too?
                     Dim PhotoFName As String = S.TripText.ImageFile1
                     Dim AttachFFname As String
@@ -259,6 +263,7 @@ Public Class frmAttachPhoto
                             Next
                         End If
                     End If
+                    If SetupRslt = 0 Then Rslt = 0
 
                 Case Else
                     ' One-byte placeholder. SendLen is taken after AttachmentBuildFromFiles so it
@@ -275,8 +280,8 @@ Public Class frmAttachPhoto
 
             End Select
 
-            ' Rslt holds only the last transfer made. For 50 and 51 that is the second photo's
-            ' send when one was made.
+            ' Rslt holds only the last transfer made. For 50 and 51 it is also zero when the
+            ' setup send failed.
             If Rslt = 0 Then
                 MsgBox("Having Trouble Sending Setup to the Instrument", vbInformation, " Status...")
             End If
