@@ -87,6 +87,8 @@ Public Class frmDataDistribution
             If H < 200 Then H = 200
             If W < 300 Then W = 300
 
+            If g IsNot Nothing Then g.Dispose()
+            If Bmp IsNot Nothing Then Bmp.Dispose()
             Bmp = New Bitmap(W, H)
             GraphInitBmp(UG, False, Bmp, g, rect)
             DisplayGraph()
