@@ -218,6 +218,8 @@ Public Class frmEventCompare
             If w < 300 Then
                 w = 300
             End If
+            If g IsNot Nothing Then g.Dispose()
+            If Bmp IsNot Nothing Then Bmp.Dispose()
             Bmp = New Bitmap(w, h)
             GraphInitBmp(UG, False, Bmp, g, rect)
             DisplayGraph()
@@ -248,6 +250,13 @@ Public Class frmEventCompare
                 Else
                     DisplayMap = DisplayMap And Not (2 ^ Chan)
                 End If
+                For im As Integer = 0 To MyData.Length - 1
+                    If OnOff Then
+                        MyData(im).DisplayMap = MyData(im).DisplayMap Or (2 ^ Chan)
+                    Else
+                        MyData(im).DisplayMap = MyData(im).DisplayMap And Not (2 ^ Chan)
+                    End If
+                Next im
                 UG.trace.Series(Chan).OnOff = OnOff
                 If EditCH = Chan Then
                     If Not OnOff Then
@@ -285,7 +294,6 @@ Public Class frmEventCompare
         Dim Ymin As Single = 0                          'best guess to start 0 turns off data
         Dim mn, mx, x As Single
         Dim mx_loc As Single
-        Dim tempd As Single
 
         Dim tempymax, tempymin As Single
         Dim tempmax_loc As Single
@@ -319,16 +327,17 @@ Public Class frmEventCompare
                     End If
                     ' Inverting negates and swaps the extremes, e.g. max 5 and min -2 become max 2
                     ' and min -5.
+                    mx = tempymax
+                    mn = tempymin
                     If MyData(i).DisplayInvert Then
-                        tempd = tempymax
-                        tempymax = tempymin * -1
-                        tempymin = tempd * -1
+                        mx = tempymin * -1
+                        mn = tempymax * -1
                     End If
-                    If tempymax > Ymax Then
-                        Ymax = tempymax
+                    If mx > Ymax Then
+                        Ymax = mx
                     End If
-                    If tempymin < Ymin Then
-                        Ymin = tempymin
+                    If mn < Ymin Then
+                        Ymin = mn
                     End If
                 Next ch
             End If
