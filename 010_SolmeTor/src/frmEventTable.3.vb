@@ -381,14 +381,15 @@ Partial Public Class frmEventTable
             End If
         ElseIf e.Row.Table.HierarchyLevel = 1 Then
             Me.Cursor = Cursors.WaitCursor
-            ' This uses the EventID saved by the last selection, not an ID read from the row being
-            ' expanded. The selection must already have been handled for the right photos to load.
-            Dim dtt As DataTable = myDB.ReadEventPhoto(EventID)
+            ' This reads the EventID from the row being expanded, so the photos loaded belong to
+            ' that row whatever the current selection.
+            Dim rowEvID As Integer = e.Row.Cells("EventID").Value
+            Dim dtt As DataTable = myDB.ReadEventPhoto(rowEvID)
 
             For Each dr As DataRow In dtt.Rows
                 ' Imported rows are added to EventsPhotos. RowCollapsed removes them using the
-                ' same EventID, so expand and collapse must see the same EventID for the photos to
-                ' be released. A photo added while the row was collapsed is already there.
+                ' EventID read from the same row, so the photos are released when it collapses. A
+                ' photo added while the row was collapsed is already there.
                 If dsM.Tables("EventsPhotos").Rows.Find(dr("EventPhotoID")) Is Nothing Then dsM.Tables("EventsPhotos").ImportRow(dr)
             Next
 
@@ -403,8 +404,9 @@ Partial Public Class frmEventTable
         If e.Row.Table.HierarchyLevel = 1 Then
             Me.Cursor = Cursors.WaitCursor
             Dim dv As New DataView(dsM.Tables("EventsPhotos"))
-            ' The filter matches only the photo rows imported for the current EventID.
-            dv.RowFilter = "EventID=" & EventID
+            ' The filter matches only the photo rows imported for this row's EventID.
+            Dim rowEvID As Integer = e.Row.Cells("EventID").Value
+            dv.RowFilter = "EventID=" & rowEvID
             Dim i As Integer
 
             ' Deleting a row takes it out of this filtered view and shifts the later indexes.
