@@ -463,8 +463,10 @@ Partial Public Class frmEventTable
         ' top-left part.
         If gHeight < 200 Then gHeight = 200
         If gWidth < 300 Then gWidth = 300
+        Dim OldBmp As Bitmap = Bmp(GIndex)
         Bmp(GIndex) = New Bitmap(gWidth, gHeight)
         GraphInitBmp(UG(GIndex), True, Bmp(GIndex), G(GIndex), Rect(GIndex))
+        If OldBmp IsNot Nothing Then OldBmp.Dispose()
         Me.DisplayGraphQH(False)
 
     End Sub
@@ -605,32 +607,48 @@ Partial Public Class frmEventTable
         Dim Bmp As Bitmap
         Dim ms As MemoryStream
         Dim Scale As Single
+        Dim Src As Image
+        Dim OldImg As Image
         ' Data of one byte or less counts as no photo and clears the box.
         If Data.Length > 1 Then
             '-- load photo into memory stream for conversion
             ms = New MemoryStream(Data)
             ' Image.FromStream needs its stream kept open for the image's lifetime. Copying into a
             ' new Bitmap gives one that no longer depends on ms.
-            Bmp = New Bitmap(Bitmap.FromStream(ms))
+            Src = Bitmap.FromStream(ms)
+            Bmp = New Bitmap(Src)
+            Src.Dispose()
+            ms.Dispose()
             ' Scale fits the photo to the box width and keeps its aspect. For example, 1600x1200
             ' in a 200-wide box gives 0.125 and a 200x150 thumbnail.
             Scale = Photo1.Width / Bmp.Width
+            OldImg = Photo1.Image
             Photo1.Image = Bmp.GetThumbnailImage(Bmp.Width * Scale, Bmp.Height * Scale, Nothing, Nothing)
             Bmp.Dispose()
+            If OldImg IsNot Nothing Then OldImg.Dispose()
         Else
+            OldImg = Photo1.Image
             Photo1.Image = Nothing
+            If OldImg IsNot Nothing Then OldImg.Dispose()
         End If
 
         Data = myDB.ReadEventMasterImage(EventMasterID, 2)
         If Data.Length > 1 Then
             '-- load photo into memory stream for conversion
             ms = New MemoryStream(Data)
-            Bmp = New Bitmap(Bitmap.FromStream(ms))
+            Src = Bitmap.FromStream(ms)
+            Bmp = New Bitmap(Src)
+            Src.Dispose()
+            ms.Dispose()
             Scale = Photo2.Width / Bmp.Width
+            OldImg = Photo2.Image
             Photo2.Image = Bmp.GetThumbnailImage(Bmp.Width * Scale, Bmp.Height * Scale, Nothing, Nothing)
             Bmp.Dispose()
+            If OldImg IsNot Nothing Then OldImg.Dispose()
         Else
+            OldImg = Photo2.Image
             Photo2.Image = Nothing
+            If OldImg IsNot Nothing Then OldImg.Dispose()
         End If
     End Sub
 
