@@ -68,7 +68,7 @@ Partial Public Class frmEventTable
                 ' --------------------
                 drE = dsM.Tables("Events").Rows.Find(EventID)
 
-                FC.GraphTypeID = GraphID
+                FC.GraphTypeID = GraphNum
                 FC.DB = myDB
                 FC.DS = dsM
                 FC.Owner = Me
