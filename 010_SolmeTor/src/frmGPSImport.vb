@@ -1,4 +1,5 @@
 Imports SaverXDataReader
+Imports System.Globalization
 
 Partial Public Class frmGPSImport
     Inherits System.Windows.Forms.Form
@@ -59,7 +60,11 @@ Partial Public Class frmGPSImport
             ' The designer limits the offset to -43200..43200 seconds, which is 12 hours either
             ' way. It is added to the GPS time here and to the event time in the other two modes.
             Dim offSet As Integer = Convert.ToInt32(NumericUpDown1.Value)
-            ImportGPS(FileName, EventMasterID, impGPS, offSet)
+            Try
+                ImportGPS(FileName, EventMasterID, impGPS, offSet)
+            Catch ex As Exception
+                MsgBox(ex.ToString)
+            End Try
         End If
         Me.Cursor = Cursors.Default
         Me.Enabled = True
@@ -186,8 +191,8 @@ Partial Public Class frmGPSImport
                     ' The sort is cleared before TimeDiff is written, because writing TimeDiff
                     ' while the view is sorted by it would reorder rows during the For Each.
                     DV.Sort = ""
-                    DV.RowFilter = "FixTime > #" & eventTime.Subtract(timeSpan) & _
-                        "# AND FixTime < #" & eventTime.Add(timeSpan) & "#"
+                    DV.RowFilter = "FixTime > #" & eventTime.Subtract(timeSpan).ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture) & _
+                        "# AND FixTime < #" & eventTime.Add(timeSpan).ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture) & "#"
                     If DV.Count > 0 Then
                         For Each DRV In DV
                             ' Whole seconds, made absolute so a fix before the event and one after
@@ -233,7 +238,7 @@ Partial Public Class frmGPSImport
                     ' GPS1 is the latest fix at or before the event, and GPS2 below is the
                     ' earliest fix at or after it. A fix exactly at the event time becomes both.
                     DV2.Sort = "FixTime DESC"
-                    DV2.RowFilter = "FixTime <= #" & eventTime & "#"
+                    DV2.RowFilter = "FixTime <= #" & eventTime.ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture) & "#"
                     If DV2.Count > 0 Then
                         With DV2(0).Row
                             GPS1.FixTime = .Item("FixTime")
@@ -244,7 +249,7 @@ Partial Public Class frmGPSImport
                         End With
                     End If
                     DV2.Sort = "FixTime ASC"
-                    DV2.RowFilter = "FixTime >= #" & eventTime & "#"
+                    DV2.RowFilter = "FixTime >= #" & eventTime.ToString("MM/dd/yyyy HH:mm:ss", CultureInfo.InvariantCulture) & "#"
                     If DV2.Count > 0 Then
                         With DV2(0).Row
                             GPS2.FixTime = .Item("FixTime")
@@ -256,6 +261,7 @@ Partial Public Class frmGPSImport
                     End If
                     ' When fixes exist on only one side of the event, both ends are that one fix,
                     ' so the estimate uses it as is.
+                    If GPS1.FixTime = Nothing And GPS2.FixTime = Nothing Then Continue For
                     If GPS1.FixTime = Nothing Then GPS1 = GPS2
                     If GPS2.FixTime = Nothing Then GPS2 = GPS1
 
@@ -280,7 +286,7 @@ Partial Public Class frmGPSImport
         Dim oldGPSFix As New SaverXGPS
 
         Try
-            f = New System.IO.FileStream(FName, System.IO.FileMode.Open)
+            f = New System.IO.FileStream(FName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
             r = New System.IO.StreamReader(f, System.Text.Encoding.ASCII)
             ' Seeded so the loop body runs. The loop ends after ReadLine returns Nothing at end of
             ' file.
