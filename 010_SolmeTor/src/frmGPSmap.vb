@@ -167,6 +167,7 @@ Public Class frmGPSmap
             Map1.Refresh()
         End If
 
+        Map1.Enabled = True
         Map1.UseWaitCursor = False
 
         TimerGPSTrack.Enabled = True
@@ -364,6 +365,9 @@ Public Class frmGPSmap
             ' blank.
             EventTypeID = CByte(Rec.Item("EventClassificationID"))
             DrawSymbol(G, EventTypeID, BrushColor, PenColor)
+            G.Dispose()
+            B1.Dispose()
+            P1.Dispose()
             PointSymbol = New PointSymbol(BMP)
 
             pointMapShape = New PointMapShape(Pt, PointSymbol)
@@ -450,6 +454,8 @@ Public Class frmGPSmap
                 G.FillRectangle(B, 4, 0, 8, 14)
 
         End Select
+        B.Dispose()
+        P.Dispose()
 
     End Sub
 
@@ -569,10 +575,15 @@ Public Class frmGPSmap
         G.DrawImage(BMP, SymbolX, y)
         G.DrawString("Over " & L(5).ToString, LableFont, B, TextX, y)
 
+        G1.Dispose()
+        BMP.Dispose()
+        B.Dispose()
+        LableFont.Dispose()
     End Sub
     Private Sub DrawLegend(ByRef BmpIn As Bitmap)
         Dim G As Graphics = Graphics.FromImage(BmpIn)
         DrawLegend(G, 0, 0)
+        G.Dispose()
     End Sub
 
     ''' <summary>
@@ -782,6 +793,8 @@ Public Class frmGPSmap
         Dim BoundingBox As New MapSuite.Geometry.StraightRectangle
         Dim UpperPt As New Geometry.PointShape
         Dim LowerPt As New Geometry.PointShape
+
+        If Me.LatMin > Me.LatMax OrElse Me.LonMin > Me.LonMax Then Exit Sub
 
         'Does the data span a line?
         If Me.LatMin = Me.LatMax Then
