@@ -81,7 +81,11 @@ Public Class frmGatewayShock
                 ComboBox1.Items.RemoveAt(0)
                 ComboBox1.Items.RemoveAt(0)
                 ComboBox1.Items.RemoveAt(0)
-                ComboBox1.SelectedIndex = 0
+                If S.Gateways.ShockRng = 6 Then
+                    ComboBox1.SelectedIndex = 1
+                Else
+                    ComboBox1.SelectedIndex = 0
+                End If
                 ComboBox2.Items.RemoveAt(5)
                 ComboBox2.Items.RemoveAt(4)
                 ComboBox2.Items.RemoveAt(0)
