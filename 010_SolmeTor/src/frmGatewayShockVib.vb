@@ -51,8 +51,10 @@ Public Class frmGatewayShockVib
 
         ' ShockRng is 1-based. A stored range past the list end, such as 5 on model 6 with only
         ' four entries, falls back to the highest entry.
-        If S.Gateways.ShockRng <= ComboBox1.Items.Count Then
-            ComboBox1.SelectedIndex = S.Gateways.ShockRng - 1
+        Dim RngIx As Integer = S.Gateways.ShockRng
+        If TargetInstrument = 50 Or TargetInstrument = 51 Then RngIx = Math.Max(RngIx - 4, 1)
+        If RngIx <= ComboBox1.Items.Count Then
+            ComboBox1.SelectedIndex = RngIx - 1
         Else
             ComboBox1.SelectedIndex = ComboBox1.Items.Count - 1
         End If
