@@ -145,7 +145,7 @@ Public Class frmPhotoImport
                 End If
                 ' Each event replaces the previous filter, so the view only ever holds photos near
                 ' the current event.
-                DVndx.RowFilter = "FixTime > #" & CType(TimeVal2, Date).Subtract(TSpan) & "# AND FixTime < #" & CType(TimeVal2, Date).Add(TSpan) & "#"
+                DVndx.RowFilter = "FixTime > #" & CType(TimeVal2, Date).Subtract(TSpan).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "# AND FixTime < #" & CType(TimeVal2, Date).Add(TSpan).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
 
                 If DVndx.Count > 0 Then    'found filename for Event
                     For Each DRowView In DVndx
@@ -160,7 +160,7 @@ Public Class frmPhotoImport
                     DVndx.Sort = "TimeDiff ASC"
                     FName = DVndx.Item(0)("FileName")
                     PhotoSave(FName, EventID)
-                    Label4.Text = "Event Match Found: " & TimeVal1.ToLocalTime
+                    Label4.Text = "Event Match Found: " & CType(DVndx.Item(0)("FixTime"), Date).ToLocalTime
                 Else
                     Label4.Text = "No Match Found: Event " & TimeVal2
                 End If
@@ -298,6 +298,7 @@ Public Class frmPhotoImport
         ' Starts the plot at X = 41, just right of the 40-pixel navy label strip drawn later on
         ' the same bitmaps.
         GraphRect.X = 41 : BPSDRect.X = 41
+        EventID = DVe.Item(0)("EventID") : Timestamp = DVe.Item(0)("EventTime")
 
         '------------ Loads Photo data/load into DVndx-----------
         For Each DRowView In DVndx
@@ -369,6 +370,7 @@ Public Class frmPhotoImport
             ' Each photo overwrites the same area. The summary panel drawn once above stays on
             ' every frame.
             GB.DrawImage(theBitmapResizeD, 20, 20, 1024, 768)  'draw image on AVIFrameBitmap at location
+            theBitmapResizeD.Dispose()
             FPathOut = "G:\PNG_Frames_1_" & Format(EventID, "0000") & "\"
             If Not IO.Directory.Exists(FPathOut) Then IO.Directory.CreateDirectory(FPathOut)
             ' Frame numbers are zero-padded to 8 digits so the files sort in frame order.
@@ -440,6 +442,7 @@ Public Class frmPhotoImport
         SaverX_Module2.GraphInitBmp(GU, True, BmpTime, GB, GraphRect)
         SaverX_Module2.GraphInitBmp(GS, True, BmpPSD, G1, BPSDRect)
         GraphRect.X = 41 : BPSDRect.X = 41
+        EventID = DVe.Item(0)("EventID") : Timestamp = DVe.Item(0)("EventTime")
 
         '------------ Loads Photo data/load into DVndx-----------
         For Each DRowView In DVndx
@@ -505,6 +508,7 @@ Public Class frmPhotoImport
             Timestamp = DRowView("FixTime")
             theBitmapResizeD = New Bitmap(PhotoFileName)
             GV.DrawImage(theBitmapResizeD, 72, 50, 328, 250)  'draw image on AVIFrameBitmap at location
+            theBitmapResizeD.Dispose()
             FPathOut = "G:\SD_Frames\PNG_Frames_1_Events_" & EventIDText & "\"
             If Not IO.Directory.Exists(FPathOut) Then IO.Directory.CreateDirectory(FPathOut)
             BmpFrame1.Save(FPathOut & "Frame_" & Format(FrameNumber, "00000000") & ".png", System.Drawing.Imaging.ImageFormat.Png)
@@ -537,7 +541,9 @@ Public Class frmPhotoImport
             ' Scales to a width of 640 while keeping the aspect ratio. For example, 2048x1536
             ' gives 0.3125, which is 640x480.
             ScaleFactor = 640 / Bmp1.Width
-            BmpFrame1 = New Bitmap(Bmp1.GetThumbnailImage((Bmp1.Width * ScaleFactor), (Bmp1.Height * ScaleFactor), callBack, IntPtr.Zero))
+            Using Thumb As System.Drawing.Image = Bmp1.GetThumbnailImage((Bmp1.Width * ScaleFactor), (Bmp1.Height * ScaleFactor), callBack, IntPtr.Zero)
+                BmpFrame1 = New Bitmap(Thumb)
+            End Using
             GV = Graphics.FromImage(BmpFrame1)
             GV.DrawImage(BitmapLogo, 0, 0)
             BmpFrame1.Save(FPathOut1 & Format(Count, "0000000000") & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
@@ -546,6 +552,7 @@ Public Class frmPhotoImport
             GB.DrawImage(BitmapLogo1, 0, 0)
             BmpFrame2.Save(FPathOut2 & Format(Count, "00000000") & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
             Count += 1
+            GV.Dispose() : GB.Dispose() : Bmp1.Dispose() : BmpFrame1.Dispose() : BmpFrame2.Dispose()
             Bmp1 = Nothing : BmpFrame1 = Nothing : BmpFrame2 = Nothing
 
         Next
