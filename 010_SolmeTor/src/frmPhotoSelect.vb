@@ -8,9 +8,9 @@ Public Class frmPhotoSelect
         For Each R In DV
             ListBox1.Items.Add(R("FileName"))
         Next
-        ' Throws if DV is empty; it also fires SelectedIndexChanged, which starts the first
+        ' Skipped if DV is empty; selecting fires SelectedIndexChanged, which starts the first
         ' preview.
-        ListBox1.SelectedIndex = 0
+        If ListBox1.Items.Count > 0 Then ListBox1.SelectedIndex = 0
     End Sub
 
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
