@@ -108,9 +108,10 @@ Public Class frmPrintDialog
             If sender Is Button1 Then
                 PrintDoc.Print()
             Else
-                Dim p As New PrintPreviewDialog
-                p.Document = PrintDoc
-                p.ShowDialog()
+                Using p As New PrintPreviewDialog
+                    p.Document = PrintDoc
+                    p.ShowDialog()
+                End Using
             End If
 
         Catch ex As Exception
