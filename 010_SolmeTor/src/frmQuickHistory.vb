@@ -73,6 +73,8 @@ Public Class frmQuickHistory
             ' box is clipped.
             If Height < 200 Then Height = 200
             If Width < 300 Then Width = 300
+            If g IsNot Nothing Then g.Dispose()
+            If Bmp IsNot Nothing Then Bmp.Dispose()
             Bmp = New Bitmap(Width, Height)
             GraphInitBmp(UG, False, Bmp, g, rect)
             DisplayGraph()
@@ -124,7 +126,7 @@ Public Class frmQuickHistory
             End If
             GraphQHTraces(UG, UDqh.Group(0), False, False, Me.PictureBox1.BackColor, g, rect, GS(I), I)
         Else
-            UG.trace.Series(I).OnOff = 1
+            UG.trace.Series(I).OnOff = 0
         End If
     End Sub
 
@@ -134,11 +136,13 @@ Public Class frmQuickHistory
             Dim frm As New frmScaleProperties
             frm.SelectedTab = 0
             frm.ShowDialog()
+            frm.Dispose()
         End If
         If Button Is TB_TProp Then
             Dim frm As New frmTraceProperties
             frm.SelectedTab = 1
             frm.ShowDialog()
+            frm.Dispose()
         End If
         ' Runs for every button, including the toggles, so the graph always redraws.
         Timer1.Enabled = True
