@@ -361,8 +361,8 @@ Public Class frmQuickHistory_Multi
             ' The slider times are converted to UTC and written as #MM/dd/yyyy hh:mm:ss tt# date
             ' literals.
             SQL = SQL & "EventMasterID = " & EventMasterID & " AND " & _
-            "EventTime>=#" & Format$(TEnd.ToUniversalTime, "MM/dd/yyyy hh:mm:ss tt") & "# AND " & _
-            "EventTime <=#" & Format$(TStart.ToUniversalTime, "MM/dd/yyyy hh:mm:ss tt") & "#"
+            "EventTime>=#" & TEnd.ToUniversalTime.ToString("MM/dd/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture) & "# AND " & _
+            "EventTime <=#" & TStart.ToUniversalTime.ToString("MM/dd/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture) & "#"
             RunSQLCommand(SQL, False)
         End If
         ' Deselect clears only the events inside the range and leaves the rest marked.
@@ -373,8 +373,8 @@ Public Class frmQuickHistory_Multi
             Dim SQL As String
             SQL = "UPDATE Events Set Summary=FALSE WHERE "
             SQL = SQL & "EventMasterID = " & EventMasterID & " AND " & _
-            "EventTime>=#" & Format$(TEnd.ToUniversalTime, "MM/dd/yyyy hh:mm:ss tt") & "# AND " & _
-            "EventTime <=#" & Format$(TStart.ToUniversalTime, "MM/dd/yyyy hh:mm:ss tt") & "#"
+            "EventTime>=#" & TEnd.ToUniversalTime.ToString("MM/dd/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture) & "# AND " & _
+            "EventTime <=#" & TStart.ToUniversalTime.ToString("MM/dd/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture) & "#"
             RunSQLCommand(SQL, False)
         End If
         ' Every toolbar action ends in a redraw.
@@ -447,6 +447,8 @@ Public Class frmQuickHistory_Multi
             If H > 0 And W > 0 Then
                 If H < 100 Then H = 100
                 If W < 300 Then W = 300
+                If Not g(GrNDX) Is Nothing Then g(GrNDX).Dispose()
+                If Not Bmp(GrNDX) Is Nothing Then Bmp(GrNDX).Dispose()
                 Bmp(GrNDX) = New Bitmap(W, H)
                 ' Rebinds g and rect to the new bitmap. Drawing through the old Graphics would not
                 ' reach Bmp.
@@ -503,10 +505,10 @@ Public Class frmQuickHistory_Multi
         End If
         ' Clamps run after the push, so the push can be undone. With Maximum = 7200 and T1 dragged
         ' to 7180, T2 becomes 7241, is clamped to 7200, and T1 drops to 7139.
-        If T2 > TrackBar1.Maximum Then T2 = TrackBar1.Maximum
-        If T1 < 0 Then T1 = 0
         If T2 < 61 Then T2 = 61
         If T1 > (TrackBar1.Maximum - 61) Then T1 = TrackBar1.Maximum - 61
+        If T2 > TrackBar1.Maximum Then T2 = TrackBar1.Maximum
+        If T1 < 0 Then T1 = 0
 
         ' Values are written back only when changed.
         If T1 <> TrackBar1.Value Then TrackBar1.Value = T1
