@@ -110,64 +110,69 @@ Public Class frmReportBuilder
         CB_Strm = rscAssembly.GetManifestResourceStream("SolmeTor.ALTEMEX-LOGO-LARGE2.png")
         b = New Bitmap(CB_Strm)
         Dim img As New ceTe.DynamicPDF.PageElements.Image(b, 0, 0, 0.42)
+        Try
 
 
-        'Build the Event Master Filter String
-        Dim vrow As DataRowView
-        EM_Filter = ""
-        ' Relies on column 0 of the list table being EventMasterID. For trips 3 and 7 the result
-        ' is "(EventMasterID=3 OR EventMasterID=7 )".
-        For Each vrow In ListBox1.SelectedItems
-            If EM_Filter.Length > 0 Then EM_Filter &= " OR "
-            EM_Filter = EM_Filter & "EventMasterID=" & vrow.Item(0) & " "
-        Next
-        EM_Filter = "(" & EM_Filter & ")"
+            'Build the Event Master Filter String
+            Dim vrow As DataRowView
+            EM_Filter = ""
+            ' Relies on column 0 of the list table being EventMasterID. For trips 3 and 7 the result
+            ' is "(EventMasterID=3 OR EventMasterID=7 )".
+            For Each vrow In ListBox1.SelectedItems
+                If EM_Filter.Length > 0 Then EM_Filter &= " OR "
+                EM_Filter = EM_Filter & "EventMasterID=" & vrow.Item(0) & " "
+            Next
+            EM_Filter = "(" & EM_Filter & ")"
 
-        'Call the Report Sections...
-        If TreeView1.Nodes(0).Checked = True Then SaverX_PDF.Report_QuickReport(doc, img, pageNo, EM_Filter, db, DS)
+            'Call the Report Sections...
+            If TreeView1.Nodes(0).Checked = True Then SaverX_PDF.Report_QuickReport(doc, img, pageNo, EM_Filter, db, DS)
 
-        ' The sections are added to the document in the order of these checks.
-        If TreeView1.Nodes(1).Checked = True Then SaverX_PDF.Report_Shock(doc, img, pageNo, EM_Filter, db, DS)
+            ' The sections are added to the document in the order of these checks.
+            If TreeView1.Nodes(1).Checked = True Then SaverX_PDF.Report_Shock(doc, img, pageNo, EM_Filter, db, DS)
 
-        If TreeView1.Nodes(2).Checked = True Then SaverX_PDF.Report_ImpactDir(doc, img, pageNo, EM_Filter, db, DS)
+            If TreeView1.Nodes(2).Checked = True Then SaverX_PDF.Report_ImpactDir(doc, img, pageNo, EM_Filter, db, DS)
 
-        If TreeView1.Nodes(3).Checked = True Then SaverX_PDF.Report_VibDir(doc, img, pageNo, EM_Filter, db, DS)
+            If TreeView1.Nodes(3).Checked = True Then SaverX_PDF.Report_VibDir(doc, img, pageNo, EM_Filter, db, DS)
 
-        If TreeView1.Nodes(4).Checked = True Then
+            If TreeView1.Nodes(4).Checked = True Then
 
-            'Get the CPS Search Criteria...
-            Dim CPS_Search As Single = 50.0
-            Dim f As New frm_VibIntenisty
-            f.CPS_Search = CPS_Search
-            f.ShowDialog()
-            CPS_Search = f.CPS_Search
-            ' Cancelling here abandons the whole report, including sections already built, and
-            ' nothing is saved.
-            If f.DialogResult = Windows.Forms.DialogResult.OK Then
-                SaverX_PDF.Report_VibIntensity(doc, img, pageNo, EM_Filter, db, DS, path, CPS_Search)
-            Else
-                Me.Close()
-                Exit Sub
+                'Get the CPS Search Criteria...
+                Dim CPS_Search As Single = 50.0
+                Dim f As New frm_VibIntenisty
+                f.CPS_Search = CPS_Search
+                f.ShowDialog()
+                CPS_Search = f.CPS_Search
+                ' Cancelling here abandons the whole report, including sections already built, and
+                ' nothing is saved.
+                If f.DialogResult = Windows.Forms.DialogResult.OK Then
+                    SaverX_PDF.Report_VibIntensity(doc, img, pageNo, EM_Filter, db, DS, path, CPS_Search)
+                Else
+                    Me.Close()
+                    Exit Sub
+                End If
             End If
-        End If
 
-        If TreeView1.Nodes(5).Checked = True Then SaverX_PDF.Report_DropDir(doc, img, pageNo, EM_Filter, db, DS)
+            If TreeView1.Nodes(5).Checked = True Then SaverX_PDF.Report_DropDir(doc, img, pageNo, EM_Filter, db, DS)
 
-        If TreeView1.Nodes(6).Checked = True Then SaverX_PDF.Report_SourceData(doc, img, pageNo, EM_Filter, db, DS)
+            If TreeView1.Nodes(6).Checked = True Then SaverX_PDF.Report_SourceData(doc, img, pageNo, EM_Filter, db, DS)
 
-        'Show the Document in a PDF Document Viewer
-        If doc.Pages.Count = 0 Then Exit Sub 'No Pages selected....
-        doc.ViewerPreferences.CenterWindow = True
+            'Show the Document in a PDF Document Viewer
+            If doc.Pages.Count = 0 Then Exit Sub 'No Pages selected....
+            doc.ViewerPreferences.CenterWindow = True
 ' The file name is fixed, so each report overwrites the last one in that folder.
 TryAgain:
-        Try
-            doc.Draw(path & "SolmeTor_Report.pdf")
-            System.Diagnostics.Process.Start(path & "SolmeTor_Report.pdf")
-        Catch ex As System.Exception
-            Dim msg As Integer
-            msg = MsgBox("A PDF file by this name may already be open in the viewer...", MsgBoxStyle.RetryCancel)
-            ' Retry repeats the save until it succeeds or the user picks Cancel.
-            If msg = MsgBoxResult.Retry Then GoTo TryAgain
+            Try
+                doc.Draw(path & "SolmeTor_Report.pdf")
+                System.Diagnostics.Process.Start(path & "SolmeTor_Report.pdf")
+            Catch ex As System.Exception
+                Dim msg As Integer
+                msg = MsgBox("A PDF file by this name may already be open in the viewer...", MsgBoxStyle.RetryCancel)
+                ' Retry repeats the save until it succeeds or the user picks Cancel.
+                If msg = MsgBoxResult.Retry Then GoTo TryAgain
+            End Try
+        Finally
+            b.Dispose()
+            CB_Strm.Dispose()
         End Try
     End Sub
 
