@@ -113,45 +113,51 @@ Public Class frmReportHealthMonitor
 
         Dim b As New System.Drawing.Bitmap(Astream)
         Dim FC_Image As PageElements.Image = New PageElements.Image(b, 0, 0, 0.42)
+        Try
 
-        EM_Filter = ""
-        For Each lidr In ListBox1.SelectedItems
-            If EM_Filter.Length > 0 Then
-                EM_Filter = EM_Filter & " OR "
+            EM_Filter = ""
+            For Each lidr In ListBox1.SelectedItems
+                If EM_Filter.Length > 0 Then
+                    EM_Filter = EM_Filter & " OR "
+                End If
+                ' Each selected row adds its first column. Rows whose first column holds 3 and 7 give
+                ' "(EventMasterID=3  OR EventMasterID=7 )".
+                EM_Filter = EM_Filter & "EventMasterID=" & lidr.Item(0) & " "
+            Next
+            EM_Filter = "(" & EM_Filter & ")"
+
+            If IsBELMEZA = False Then
+                SaverX_PDF.Report_SimpleHealthMonitor_Gen(myDoc, FC_Image, PageNum, EM_Filter, db, DS)
+            Else
+                SaverX_PDF.Report_SimpleHealthMonitor_BELMEZA(myDoc, FC_Image, PageNum, EM_Filter, db, DS)
             End If
-            ' Each selected row adds its first column. Rows whose first column holds 3 and 7 give
-            ' "(EventMasterID=3  OR EventMasterID=7 )".
-            EM_Filter = EM_Filter & "EventMasterID=" & lidr.Item(0) & " "
-        Next
-        EM_Filter = "(" & EM_Filter & ")"
 
-        If IsBELMEZA = False Then
-            SaverX_PDF.Report_SimpleHealthMonitor_Gen(myDoc, FC_Image, PageNum, EM_Filter, db, DS)
-        Else
-            SaverX_PDF.Report_SimpleHealthMonitor_BELMEZA(myDoc, FC_Image, PageNum, EM_Filter, db, DS)
-        End If
+            ' When the generator adds no pages, no file is written and no viewer is opened.
+            If myDoc.Pages.Count = 0 Then Exit Sub
 
-        ' When the generator adds no pages, no file is written and no viewer is opened.
-        If myDoc.Pages.Count = 0 Then Exit Sub
+            myDoc.ViewerPreferences.CenterWindow = True
 
-        myDoc.ViewerPreferences.CenterWindow = True
+            Dim ans As Integer
+            ' Draw fails while the viewer holds the file open. The loop rewrites and reopens the file
+            ' until that succeeds or the user cancels.
+            Do
+                Try
+                    ' This is a relative name, so the file lands in the current working directory and
+                    ' overwrites the previous report.
+                    myDoc.Draw("SolmeTor_Report.pdf")
+                    Process.Start("SolmeTor_Report.pdf")
+                    Exit Do
 
-        Dim ans As Integer
-        ' Draw fails while the viewer holds the file open. The loop rewrites and reopens the file
-        ' until that succeeds or the user cancels.
-        Do
-            Try
-                ' This is a relative name, so the file lands in the current working directory and
-                ' overwrites the previous report.
-                myDoc.Draw("SolmeTor_Report.pdf")
-                Process.Start("SolmeTor_Report.pdf")
-                Exit Do
+                Catch ex As Exception
+                    ans = MsgBox("A PDF file by this name may already be open in the viewer...", MsgBoxStyle.RetryCancel)
+                    If ans = MsgBoxResult.Cancel Then Exit Do
+                End Try
+            Loop
 
-            Catch ex As Exception
-                ans = MsgBox("A PDF file by this name may already be open in the viewer...", MsgBoxStyle.RetryCancel)
-                If ans = MsgBoxResult.Cancel Then Exit Do
-            End Try
-        Loop
+        Finally
+            b.Dispose()
+            Astream.Dispose()
+        End Try
 
     End Sub
 
