@@ -212,7 +212,7 @@ Public Class frmScaleProperties
         Scale_QH(4).AutoScale = QH4_CheckBox.Checked
         Scale_QH(4).EUperDiv = Val(QH4_DDL.SelectedItem)
         Scale_QH(4).PDiv = 10
-        Scale_QH(4).NDiv = 10
+        Scale_QH(4).NDiv = 0
         Scale_QH(4).Max = QH4_TrackBar.Value * Scale_QH(4).EUperDiv
         Scale_QH(4).Min = (QH4_TrackBar.Value - 10) * Scale_QH(4).EUperDiv
 
