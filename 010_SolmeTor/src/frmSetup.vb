@@ -869,6 +869,8 @@ Public Class frmSetup
 
         Dim currGraphics As Graphics = CreateGraphics()
 
+        If formImage IsNot Nothing Then formImage.Dispose()
+
         ' The resolution makes the form's width span the paper width, in hundredths of an inch,
         ' less 1.25 in. For example, paper 850 wide gives 7.25 in, so an 870-pixel form prints at
         ' 120 dpi.
@@ -897,6 +899,8 @@ Public Class frmSetup
 
         currGraphics.ReleaseHdc(hDestDC)
         g2.ReleaseHdc(hSrcDC)
+        currGraphics.Dispose()
+        g2.Dispose()
 
     End Sub
 
