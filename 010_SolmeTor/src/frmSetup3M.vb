@@ -144,7 +144,7 @@ Public Class frmSetup3M
         grafChanInfo = S.SetupChans.Item(0)
         With grafChanInfo
             CheckBox1ALM.Checked = (Not .IncludeInAlarmGroup = 0)
-            NumericUpDown1ALM.Value = .AlarmHighThreshold
+            NumericUpDown1ALM.Value = Math.Max(NumericUpDown1ALM.Minimum, Math.Min(NumericUpDown1ALM.Maximum, CDec(.AlarmHighThreshold)))
         End With
         grafChanInfo = Nothing
 
@@ -157,7 +157,7 @@ Public Class frmSetup3M
         If tmpTrigger1 > 100 Then tmpTrigger1 = 100
         TriggerUpDn.Value = tmpTrigger1
 
-        ' This overrides the unclamped threshold set above with one inside 0.5 to 100.
+        ' This overrides the threshold set above with one inside 0.5 to 100.
         tmpTrigger1 = S.SetupChans.Item(0).AlarmHighThreshold
         If tmpTrigger1 < 0.5 Then tmpTrigger1 = 0.5
         If tmpTrigger1 > 100 Then tmpTrigger1 = 100
@@ -173,7 +173,6 @@ Public Class frmSetup3M
     End Sub
 
     Private Sub DisplayRecordTime()
-        Dim tmpTimerRecordTime As Single
         Dim tmpValue As Integer
         Dim tmpRate As Integer
         tmpValue = CInt(NumericUpDown1S.Value)
@@ -246,7 +245,7 @@ Public Class frmSetup3M
         ' A reported size of exactly 20*1024*1024 is passed on as zero.
         If Used = 20 * 1024 * 1024 Then Used = 0
         ' The last argument comes to Used * 16, so 100 gives 1600.
-        BufferResults = S.SaverX_EventsPossible(tempFullScale, FlashMem, ReservedBinSize, AEvents_Created(0), AEvents_Created(1), Method, Used * 1024 * 16 / 1024)
+        BufferResults = S.SaverX_EventsPossible(tempFullScale, FlashMem, ReservedBinSize, AEvents_Created(0), AEvents_Created(1), Method, CDbl(Used) * 1024 * 16 / 1024)
 
         ' Showing the form also writes both event limits into the shared setup.
         S.SetupGen.SigMaxEventCnt = AEvents_Created(0)
@@ -374,6 +373,7 @@ Public Class frmSetup3M
         Dim myGraphics As Graphics = Me.CreateGraphics()
         Dim frmSize As Size = Me.Size
 
+        If formImage IsNot Nothing Then formImage.Dispose()
         formImage = New Bitmap(frmSize.Width, frmSize.Height, myGraphics)
         ' This sets the DPI so the image spans the paper width less 1.25 inch. For example, a
         ' paper width of 850 hundredths is 7.25 inch, so a form 656 px wide prints at about 90.5
@@ -397,6 +397,8 @@ Public Class frmSetup3M
         ' held.
         myGraphics.ReleaseHdc(dc1)
         memoryImage.ReleaseHdc(dc2)
+        memoryImage.Dispose()
+        myGraphics.Dispose()
 #End If
 
     End Sub
