@@ -535,6 +535,7 @@ Public Class frmSetup_AT
 
     Private Sub GetFormImage()
         Dim g As Graphics = Me.CreateGraphics()
+        If formImage IsNot Nothing Then formImage.Dispose()
         formImage = New Bitmap(Me.Size.Width, Me.Size.Height, g)
 
         ' PaperSize is in hundredths of an inch; 1.25 inch is taken off for margins, so the image
@@ -559,6 +560,8 @@ Public Class frmSetup_AT
         ' Both device contexts must be released before either Graphics object is used again.
         g.ReleaseHdc(dc1)
         Img.ReleaseHdc(dc2)
+        Img.Dispose()
+        g.Dispose()
     End Sub
 #End Region
 
