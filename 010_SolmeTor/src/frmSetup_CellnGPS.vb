@@ -35,8 +35,8 @@ Public Class frmSetup_CellnGPS
 
         ' Runs after displaySetupCell and displaySetupGPS, so values read from the device replace
         ' the stored ones. Both handlers return early when S.cSaver is Nothing.
-        btn_GetCfgCell.PerformClick()
-        btn_GetCfgGps.PerformClick()
+        btn_GetCfgCell_Click(btn_GetCfgCell, EventArgs.Empty)
+        btn_GetCfgGps_Click(btn_GetCfgGps, EventArgs.Empty)
 
     End Sub
 
@@ -46,9 +46,16 @@ Public Class frmSetup_CellnGPS
         Dim status As SaverAPI.ErrorInformation
 
 
-        ' This updates S.SetupCell even when no device is connected. Integer.Parse throws on
-        ' non-numeric text, so fields assigned before the bad box are already changed and nothing
-        ' is sent.
+        ' This updates S.SetupCell even when no device is connected. The numeric boxes are checked
+        ' first, so non-numeric text changes no field and nothing is sent.
+        Dim thr As Single
+        If Not (isIntegerOrBlank(TB_CellPort) AndAlso isIntegerOrBlank(TB_CellHeartBeatInterval) _
+                AndAlso isIntegerOrBlank(TB_CellTxTime) AndAlso isIntegerOrBlank(TB_CellMinPwr) _
+                AndAlso (TB_CellRetryInterval.Text.Length = 0 OrElse IsNumeric(TB_CellRetryInterval.Text.Trim)) _
+                AndAlso (TB_SignalTxThreshold.Text.Length = 0 OrElse Single.TryParse(TB_SignalTxThreshold.Text.Trim, thr))) Then
+            MsgBox("A numeric setting holds text that is not a number.")
+            Return
+        End If
         ok = setSetupCell(cfgCell)
 
         If Not S.cSaver Is Nothing Then
@@ -109,7 +116,7 @@ Public Class frmSetup_CellnGPS
             If Not cfgcell.transmitTopic Is Nothing Then
                 CB_CellTopics.Text = cfgcell.transmitTopic
                 ' Reading a topic from the device also adds it to the topic list.
-                btn_AddTopic.PerformClick()
+                btn_AddTopic_Click(btn_AddTopic, EventArgs.Empty)
             Else
                 CB_CellTopics.Text = ""
             End If
@@ -278,9 +285,14 @@ Public Class frmSetup_CellnGPS
             S.SetupCell.cellSimApn = TB_CellSimApn.Text.Trim
         End If
 
-        ' No branch sets error_true, so the result is always False. Bad input surfaces as a Parse
-        ' exception instead.
+        ' No branch sets error_true, so the result is always False. The caller checks the
+        ' numeric boxes first.
         Return error_true
+    End Function
+
+    Private Function isIntegerOrBlank(ByVal tb As TextBox) As Boolean
+        Dim v As Integer
+        Return tb.Text.Length = 0 OrElse Integer.TryParse(tb.Text.Trim, v)
     End Function
 
     Private Sub displaySetupCell(ByVal topicndx As Integer)
@@ -378,10 +390,18 @@ Public Class frmSetup_CellnGPS
         Dim cfgGPS As New SaverAPI.SaverGPSConfiguration
         Dim status As SaverAPI.ErrorInformation
 
+        If Not (isIntegerOrBlank(TB_GpsSampleInterval) AndAlso isIntegerOrBlank(TB_GpsSamplePeriod) _
+                AndAlso isIntegerOrBlank(TB_MinSamplePwr)) Then
+            MsgBox("A numeric setting holds text that is not a number.")
+            Return
+        End If
         setSetupGPS(cfgGPS)
 
         If Not S.cSaver Is Nothing Then
             status = S.cSaver.SetGPSConfiguration(cfgGPS)
+            If status.errorCode <> 0 Then
+                MsgBox("SaverAPI.SaverError: " & status.errorMessage)
+            End If
         End If
 
     End Sub
