@@ -302,10 +302,10 @@ Public Class frmSetup_SimpleHealth_Gen
 
     End Sub
     Private Sub HScrollBar1_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles HScrollBar1.Scroll
-        If HScrollBar1.Value >= 0 Then TBT1.Text = HScrollBar1.Value.ToString
+        If e.NewValue >= 0 Then TBT1.Text = e.NewValue.ToString
     End Sub
     Private Sub HScrollBar2_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles HScrollBar2.Scroll
-        If HScrollBar2.Value >= 0 Then TBT2.Text = HScrollBar2.Value.ToString
+        If e.NewValue >= 0 Then TBT2.Text = e.NewValue.ToString
     End Sub
 
     Private Sub ComboBoxT1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxT1.SelectedIndexChanged
@@ -515,11 +515,11 @@ Public Class frmSetup_SimpleHealth_Gen
     End Sub
 
     Private Sub HScrollBar3_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles HScrollBar3.Scroll
-        If HScrollBar3.Value >= 0 Then TBT1_RH.Text = HScrollBar3.Value.ToString
+        If e.NewValue >= 0 Then TBT1_RH.Text = e.NewValue.ToString
     End Sub
 
     Private Sub HScrollBar4_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles HScrollBar4.Scroll
-        If HScrollBar4.Value >= 0 Then TBT2_RH.Text = HScrollBar4.Value.ToString
+        If e.NewValue >= 0 Then TBT2_RH.Text = e.NewValue.ToString
     End Sub
 
     Private Sub ComboBoxRH1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxRH1.SelectedIndexChanged
