@@ -254,6 +254,8 @@ Public Class frmSummaryPSD
         If h < 200 Then h = 200
         If w < 300 Then w = 300
 
+        If Not g Is Nothing Then g.Dispose()
+        If Not Bmp Is Nothing Then Bmp.Dispose()
         Bmp = New Bitmap(w, h)
         GraphInitBmp(UG, False, Bmp, g, rect)
 
@@ -551,11 +553,15 @@ Public Class frmSummaryPSD
             End If
             sp.SelectedTab = 2
             sp.ShowDialog()
+            sp.Dispose()
+            Timer1.Enabled = True
         End If
         If Btn Is TB_TProp Then
             Dim tp As New frmTraceProperties
             tp.SelectedTab = 2
             tp.ShowDialog()
+            tp.Dispose()
+            Timer1.Enabled = True
         End If
         If Btn Is TB_Zoom Then
             ' Turning zoom on also shows the cursor; turning it off hides the cursor and redraws.
