@@ -395,4 +395,17 @@ Partial Public Class frmSummaryPSDstatus
         F.RemovePSDSumHandler(Me)
     End Sub
 
+    Private Sub frmSummaryPSDstatus_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+
+        Dim i As Integer
+
+        FormIsLoaded = False
+        For i = 0 To 2
+            If Not (G(i) Is Nothing) Then G(i).Dispose()
+            If Not (Bmp(i) Is Nothing) Then Bmp(i).Dispose()
+            G(i) = Nothing
+            Bmp(i) = Nothing
+        Next
+    End Sub
+
 End Class
