@@ -98,6 +98,8 @@ Public Class frmSummarySelectByPSD
 
     Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
         DT.Rows.Clear()
+        UD_Create()
+        DisplayGraph()
     End Sub
 
     Private Sub GridEX1_AddingRecord(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles GridEX1.AddingRecord
@@ -143,7 +145,7 @@ Public Class frmSummarySelectByPSD
 
         Dim DV As DataView
         DV = New DataView(DT)
-        DV.RowFilter = "Frequency=" & F
+        DV.RowFilter = "Frequency=" & F.ToString(System.Globalization.CultureInfo.InvariantCulture)
         If DV.Count > 0 Then
             ' A match on the row's own BPndx is allowed, so an existing breakpoint can be edited
             ' without changing its frequency.
@@ -226,6 +228,8 @@ Public Class frmSummarySelectByPSD
             ' The bitmap is kept at least 300 x 200.
             If h < 200 Then h = 200
             If w < 300 Then w = 300
+            If g IsNot Nothing Then g.Dispose()
+            If Bmp IsNot Nothing Then Bmp.Dispose()
             Bmp = New Bitmap(w, h)
             GraphInitBmp(UG, False, Bmp, g, rect)
             DisplayGraph()
@@ -286,52 +290,55 @@ Public Class frmSummarySelectByPSD
         ' The form is disabled so that no selection or profile edit can change while the events
         ' are being processed.
         Me.Enabled = False
-        Dim SelectMode, AnyPart, Summary As Boolean
-        Dim GreaterThan As Boolean
+        Try
+            Dim SelectMode, AnyPart, Summary As Boolean
+            Dim GreaterThan As Boolean
 
-        ' The in-memory Events table is filtered with the same group and trigger condition that is
-        ' used for the database updates.
-        ViewEvents = New DataView(DS.Tables("Events"))
-        ViewEvents.RowFilter = Decode_MainSQL()
+            ' The in-memory Events table is filtered with the same group and trigger condition that is
+            ' used for the database updates.
+            ViewEvents = New DataView(DS.Tables("Events"))
+            ViewEvents.RowFilter = Decode_MainSQL()
 
-        'new decode of multi-point filter
-        AnyPart = True  'default
-        GreaterThan = False  'default
-        If ComboBox2.SelectedIndex = 0 Then GreaterThan = True
-        If ComboBox3.SelectedIndex = 0 Then
-            AnyPart = True
-        Else
-            AnyPart = False
-        End If
-
-        Dim Good As Boolean = False
-        Dim bkGroundColor As Color
-        Dim UD As New UData
-        Summary = False 'default
-        bkGroundColor = PictureBox1.BackColor
-        If ComboBox1.SelectedIndex = 0 Then
-            Summary = True
-        Else
-            Summary = False
-        End If
-        For n = 0 To ViewEvents.Count - 1
-
-            EventID = ViewEvents(n).Item("EventID")
-            LoadEventData(EventID, UD, True, db)
-
-            Good = PSD_TargetCheck(UD, GreaterThan, AnyPart)
-            ' Each event's spectrum is drawn over the profile as it is tested.
-            GraphFFTTraces(UG, UD.Group(3), False, False, bkGroundColor, g, rect, GS, False, False, 1.0F)
-            PictureBox1.Refresh()
-            ' Only events that pass the check are changed. Events that fail keep their current
-            ' Summary value.
-            If Good Then
-                ViewEvents(n).Item("Summary") = Summary
-                db.dbEvent_UpdateSummary(EventID, Summary)
+            'new decode of multi-point filter
+            AnyPart = True  'default
+            GreaterThan = False  'default
+            If ComboBox2.SelectedIndex = 0 Then GreaterThan = True
+            If ComboBox3.SelectedIndex = 0 Then
+                AnyPart = True
+            Else
+                AnyPart = False
             End If
-        Next
-        SyncSummaryTable()
-        Me.Enabled = True
+
+            Dim Good As Boolean = False
+            Dim bkGroundColor As Color
+            Dim UD As New UData
+            Summary = False 'default
+            bkGroundColor = PictureBox1.BackColor
+            If ComboBox1.SelectedIndex = 0 Then
+                Summary = True
+            Else
+                Summary = False
+            End If
+            For n = 0 To ViewEvents.Count - 1
+
+                EventID = ViewEvents(n).Item("EventID")
+                LoadEventData(EventID, UD, True, db)
+
+                Good = PSD_TargetCheck(UD, GreaterThan, AnyPart)
+                ' Each event's spectrum is drawn over the profile as it is tested.
+                GraphFFTTraces(UG, UD.Group(3), False, False, bkGroundColor, g, rect, GS, False, False, 1.0F)
+                PictureBox1.Refresh()
+                ' Only events that pass the check are changed. Events that fail keep their current
+                ' Summary value.
+                If Good Then
+                    ViewEvents(n).Item("Summary") = Summary
+                    db.dbEvent_UpdateSummary(EventID, Summary)
+                End If
+            Next
+            SyncSummaryTable()
+        Finally
+            Me.Enabled = True
+        End Try
     End Sub
 
     'this is only for the SQL search
@@ -368,6 +375,7 @@ Public Class frmSummarySelectByPSD
             If CheckBox1.Checked Then Temp &= " OR "
             Temp &= "TriggerMethodID=1"
         End If
+        If Not CheckBox1.Checked And Not CheckBox2.Checked Then Temp &= "1=0"
         Temp &= ") "
 
         Return Temp
@@ -386,6 +394,7 @@ Public Class frmSummarySelectByPSD
             If Ndx >= 1 And Ndx < ListBox1.SelectedItems.Count Then Temp &= " OR "
         Next
 
+        If Ndx = 0 Then Temp &= "1=0"
         Temp &= ") "
 
         Return Temp
@@ -429,15 +438,15 @@ Public Class frmSummarySelectByPSD
                                     If AnyPart Then GoTo 1000
                                 Else
                                     ' In entire-region mode, one bin on the wrong side of the
-                                    ' profile rejects the channel at once.
-                                    If Not AnyPart Then Good = False : GoTo 1000
+                                    ' profile rejects the event at once.
+                                    If Not AnyPart Then Return False
                                 End If
                             Else  'less than
                                 If Y <= PSD_Interp1 Then
                                     Good = True
                                     If AnyPart Then GoTo 1000
                                 Else
-                                    If Not AnyPart Then Good = False : GoTo 1000
+                                    If Not AnyPart Then Return False
                                 End If
                             End If
                         End If
