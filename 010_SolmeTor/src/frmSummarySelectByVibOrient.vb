@@ -58,6 +58,7 @@ Public Class frmSummarySelectByVibOrient
             End If
             tmp &= "TriggerMethodID=1"
         End If
+        If tmp = " (" Then tmp &= "1=0"
         tmp &= ") "
 
         Return tmp
@@ -79,6 +80,7 @@ Public Class frmSummarySelectByVibOrient
                 tmp &= " OR "
             End If
         Next
+        If icnt = 0 Then tmp &= "1=0"
         tmp &= ") "
         Return tmp
     End Function
