@@ -99,6 +99,7 @@ SkipProcess2:
                 AttachData = System.IO.File.ReadAllBytes(FNameDefaultSetup)
 
                 Status = S.SaverX_Com_SetupSend_AT_note(AttachData)
+                Dim AttachFailed As Boolean = (Status = 0)
                 '... Send Image 1 and Image 2
                 ' Image 1 ------------------------------------------------------------------------------------------------------------
                 FNamePath_I = S.TripText.ImageFile1
@@ -106,6 +107,7 @@ SkipProcess2:
                     FNamePath_F = "ImageFile1." & FNamePath_I.Substring(FNamePath_I.Length - 3, 3)
                     AttachData = System.IO.File.ReadAllBytes(FNamePath_F)
                     Status = S.SaverX_Com_SetupSend_AT_img1(AttachData)
+                    If Status = 0 Then AttachFailed = True
                 End If
                 ' Image 2 -------------------------------------------------------------------------------------------------------------
                 FNamePath_I = S.TripText.ImageFile2
@@ -113,10 +115,12 @@ SkipProcess2:
                     FNamePath_F = "ImageFile2." & FNamePath_I.Substring(FNamePath_I.Length - 3, 3)
                     AttachData = System.IO.File.ReadAllBytes(FNamePath_F)
                     Status = S.SaverX_Com_SetupSend_AT_img2(AttachData)
+                    If Status = 0 Then AttachFailed = True
                 End If
-                ' Each earlier call's Status is overwritten, so only this final send reaches
-                ' RtnStatus.
+                ' The setup is sent even when an attachment failed, but then RtnStatus is 0 so
+                ' the failure is reported.
                 Status = S.SaverX_Com_SetupSend_AT_send(DateTime_IQ)
+                If AttachFailed Then Status = 0
                 RtnStatus = Status
                 Exit Select
             Case Else
