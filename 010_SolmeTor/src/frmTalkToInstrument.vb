@@ -255,6 +255,8 @@ Public Class frmTalkToInstrument
             frmHealth.EventMasterID = EventMasterID
             frmHealth.FileName = FNameEventDatabase
             frmHealth.ShowDialog()
+        Else
+            db.dbCon_Close()
         End If
 
     End Sub
@@ -321,6 +323,7 @@ Public Class frmTalkToInstrument
                 MsgBox("Export Complete...")
             End If
         End If
+        db.dbCon_Close()
     End Sub
 
     ''' <summary>
@@ -612,6 +615,7 @@ Public Class frmTalkToInstrument
                     End If
 
                 Catch
+                    RtnStatus = -1
                     MsgBox("Having Trouble reading event file from Instrument..." & vbCrLf & Err.Description)
                 End Try
                 lbl_status.Visible = False
@@ -797,8 +801,11 @@ Public Class frmTalkToInstrument
                             cmdE.Parameters.AddWithValue("Message", S.TripText.Message)
                             Dim RtnRows As Integer
                             conE.Open()
-                            RtnRows = cmdE.ExecuteNonQuery()
-                            conE.Close()
+                            Try
+                                RtnRows = cmdE.ExecuteNonQuery()
+                            Finally
+                                conE.Close()
+                            End Try
                             If IsMini Then MsgBox("Data File has been Saved.")
                         Catch
                             MsgBox("Having Trouble saving upload record to database..." & vbCrLf & Err.Description)
@@ -1348,7 +1355,7 @@ Public Class frmTalkToInstrument
         ' no device folder.
         Dim FileName As String
         If Not IsSinglePathPart(data.DeviceInformation.SerialNumber) Then Exit Sub
-        FileName = PathDataStore & data.DeviceInformation.SerialNumber & "_" & data.DeviceConfiguration.Time.Value.ToUniversalTime.ToString("yyyy-MM-ddThh") & ".ATd"
+        FileName = PathDataStore & data.DeviceInformation.SerialNumber & "_" & data.DeviceConfiguration.Time.Value.ToUniversalTime.ToString("yyyy-MM-ddTHH") & ".ATd"
 
         Dim TmpJson As String = ""
         Dim EventJson As String = ""
@@ -1443,10 +1450,10 @@ Public Class frmTalkToInstrument
         Dim id As String = data.DeviceInformation.SerialNumber
         If Not IsSinglePathPart(id) Then Exit Sub
         Dim DeviceDir As String = PathDataStore & id
-        ' There is one file per serial per hour stamp, named "<serial>_<yyyy-MM-ddThh>.ATd"
+        ' There is one file per serial per hour stamp, named "<serial>_<yyyy-MM-ddTHH>.ATd"
         ' directly in PathDataStore. DeviceConfiguration.Time must have a value, because .Value on
         ' an empty Nullable throws and this line sits outside the Try.
-        Dim FileName As String = DeviceDir & "_" & data.DeviceConfiguration.Time.Value.ToUniversalTime.ToString("yyyy-MM-ddThh") & ".ATd"
+        Dim FileName As String = DeviceDir & "_" & data.DeviceConfiguration.Time.Value.ToUniversalTime.ToString("yyyy-MM-ddTHH") & ".ATd"
 
         Dim FoundFile As String
 
@@ -1455,11 +1462,11 @@ Public Class frmTalkToInstrument
         End If
         ' copy back to device folder and remove 
         If My.Computer.FileSystem.DirectoryExists(PathDataStore) Then
-            ' Every ATd in PathDataStore whose name starts with this serial, other than the
+            ' Every ATd in PathDataStore whose name starts with this serial and "_", other than the
             ' current hour's file, is moved into the serial's folder. Only the file being appended
             ' stays at top level. Substring(PathDataStore.Length) needs GetFiles to return paths
             ' that begin with PathDataStore exactly, so PathDataStore must end in a separator.
-            For Each FoundFile In My.Computer.FileSystem.GetFiles(PathDataStore, FileIO.SearchOption.SearchTopLevelOnly, id & "*")
+            For Each FoundFile In My.Computer.FileSystem.GetFiles(PathDataStore, FileIO.SearchOption.SearchTopLevelOnly, id & "_*")
                 If FoundFile <> FileName And FoundFile.EndsWith("ATd") Then
                     System.IO.File.Copy(FoundFile, DeviceDir & "\" & FoundFile.Substring(PathDataStore.Length), True)
                     ' remove ATd
