@@ -8,8 +8,8 @@ Public Class frmTest
 
     Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Dim itmdevn As New ListViewItem
-        Me.Width = 660
-        Me.Height = 550
+        Me.Width = Math.Max(Me.Width, 660)
+        Me.Height = Math.Max(Me.Height, 550)
         itmdevn = New ListViewItem
         itmdevn.Text = "1"
         itmdevn.SubItems.Add("38")
