@@ -45,7 +45,7 @@ Public Class frmTraceProperties
                 DT.Rows.Add(TraceProperties(i).ItemID, TraceProperties(i).ItemName, TraceProperties(i).Page, TraceProperties(i).TColor, TraceProperties(i).TWidth, TraceProperties(i).PColor, TraceProperties(i).PWidth)
             End If
         Next
-        DV = New DataView(DT)
+        If DV Is Nothing Then DV = New DataView(DT)
     End Sub
 
     Private Sub LoadColorCombos()
@@ -124,6 +124,8 @@ Public Class frmTraceProperties
                     Case "TWidth", "PWidth"
                         e.Graphics.DrawLine(Pen, PX1, PY1, PX1, PY2)
                 End Select
+                SolidBrush.Dispose()
+                Pen.Dispose()
 
                 ' Stops the grid from drawing the stored integer as text.
                 e.Handled = True
