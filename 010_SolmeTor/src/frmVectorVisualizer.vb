@@ -63,9 +63,12 @@ Partial Public Class frmVectorVisualizer
         Dim PenAxial As New Pen(UG.trace.Series(1).Color, 2)
         Dim PenLateral As New Pen(UG.trace.Series(2).Color, 2)
         Dim PenVert As New Pen(UG.trace.Series(3).Color, 2)
-        Dim PenAxialH As New Pen(New SolidBrush(Color.FromArgb(128, UG.trace.Series(1).Color)), 2)
-        Dim PenLateralH As New Pen(New SolidBrush(Color.FromArgb(128, UG.trace.Series(2).Color)), 2)
-        Dim PenVertH As New Pen(New SolidBrush(Color.FromArgb(128, UG.trace.Series(3).Color)), 2)
+        Dim BrAxialH As New SolidBrush(Color.FromArgb(128, UG.trace.Series(1).Color))
+        Dim BrLateralH As New SolidBrush(Color.FromArgb(128, UG.trace.Series(2).Color))
+        Dim BrVertH As New SolidBrush(Color.FromArgb(128, UG.trace.Series(3).Color))
+        Dim PenAxialH As New Pen(BrAxialH, 2)
+        Dim PenLateralH As New Pen(BrLateralH, 2)
+        Dim PenVertH As New Pen(BrVertH, 2)
         Dim PenWhite As New Pen(Color.White, 2)
         Dim PenLtGrey As New Pen(Color.WhiteSmoke)
 
@@ -78,7 +81,9 @@ Partial Public Class frmVectorVisualizer
 
         ' Only a circle in the 3-D view gets the graph colour. The rest keeps the control's back
         ' colour, while the other two views are cleared completely.
-        g1(1).FillEllipse(New SolidBrush(UG.Properties.GraphColor), rect1(1))
+        Using BrGraph As New SolidBrush(UG.Properties.GraphColor)
+            g1(1).FillEllipse(BrGraph, rect1(1))
+        End Using
         g1(1).DrawEllipse(PenGrid, rect1(1))
 
         '>Front Back View
@@ -199,6 +204,19 @@ Partial Public Class frmVectorVisualizer
         PictureBox1.Refresh()
         PictureBox2.Refresh()
         PictureBox3.Refresh()
+
+        PenGrid.Dispose()
+        PenAxial.Dispose()
+        PenLateral.Dispose()
+        PenVert.Dispose()
+        PenAxialH.Dispose()
+        PenLateralH.Dispose()
+        PenVertH.Dispose()
+        PenWhite.Dispose()
+        PenLtGrey.Dispose()
+        BrAxialH.Dispose()
+        BrLateralH.Dispose()
+        BrVertH.Dispose()
     End Sub
 
     Private Sub DrawMiniLine(ByVal Gin As Graphics, _
@@ -308,6 +326,8 @@ Partial Public Class frmVectorVisualizer
             If H < 200 Then H = 200
             ' The graph bitmap is sized from PictureBox1 and is never smaller than 300 by 200.
             If W < 300 Then W = 300
+            If g IsNot Nothing Then g.Dispose()
+            If Bmp IsNot Nothing Then Bmp.Dispose()
             Bmp = New Bitmap(W, H)
             SaverX_Module2.GraphInitBmp(UG, False, Bmp, g, rect)
             DisplayGraph()
