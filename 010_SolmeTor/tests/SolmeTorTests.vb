@@ -328,4 +328,22 @@ Public Class SolmeTorTests
         F.Close()
     End Sub
 
+    ' The KML export on a system whose decimal separator is a comma: positions and views keep '.'.
+    <Fact>
+    Public Sub ExportsTheGPSTrackToKMLWithDecimalPointsUnderACommaCulture()
+        Dim DS As DataSet = Process("vib.ATd")
+        Dim KML As String = Work & "trip.KML"
+        Dim Was = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Run("ExportGPS_KML", KML, Trip(DS, "vib.ATd"), OpenDB(), 30.0F, 65.5F, 1500.0F, True, True, True, True, 1000, 50, 20, False)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Was
+        End Try
+        Dim Text = Function(Name As String) XDocument.Load(KML).Descendants.Where(Function(N) N.Name.LocalName = Name).Select(Function(N) N.Value.Trim).ToList
+        Assert.Contains(Text("coordinates"), Function(C) C.StartsWith("-75.51,45.51,"))
+        Assert.All(Text("longitude"), Sub(L) Assert.StartsWith("-75.5", L))
+        Assert.All(Text("tilt"), Sub(T) Assert.Equal("65.5", T))
+    End Sub
+
 End Class
