@@ -261,3 +261,30 @@ Partial Public Class SolmeTorTests
     End Sub
 
 End Class
+
+Partial Public Class SolmeTorTests
+    Partial Public Class Outputs
+
+        ' File > Export > Event Table on a machine whose culture writes a decimal comma: numbers
+        ' keep '.', and each event line has as many fields as the header line, also for events
+        ' without GPS or orientation data.
+        <Fact>
+        Public Sub ExportsTheEventTableInColumns()
+            Dim Was = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Try
+                ' (Per channel on the vibration trip, whose events all have a block for each channel.)
+                For Each E In {({"ExportEventTable_TopLevel", T.Shock}), ({"ExportEventTable_TopLevel", T.Vib}),
+                               ({"ExportEventTable_TopLevel_TempRH", T.Shock}), ({"ExportEventTable_PerChannel", T.Vib})}
+                    Dim FName = T.Dir & E(0) & E(1) & ".csv"
+                    Run(E(0), T.DS, E(1), FName, T.DB.DBName, False, False, 1, False, True)
+                    Dim Lines = File.ReadAllLines(FName).Skip(2).ToArray
+                    Assert.Equal(T.Rows(E(1)).Length + 1, Lines.Length)
+                    Assert.All(Lines, Sub(L) Assert.Equal(Lines(0).Split(","c).Length, L.Split(","c).Length))
+                Next
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = Was
+            End Try
+        End Sub
+    End Class
+End Class

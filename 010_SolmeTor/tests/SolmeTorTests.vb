@@ -346,4 +346,24 @@ Public Class SolmeTorTests
         Assert.All(Text("tilt"), Sub(T) Assert.Equal("65.5", T))
     End Sub
 
+    ' Read Back Data saved as .ATd (Atd_BuildFromFiles), then read: with the setup naming a trip
+    ' photo whose copy is gone, the event data still comes back whole.
+    <Fact>
+    Public Sub ReadsBackAnATdWhosePhotoIsMissing()
+        Dim Was = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Work
+        Try
+            File.Copy(Path.Combine(Here, "Data", "vib.ATd"), G("FNameDefaultData_AT"))
+            G("S").TripText.ImageFile1 = "a.jpg"
+            Run("FileSetupSaveXML", G("FNameDefaultSetup"), G("S"), G("SHM_BELMEZA"), G("SHM_Gen"), G("SHM_Gen_TRHPressure"))
+            Run("Atd_BuildFromFiles", Work & "t.ATd")
+            Dim A() As Object = {Work & "t.ATd", Nothing, 0, 0, Nothing, Nothing, Nothing}
+            Run("DecodeATD", A)
+            Assert.Equal(2, A(2))
+            Assert.Equal(File.ReadAllBytes(Path.Combine(Here, "Data", "vib.ATd")), File.ReadAllBytes(G("FNameDefaultData_AT")))
+        Finally
+            Environment.CurrentDirectory = Was
+        End Try
+    End Sub
+
 End Class
