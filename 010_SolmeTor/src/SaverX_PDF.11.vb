@@ -202,7 +202,7 @@ Partial Module SaverX_PDF
         TmpTable2.Columns.Add(InToPT(0.75))
         TmpTable2.Columns.Add(InToPT(0.75))
         TmpTable2.Columns.Add(InToPT(0.75))
-        TmpTable2.Columns.Add(PageWidth - InToPT(6.5))
+        TmpTable2.Columns.Add(PageWidth - InToPT(8))
 
         Header_BackColor = RgbColor.Navy
 
