@@ -314,23 +314,23 @@ Partial Module SaverX_PDF
                 ' including Alarm_Pos, and up to and including Warn_Pos. With Warn_Pos 5 and
                 ' Alarm_Pos 10, a peak of 10 is a warning and 10.01 an alarm. Each event lands in
                 ' exactly one band only while Warn_Pos is below Alarm_Pos. The limits enter the
-                ' filter as text, so their string form must be a valid filter literal.
-                TmpdvAccel.RowFilter = "(CHMax" & i & " > " & Dr.Item("Alarm_Pos") & ")"
+                ' filter as text, written in the invariant culture.
+                TmpdvAccel.RowFilter = "(CHMax" & i & " > " & Convert.ToString(Dr.Item("Alarm_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                 SumCount(2, i, 0) = TmpdvAccel.Count
-                TmpdvAccel.RowFilter = "(CHMax" & i & " > " & Dr.Item("Warn_Pos") & ") and (CHMax" & i & " <= " & Dr.Item("Alarm_Pos") & ")"
+                TmpdvAccel.RowFilter = "(CHMax" & i & " > " & Convert.ToString(Dr.Item("Warn_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ") and (CHMax" & i & " <= " & Convert.ToString(Dr.Item("Alarm_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                 SumCount(1, i, 0) = TmpdvAccel.Count
-                TmpdvAccel.RowFilter = "(CHMax" & i & " <= " & Dr.Item("Warn_Pos") & ")"
+                TmpdvAccel.RowFilter = "(CHMax" & i & " <= " & Convert.ToString(Dr.Item("Warn_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                 SumCount(0, i, 0) = TmpdvAccel.Count
 
                 ' Negative peaks use reversed comparisons. At or above Warn_Neg is acceptable,
                 ' below Warn_Neg down to and including Alarm_Neg is a warning, and below Alarm_Neg
                 ' is an alarm. With Warn_Neg -5 and Alarm_Neg -10, -5 is acceptable, -10 a warning
                 ' and -10.5 an alarm.
-                TmpdvAccel.RowFilter = "(CHMin" & i & " >= " & Dr.Item("Warn_Neg") & ")"
+                TmpdvAccel.RowFilter = "(CHMin" & i & " >= " & Convert.ToString(Dr.Item("Warn_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                 SumCount(0, i, 1) = TmpdvAccel.Count
-                TmpdvAccel.RowFilter = "(CHMin" & i & " < " & Dr.Item("Warn_Neg") & ") and (CHMin" & i & " >= " & Dr.Item("Alarm_Neg") & ")"
+                TmpdvAccel.RowFilter = "(CHMin" & i & " < " & Convert.ToString(Dr.Item("Warn_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ") and (CHMin" & i & " >= " & Convert.ToString(Dr.Item("Alarm_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                 SumCount(1, i, 1) = TmpdvAccel.Count
-                TmpdvAccel.RowFilter = "(CHMin" & i & " < " & Dr.Item("Alarm_Neg") & ")"
+                TmpdvAccel.RowFilter = "(CHMin" & i & " < " & Convert.ToString(Dr.Item("Alarm_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                 SumCount(2, i, 1) = TmpdvAccel.Count
 
             Next

@@ -285,25 +285,25 @@ Partial Module SaverX_PDF
                     ' With Warn_Pos 5 and Alarm_Pos 10, a peak of 10 counts as warning and
                     ' 10.01 as alarm. When Warn_Pos <= Alarm_Pos, each event lands in exactly
                     ' one of the three counts.
-                    dv2.RowFilter = "(CHMax" & i & " > " & ev("Alarm_Pos") & ")"
+                    dv2.RowFilter = "(CHMax" & i & " > " & Convert.ToString(ev("Alarm_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                     ndxPos(2, i, 0) = dv2.Count
 
-                    dv2.RowFilter = "(CHMax" & i & " > " & ev("Warn_Pos") & ") and (CHMax" & i & " <= " & ev("Alarm_Pos") & ")"
+                    dv2.RowFilter = "(CHMax" & i & " > " & Convert.ToString(ev("Warn_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ") and (CHMax" & i & " <= " & Convert.ToString(ev("Alarm_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                     ndxPos(1, i, 0) = dv2.Count
 
-                    dv2.RowFilter = "(CHMax" & i & " <= " & ev("Warn_Pos") & ")"
+                    dv2.RowFilter = "(CHMax" & i & " <= " & Convert.ToString(ev("Warn_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                     ndxPos(0, i, 0) = dv2.Count
 
                     ' The negative side mirrors it: at or above Warn_Neg is acceptable, below
                     ' Warn_Neg down to and including Alarm_Neg is warning, and below Alarm_Neg
                     ' is alarm.
-                    dv2.RowFilter = "(CHMin" & i & " >= " & ev("Warn_Neg") & ")"
+                    dv2.RowFilter = "(CHMin" & i & " >= " & Convert.ToString(ev("Warn_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                     ndxPos(0, i, 1) = dv2.Count
 
-                    dv2.RowFilter = "(CHMin" & i & " < " & ev("Warn_Neg") & ") and (CHMin" & i & " >= " & ev("Alarm_Neg") & ")"
+                    dv2.RowFilter = "(CHMin" & i & " < " & Convert.ToString(ev("Warn_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ") and (CHMin" & i & " >= " & Convert.ToString(ev("Alarm_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                     ndxPos(1, i, 1) = dv2.Count
 
-                    dv2.RowFilter = "(CHMin" & i & " < " & ev("Alarm_Neg") & ")"
+                    dv2.RowFilter = "(CHMin" & i & " < " & Convert.ToString(ev("Alarm_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                     ndxPos(2, i, 1) = dv2.Count
 
                 Next i

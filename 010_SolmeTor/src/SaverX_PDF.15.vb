@@ -523,14 +523,14 @@ Partial Module SaverX_PDF
                             '       Alarm, Pos Limit
                             '
                             If Item5.Length > 0 Then
-                                Item5 = Item5 & " OR (CHMax" & i & " > " & EventRow.Item("Alarm_Pos") & ")"
+                                Item5 = Item5 & " OR (CHMax" & i & " > " & Convert.ToString(EventRow.Item("Alarm_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                             Else
-                                Item5 = Item5 & "(CHMax" & i & " > " & EventRow.Item("Alarm_Pos") & ")"
+                                Item5 = Item5 & "(CHMax" & i & " > " & Convert.ToString(EventRow.Item("Alarm_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                             End If
 
                             '       Alarm, Neg Limit
                             '
-                            Item5 = Item5 & " OR (CHMin" & i & " < " & EventRow.Item("Alarm_Neg") & ")"
+                            Item5 = Item5 & " OR (CHMin" & i & " < " & Convert.ToString(EventRow.Item("Alarm_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
 
 
                             '
@@ -541,27 +541,27 @@ Partial Module SaverX_PDF
                                 ' warn) and (not above alarm)" pair groups as one term. Example:
                                 ' Warn_Pos 2 and Alarm_Pos 5 give a CHMax of 3 as warning, 6 as
                                 ' alarm and 2 as acceptable.
-                                Item6 = Item6 & " OR (CHMax" & i & " > " & EventRow.Item("Warn_Pos") & ") and (CHMax" & i & " <= " & EventRow.Item("Alarm_Pos") & ")"
+                                Item6 = Item6 & " OR (CHMax" & i & " > " & Convert.ToString(EventRow.Item("Warn_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ") and (CHMax" & i & " <= " & Convert.ToString(EventRow.Item("Alarm_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                             Else
-                                Item6 = Item6 & "(CHMax" & i & " > " & EventRow.Item("Warn_Pos") & ") and (CHMax" & i & " <= " & EventRow.Item("Alarm_Pos") & ")"
+                                Item6 = Item6 & "(CHMax" & i & " > " & Convert.ToString(EventRow.Item("Warn_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ") and (CHMax" & i & " <= " & Convert.ToString(EventRow.Item("Alarm_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                             End If
 
                             '       Warning, neg Limit
                             '
-                            Item6 = Item6 & " OR (CHMin" & i & " < " & EventRow.Item("Warn_Neg") & ") and (CHMin" & i & " >= " & EventRow.Item("Alarm_Neg") & ")"
+                            Item6 = Item6 & " OR (CHMin" & i & " < " & Convert.ToString(EventRow.Item("Warn_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ") and (CHMin" & i & " >= " & Convert.ToString(EventRow.Item("Alarm_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
 
 
                             '
                             '    No Warning and No Alarm, Pos Limit
                             '
                             If Item7.Length > 0 Then
-                                Item7 = Item7 & " AND (CHMax" & i & " <= " & EventRow.Item("Warn_Pos") & ")"
+                                Item7 = Item7 & " AND (CHMax" & i & " <= " & Convert.ToString(EventRow.Item("Warn_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                             Else
-                                Item7 = Item7 & "(CHMax" & i & " <= " & EventRow.Item("Warn_Pos") & ")"
+                                Item7 = Item7 & "(CHMax" & i & " <= " & Convert.ToString(EventRow.Item("Warn_Pos"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                             End If
 
                             '       No Warning and No Alarm, neg Limit
-                            Item7 = Item7 & " AND (CHMin" & i & " >= " & EventRow.Item("Warn_Neg") & ")"
+                            Item7 = Item7 & " AND (CHMin" & i & " >= " & Convert.ToString(EventRow.Item("Warn_Neg"), System.Globalization.CultureInfo.InvariantCulture) & ")"
                         End If
 
 
