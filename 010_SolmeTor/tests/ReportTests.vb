@@ -242,6 +242,48 @@ Partial Public Class SolmeTorTests
                 F.Close()
             Next
         End Sub
+
+        ' Report Builder sections on a filter that matches no event: zero counts, no NaN shares.
+        <Fact>
+        Public Sub ReportsWithNoEvents()
+            For Each Report In {"Report_Shock", "Report_ImpactDir", "Report_DropDir"}
+                Dim S As String = T.PDF(Report, "(EventMasterID=-1 )", T.DB, T.DS)
+                Assert.Contains("0 Events", S)
+                Assert.DoesNotContain("NaN", S)
+            Next
+        End Sub
+
+        ' Quick Ranges with acceleration shown in m/s² and an event that has no temperature or RH.
+        <Fact>
+        Public Sub QuickRangesInDisplayUnits()
+            Dim DS As DataSet = T.DS.Copy
+            Dim Both = T.Filter(T.Shock, T.Vib)
+            Dim Ev = DS.Tables("Events").Select(Both & " AND Summary=True")
+            Ev(0)("Temperature") = DBNull.Value
+            Ev(0)("RH") = DBNull.Value
+            Dim Known = Ev.Skip(1).Where(Function(R) Not IsDBNull(R("Temperature")))
+            Dim U As SaverXUnitConverstions.UnitConversions = G("U")
+            U.SetUnit(0, SaverXUnitConverstions.UnitConversions.UnitAccel.MpS2)
+            Try
+                Dim S As String = T.PDF("Report_QuickReport", Both, T.DB, DS)
+                Assert.Matches("Acceleration Max\s+" & Format(Ev.Max(Function(R) CSng(R("QHLevel_A"))) * 9.80665, "f2") & " m/s²", S)
+                Assert.Matches("PSD RMS Max\s+" & Format(Ev.Max(Function(R) CSng(R("QHLevel_RMS"))) * 9.80665, "f2") & " m/s²", S)
+                Assert.Matches("Temperature Min\s+" & Format(U.TempConv_Out(Known.Min(Function(R) CSng(R("Temperature")))), "f1"), S)
+            Finally
+                U.SetUnit(0, SaverXUnitConverstions.UnitConversions.UnitAccel.G)
+            End Try
+        End Sub
+
+        ' Simple Health Monitor CSVs of a trip shipped from an address with a comma.
+        <Fact>
+        Public Sub HealthCSVsQuoteAddresses()
+            Dim DS As DataSet = T.DS.Copy
+            DS.Tables("EventsMaster").Select("EventMasterID=" & T.Shock)(0)("ShipFrom") = "Dock 4, Austin"
+            Run("Report_SimpleHealthMonitor_Summary_CSV", T.Dir & "Q.CSV", T.Filter(T.Shock), T.DB, DS)
+            Assert.Contains(",""Dock 4, Austin"",", File.ReadAllText(T.Dir & "Q.CSV"))
+            Run("Report_SimpleHealthMonitor_Gen_CSV", T.Dir & "Q.CSV", T.Filter(T.Shock), T.DB, DS)
+            Assert.Contains("Ship From,""Dock 4, Austin""" & vbCrLf, File.ReadAllText(T.Dir & "Q.CSV"))
+        End Sub
     End Class
 
     ' File > Print, both Static Orientation / Light boxes ticked > Preview, on an .ATd trip whose
