@@ -67,23 +67,23 @@ Partial Module SaverX_PDF
 
         ' Each range filter is built from this base, so the ranges do not stack on one another.
         Filter0 = EvTimeDM.RowFilter
-        EvTimeDM.RowFilter = Filter0 & " AND Temperature > " & U.TempConv_In(+105)
+        EvTimeDM.RowFilter = Filter0 & " AND Temperature > " & U.TempConv_In(+105).ToString(System.Globalization.CultureInfo.InvariantCulture)
         FP(0) = EvTimeDM.Count
         ' Both bounds are inclusive, so FP(0), FP(1) and FP(2) split the readings with no gaps or
         ' overlap.
-        EvTimeDM.RowFilter = Filter0 & " AND (Temperature >= " & U.TempConv_In(+40) & " AND Temperature <= " & U.TempConv_In(+105) & ")"
+        EvTimeDM.RowFilter = Filter0 & " AND (Temperature >= " & U.TempConv_In(+40).ToString(System.Globalization.CultureInfo.InvariantCulture) & " AND Temperature <= " & U.TempConv_In(+105).ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
         FP(1) = EvTimeDM.Count
-        EvTimeDM.RowFilter = Filter0 & " AND Temperature < " & U.TempConv_In(+40)
+        EvTimeDM.RowFilter = Filter0 & " AND Temperature < " & U.TempConv_In(+40).ToString(System.Globalization.CultureInfo.InvariantCulture)
         FP(2) = EvTimeDM.Count
         ' The "<" counts overlap: FP(3) is within FP(2), and each smaller threshold is within the
         ' one before it.
-        EvTimeDM.RowFilter = Filter0 & " AND Temperature < " & U.TempConv_In(+30)
+        EvTimeDM.RowFilter = Filter0 & " AND Temperature < " & U.TempConv_In(+30).ToString(System.Globalization.CultureInfo.InvariantCulture)
         FP(3) = EvTimeDM.Count
-        EvTimeDM.RowFilter = Filter0 & " AND Temperature < " & U.TempConv_In(+20)
+        EvTimeDM.RowFilter = Filter0 & " AND Temperature < " & U.TempConv_In(+20).ToString(System.Globalization.CultureInfo.InvariantCulture)
         FP(4) = EvTimeDM.Count
-        EvTimeDM.RowFilter = Filter0 & " AND Temperature < " & U.TempConv_In(+10)
+        EvTimeDM.RowFilter = Filter0 & " AND Temperature < " & U.TempConv_In(+10).ToString(System.Globalization.CultureInfo.InvariantCulture)
         FP(5) = EvTimeDM.Count
-        EvTimeDM.RowFilter = Filter0 & " AND Temperature < " & U.TempConv_In(5)
+        EvTimeDM.RowFilter = Filter0 & " AND Temperature < " & U.TempConv_In(5).ToString(System.Globalization.CultureInfo.InvariantCulture)
         FP(6) = EvTimeDM.Count
 
 
