@@ -159,7 +159,7 @@ Partial Module SaverX_PDF
         DataTable.Columns.Add(InToPT(0.75))
         DataTable.Columns.Add(InToPT(0.75))
         DataTable.Columns.Add(InToPT(0.75))
-        DataTable.Columns.Add(PageWidth - InToPT(6.5))
+        DataTable.Columns.Add(PageWidth - InToPT(7.25))
 
         BColor = ceTe.DynamicPDF.RgbColor.Navy
         r = Table_AddRow(DataTable, BColor)
