@@ -302,6 +302,36 @@ Partial Public Class SolmeTorTests
         F.Close()
     End Sub
 
+
+    ' Reports > Simple Health Monitor with a decimal comma (de-DE): the fractional limits (0.8 G,
+    ' 1.5 G, ...) and temperature bounds still make valid band filters, so the report is made.
+    <Fact>
+    Public Sub SimpleHealthMonitorWithDecimalComma()
+        Dim DS As DataSet = Process("sample.SXd")
+        Dim Doc As New ceTe.DynamicPDF.Document
+        Dim Logo As New ceTe.DynamicPDF.PageElements.Image(New Bitmap(App.GetManifestResourceStream("SolmeTor.ALTEMEX-LOGO-LARGE2.png")), 0, 0, 0.42)
+        Dim Culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using AnswerMessages()
+                Run("Report_SimpleHealthMonitor_BELMEZA", Doc, Logo, 1, "(EventMasterID=" & Trip(DS, "sample.SXd") & ")", OpenDB(), DS)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+        Assert.NotEmpty(Doc.Pages)
+    End Sub
+
+    ' File > Print, event table with details and graphs, on a 6 x 4 in landscape card: an event
+    ' taller than the page still takes a page of its own instead of the same page coming again.
+    <Fact>
+    Public Sub PrintsAnEventTallerThanThePage()
+        Dim DS As DataSet = Process("vib.ATd")
+        Dim Args() As Object = {Graphics.FromImage(New Bitmap(600, 400)), New RectangleF(0, 0, 500, 275), DS, OpenDB(), Trip(DS, "vib.ATd"), "", False, False, True, True, 1, 0, 0}
+        Run("Print_EventTable", Args)
+        Assert.Equal(1, CInt(Args(12)))
+    End Sub
+
 End Class
 
 Partial Public Class SolmeTorTests
