@@ -288,11 +288,13 @@ Public Class frmQuickHistory_Multi
             Dim SCF As New frmScaleProperties
             SCF.SelectedTab = 0
             SCF.ShowDialog()
+            SCF.Dispose()
         End If
         If Btn Is TB_TProp Then
             Dim SProp As New frmTraceProperties
             SProp.SelectedTab = 1
             SProp.ShowDialog()
+            SProp.Dispose()
         End If
         If Btn Is QH_Shock Then
 
