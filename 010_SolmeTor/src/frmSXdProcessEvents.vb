@@ -371,4 +371,10 @@ Public Class frmSXdProcessEvents
         ' The caller must set Owner, since this runs on every close and dereferences it.
         Me.Owner.Enabled = True
     End Sub
+
+    Private Sub frmSXdProcessEvents_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        FormIsLoaded = False
+        If G IsNot Nothing Then G.Dispose()
+        If Bmp IsNot Nothing Then Bmp.Dispose()
+    End Sub
 End Class
