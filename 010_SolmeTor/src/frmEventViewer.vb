@@ -62,6 +62,8 @@ Public Class frmEventViewer
     Private Sub NewBitmap()
         Dim W As Integer = Math.Max(PictureBox1.Width, 300)
         Dim H As Integer = Math.Max(PictureBox1.Height, 200)
+        If G IsNot Nothing Then G.Dispose()
+        If Bmp IsNot Nothing Then Bmp.Dispose()
         Bmp = New Bitmap(W, H)
         GraphInitBmp(UG, False, Bmp, G, Rect)
         DrawGraph()
