@@ -276,4 +276,21 @@ Partial Public Class SolmeTorTests
         End Using
     End Sub
 
+    ' Event Table: an event expanded while another one is selected shows its own photo under it.
+    <Fact>
+    Public Sub ShowsTheExpandedEventsOwnPhoto()
+        Process("gps.ATd")
+        Dim F As New frmEventTable With {.DBName = G("FNameEventDatabase")}
+        F.Show()
+        Pump(Function() F.FormIsLoaded)
+        Dim Grid = Find(Of Janus.Windows.GridEX.GridEX)(F, "GridEX1")
+        Grid.GetRow(0).Expanded = True
+        Dim Ev = Enumerable.Range(0, Grid.RowCount).Where(Function(I) Grid.GetRow(I).Table.Key = "Events").ToArray
+        OpenDB().dbEventPhoto_Update(0, Grid.GetRow(Ev(1)).Cells("EventID").Value, File.ReadAllBytes(Jpg(Work & "p.jpg", 40)))
+        Grid.Row = Ev(0)
+        Grid.GetRow(Ev(1)).Expanded = True
+        Assert.Single(Enumerable.Range(0, Grid.RowCount).Where(Function(I) Grid.GetRow(I).Table.Key = "EventsPhotos"))
+        F.Close()
+    End Sub
+
 End Class

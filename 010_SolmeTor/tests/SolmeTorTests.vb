@@ -366,4 +366,25 @@ Public Class SolmeTorTests
         End Try
     End Sub
 
+    ' Event Table > Quick History multi view of a trip of one event (the table shows it as 60
+    ' seconds), Zoom: moving the left slider keeps both sliders inside the trip.
+    <Fact>
+    Public Sub MovesTheQuickHistorySlidersOfAShortTrip()
+        File.WriteAllLines(Work & "short.txt", {"short", "Time X Y Z"}.Concat(Enumerable.Range(0, 100).Select(Function(I) I / 1000 & " 0 " & I Mod 7 & " 0")).Select(Function(L) L.Replace(" ", vbTab)))
+        Dim DS As DataSet = Process(Work & "short.txt")
+        Dim Table As New frmEventTable With {.DBName = G("FNameEventDatabase")}
+        Table.Show()
+        Pump(Function() Table.FormIsLoaded)
+        Dim Grid = Find(Of GridEX)(Table, "GridEX1")
+        Grid.Row = Enumerable.Range(0, Grid.RowCount).First(Function(I) Grid.GetRow(I).Cells("EventMasterID").Value = Trip(DS, "short.txt"))
+        Table.GetType.GetMethod("GraphQH_MouseClick", AnyMember).Invoke(Table, {Nothing, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+        Dim F As frmQuickHistory_Multi = Table.OwnedForms.OfType(Of frmQuickHistory_Multi).Single
+        Dim T1 = Find(Of TrackBar)(F, "TrackBar1"), T2 = Find(Of TrackBar)(F, "TrackBar2")
+        Assert.Equal(60, T2.Maximum)
+        T1.Value = 10
+        F.GetType.GetMethod("TrackBar_Scroll", AnyMember).Invoke(F, {T1, EventArgs.Empty})
+        Assert.Equal({0, 60}, {T1.Value, T2.Value})
+        Table.Close()
+    End Sub
+
 End Class
