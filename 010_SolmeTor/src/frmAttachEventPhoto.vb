@@ -59,26 +59,27 @@ Public Class frmAttachEventPhoto
     ''' stands and is offered again next time.
     ''' </summary>
     Private Sub BrowseFiles(ByRef fName As String)
-        Dim openFile As New OpenFileDialog
-        With openFile
-            .AddExtension = True
-            .DefaultExt = "jpg"
-            .Multiselect = False
-            .Filter = "Photo files (*.jpg)|*.jpg"
-            .RestoreDirectory = True
-            If fName <> "" Then
-                .FileName = fName
-            End If
-
-            Dim status As DialogResult = .ShowDialog
-            If status = Windows.Forms.DialogResult.OK Then
-                If File.Exists(.FileName) Then
-                    fName = .FileName
-                Else
-                    ' no file  -- do nothing
+        Using openFile As New OpenFileDialog
+            With openFile
+                .AddExtension = True
+                .DefaultExt = "jpg"
+                .Multiselect = False
+                .Filter = "Photo files (*.jpg)|*.jpg"
+                .RestoreDirectory = True
+                If fName <> "" Then
+                    .FileName = fName
                 End If
-            End If
-        End With
+
+                Dim status As DialogResult = .ShowDialog
+                If status = Windows.Forms.DialogResult.OK Then
+                    If File.Exists(.FileName) Then
+                        fName = .FileName
+                    Else
+                        ' no file  -- do nothing
+                    End If
+                End If
+            End With
+        End Using
     End Sub
 
     Private Sub DisplayPhoto(ByVal FName As String)
