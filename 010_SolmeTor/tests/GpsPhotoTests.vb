@@ -293,4 +293,37 @@ Partial Public Class SolmeTorTests
         F.Close()
     End Sub
 
+    ' The track and photo imports on a machine with a day-first date format: each event still finds
+    ' the fixes and the photo around it.
+    <Fact>
+    Public Sub ImportsUnderADayFirstDateFormat()
+        Dim Was = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Using Answer As Timer = AnswerMessages()
+                ImportsAGPSTrackForTheTripsEvents("csv", 2, 0, "-60 41,30 42", "45.4 42 45.5")
+                ImportsAGPSTrackForTheTripsEvents("txt", 3, 0, "-60 41,60 43", "41 42 43")
+                ImportsAPhotoFolderByTime(False, "a b -")
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Was
+        End Try
+    End Sub
+
+    ' Setup > Trip Photos with a photo named in the setup whose copy is gone from the current
+    ' folder: the dialog opens, without that preview.
+    <Fact>
+    Public Sub TripPhotosOpensWithoutAMissingCopy()
+        Dim Here = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Work
+        Try
+            Dim F As New frmAttachPhoto With {.ImageFileName1 = "a.jpg"}
+            F.Show()
+            Assert.Null(Find(Of PictureBox)(F, "PictureBox3").Image)
+            F.Close()
+        Finally
+            Environment.CurrentDirectory = Here
+        End Try
+    End Sub
+
 End Class

@@ -387,4 +387,20 @@ Public Class SolmeTorTests
         Table.Close()
     End Sub
 
+    ' Setup > Gateways, Shock and Shock & Vibration, for a model 50 unit (ranges 100 and 200 only):
+    ' each opens on the range the setup holds, so OK keeps it.
+    <Fact>
+    Public Sub GatewayFormsKeepTheSavedRangeOfModel50()
+        Dim S As SaverXHardware.SaverXCom = G("S")
+        S.Gateways.TripLength = 30
+        For Each R In {(6, GetType(frmGatewayShock)), (5, GetType(frmGatewayShockVib))}
+            S.Gateways.ShockRng = R.Item1
+            Dim F As Form = Activator.CreateInstance(R.Item2)
+            F.GetType.GetField("TargetInstrument").SetValue(F, 50)
+            F.Show()
+            Find(Of Button)(F, "Button1").PerformClick()
+            Assert.Equal(R.Item1, S.Gateways.ShockRng)
+        Next
+    End Sub
+
 End Class
