@@ -535,7 +535,7 @@ Public Class frmSetup
         With tmpSaverX
 
             ' tmpFlashMemSize * 16384 / 1024 is the size times 16. For example, 8 becomes 128.
-            Call .SaverX_EventsPossible(ActualFlashSpace, 262144, ResBinSize, EventsPossible(0), EventsPossible(1), Instr, CInt(tmpFlashMemSize * 16384 / 1024))
+            Call .SaverX_EventsPossible(ActualFlashSpace, 262144, ResBinSize, EventsPossible(0), EventsPossible(1), Instr, CInt(CDbl(tmpFlashMemSize) * 16384 / 1024))
         End With
         S = tmpSaverX
 
