@@ -127,7 +127,7 @@ SkipProcess2:
                 Dim SampleEventVal(1) As Single     '... Should be Integer 
                 ' The last argument reduces to FlashMem_Size * 16 and, because "/" is used, is a
                 ' Double; for example 512 gives 512 * 1024 * 16 / 1024 = 8192.
-                Status = S.SaverX_EventsPossible(S.SetupGen.SigMemoryPrecentage, 262144, ReservedBinSize, SampleEventVal(0), SampleEventVal(1), IStatus.InstrumentType, (IStatus.FlashMem_Size * 1024 * 16 / 1024))
+                Status = S.SaverX_EventsPossible(S.SetupGen.SigMemoryPrecentage, 262144, ReservedBinSize, SampleEventVal(0), SampleEventVal(1), IStatus.InstrumentType, (CDbl(IStatus.FlashMem_Size) * 1024 * 16 / 1024))
                 S.SetupGen.SigMaxEventCnt = SampleEventVal(0)       ' Max Sample (Sound) Events
                 S.SetupGen.TimerMaxEventCnt = SampleEventVal(1)     ' Max Timer (Request) Events
                 ' Set before FileSetupSaveXML so the saved setup carries these values.
