@@ -204,7 +204,7 @@ Partial Public Class frmNetworkDirectView
                 unitID = EvtData.DeviceInformation.DeviceNickName
                 ' Same format as the file name built in btn_FileFolder_Click; keep the two in
                 ' step.
-                hr = EvtData.DeviceConfiguration.Time.Value.ToUniversalTime().ToString("yyyy-MM-ddThh")
+                hr = EvtData.DeviceConfiguration.Time.Value.ToUniversalTime().ToString("yyyy-MM-ddTHH")
                 dt = CDate(EvtData.SignalEvents(0).Time).ToLocalTime().ToString()
                 event_id = EvtData.SignalEvents(0).EventID
                 pkG = EvtData.SignalEvents(0).PeakAcceleration
@@ -517,7 +517,7 @@ Partial Public Class frmNetworkDirectView
 
             ' Uses whatever event is in Sdata, even when a unit row is selected.
             folderPath = folderPath & Sdata.DeviceInformation.SerialNumber & "\"
-            FName = Sdata.DeviceInformation.SerialNumber & "_" & Sdata.DeviceConfiguration.Time.Value.ToUniversalTime().ToString("yyyy-MM-ddThh") & ".ATd"
+            FName = Sdata.DeviceInformation.SerialNumber & "_" & Sdata.DeviceConfiguration.Time.Value.ToUniversalTime().ToString("yyyy-MM-ddTHH") & ".ATd"
             ' Copies the unit's file for that hour from the data store root into the unit's
             ' subfolder, replacing any copy already there.
             If System.IO.File.Exists(PathDataStore & FName) Then
