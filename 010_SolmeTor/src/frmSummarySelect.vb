@@ -140,6 +140,7 @@ Public Class frmSummarySelect
             End If
             tmp = tmp & "TriggerMethodID=1"
         End If
+        If tmp = " (" Then tmp = tmp & "1=0"
 
         tmp = tmp & ") "
 
@@ -162,6 +163,7 @@ Public Class frmSummarySelect
                 Tmp = Tmp & " OR "
             End If
         Next
+        If i = 0 Then Tmp = Tmp & "1=0"
 
         Tmp = Tmp & ") "
 
