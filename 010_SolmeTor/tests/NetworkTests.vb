@@ -25,4 +25,22 @@ Partial Public Class SolmeTorTests
         Assert.Equal({"AT0007"}, DirectCast(G("S"), SaverXHardware.SaverXCom).SetupMonitoredUnits.Cast(Of String))
     End Sub
 
+    ' Network events of unit AT0002 at 01:30 and 13:30 UTC go to one file per hour: the current
+    ' hour's in the data store, earlier ones in the unit's folder. The file of unit AT00021, whose
+    ' serial starts with AT0002, stays where it is.
+    <Fact>
+    Public Sub SavesNetworkEventsInOneFilePerHourAndUnit()
+        File.WriteAllText(Work & "AT00021_2026-12-14T09.ATd", "{}")
+        Dim F As New frmTalkToInstrument
+        Dim Save = F.GetType.GetMethod("SaveSignaltoFile", AnyMember)
+        For Each H In {1, 13}
+            Dim D = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SaverAPI.SaverATSaverAMDeviceData)(File.ReadAllText(Path.Combine(Here, "Data", "vib.ATd")))
+            D.DeviceConfiguration.Time = New Date(2026, 12, 14, H, 30, 0, DateTimeKind.Utc)
+            Save.Invoke(F, {D})
+        Next
+        Dim Names = Function(Folder As String) Directory.GetFiles(Folder, "*.ATd").Select(Function(N) Path.GetFileName(N)).OrderBy(Function(N) N, StringComparer.Ordinal)
+        Assert.Equal({"AT00021_2026-12-14T09.ATd", "AT0002_2026-12-14T13.ATd"}, Names(Work))
+        Assert.Equal({"AT0002_2026-12-14T01.ATd"}, Names(Work & "AT0002"))
+    End Sub
+
 End Class
