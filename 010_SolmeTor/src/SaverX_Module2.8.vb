@@ -282,8 +282,8 @@ Partial Module SaverX_Module2
 
     ''' <summary>
     ''' Layout: ten marker bytes 0 to 9, then a 4-byte little-endian Int32 length and the setup file
-    ''' bytes, then an optional length and bytes for image 1 and for image 2. An image block is
-    ''' written only when its name is set and its local file exists.
+    ''' bytes, then a length and bytes for image 1 and for image 2 when the setup names them, length
+    ''' 0 when the local file is missing.
     ''' </summary>
     Public Sub AttachmentBuildFromFiles(ByRef Buf() As Byte)
         Dim AttachStream As New IO.MemoryStream
@@ -314,6 +314,8 @@ Partial Module SaverX_Module2
                 FileToBytes(FName, Buf)
                 myBinaryWriter.Write(Buf.Length)
                 AttachStream.Write(Buf, 0, Buf.Length)
+            Else
+                myBinaryWriter.Write(CInt(0))
             End If
         End If
         ImageFileName = S.TripText.ImageFile2
@@ -323,6 +325,8 @@ Partial Module SaverX_Module2
                 FileToBytes(FName, Buf)
                 myBinaryWriter.Write(Buf.Length)
                 AttachStream.Write(Buf, 0, Buf.Length)
+            Else
+                myBinaryWriter.Write(CInt(0))
             End If
         End If
         ReDim Buf(AttachStream.Length - 1)
@@ -402,7 +406,7 @@ Partial Module SaverX_Module2
                         ReDim BufFile(FLength - 1)
                         index += 4
                         AttachStream.Read(BufFile, 0, BufFile.Length)
-                        BytesToFile("ImageFile1." + FName.Substring(FName.Length - 3, 3), BufFile)
+                        If FLength > 0 Then BytesToFile("ImageFile1." + FName.Substring(FName.Length - 3, 3), BufFile)
                         index += BufFile.Length
                     Else
                         ' Moving to the end makes the image 2 check below see no remaining data,
@@ -419,7 +423,7 @@ Partial Module SaverX_Module2
                         ReDim BufFile(FLength - 1)
                         index += 4
                         AttachStream.Read(BufFile, 0, BufFile.Length)
-                        BytesToFile("ImageFile2." + FName.Substring(FName.Length - 3, 3), BufFile)
+                        If FLength > 0 Then BytesToFile("ImageFile2." + FName.Substring(FName.Length - 3, 3), BufFile)
                         index += BufFile.Length
                     End If
                 End If
