@@ -346,8 +346,9 @@ Public Class SolmeTorTests
         Assert.All(Text("tilt"), Sub(T) Assert.Equal("65.5", T))
     End Sub
 
-    ' Read Back Data saved as .ATd (Atd_BuildFromFiles), then read: with the setup naming a trip
-    ' photo whose copy is gone, the event data still comes back whole.
+    ' Read Back Data saved as .ATd (Atd_BuildFromFiles), then read, and the unit attachment built and
+    ' decoded: with the setup naming a trip photo whose copy is gone, the event data and the second
+    ' photo still come back whole, and no empty first photo is left.
     <Fact>
     Public Sub ReadsBackAnATdWhosePhotoIsMissing()
         Dim Was = Environment.CurrentDirectory
@@ -355,12 +356,21 @@ Public Class SolmeTorTests
         Try
             File.Copy(Path.Combine(Here, "Data", "vib.ATd"), G("FNameDefaultData_AT"))
             G("S").TripText.ImageFile1 = "a.jpg"
+            G("S").TripText.ImageFile2 = "b.jpg"
+            File.WriteAllBytes("ImageFile2.jpg", {1, 2, 3})
             Run("FileSetupSaveXML", G("FNameDefaultSetup"), G("S"), G("SHM_BELMEZA"), G("SHM_Gen"), G("SHM_Gen_TRHPressure"))
             Run("Atd_BuildFromFiles", Work & "t.ATd")
+            Dim B() As Object = {Nothing}
+            Run("AttachmentBuildFromFiles", B)
             Dim A() As Object = {Work & "t.ATd", Nothing, 0, 0, Nothing, Nothing, Nothing}
             Run("DecodeATD", A)
             Assert.Equal(2, A(2))
             Assert.Equal(File.ReadAllBytes(Path.Combine(Here, "Data", "vib.ATd")), File.ReadAllBytes(G("FNameDefaultData_AT")))
+            Assert.False(File.Exists("ImageFile1.jpg"))
+            File.Delete("ImageFile2.jpg")
+            Assert.True(Run("AttachmentDecodeToFiles", B))
+            Assert.Equal(New Byte() {1, 2, 3}, File.ReadAllBytes("ImageFile2.jpg"))
+            Assert.False(File.Exists("ImageFile1.jpg"))
         Finally
             Environment.CurrentDirectory = Was
         End Try
