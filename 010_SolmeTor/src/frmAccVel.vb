@@ -140,6 +140,7 @@ Public Class frmAccVel
             ' ensure property page is first
             newfrmScaleProperties.SelectedTab = 0
             newfrmScaleProperties.ShowDialog()
+            newfrmScaleProperties.Dispose()
         End If
 
         If button Is Me.TB_TProp Then
@@ -147,6 +148,7 @@ Public Class frmAccVel
             ' ensure scope page is first
             newfrmTraceProperties.SelectedTab = 2
             newfrmTraceProperties.ShowDialog()
+            newfrmTraceProperties.Dispose()
         End If
         ' The dialogs are modal, so this redraw runs after they close and picks up any changed
         ' settings.

@@ -195,6 +195,7 @@ Public Class frmDataDistribution
             With New frmScaleProperties
                 .SelectedTab = 0
                 .ShowDialog()
+                .Dispose()
             End With
         End If
 
@@ -202,6 +203,7 @@ Public Class frmDataDistribution
             With New frmTraceProperties
                 .SelectedTab = 2
                 .ShowDialog()
+                .Dispose()
             End With
         End If
 
