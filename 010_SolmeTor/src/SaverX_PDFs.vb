@@ -331,8 +331,8 @@ Partial Module SaverX_PDF
                 ' ToLocalTime treats a DateTime of unspecified kind as UTC when converting.
                 SW.Write(tstartDepart.ToLocalTime & ",")
                 SW.Write(tstartArrival.ToLocalTime & ",")
-                SW.Write(dvMaster(0)("ShipFrom") & ",")
-                SW.Write(dvMaster(0)("ShipTo") & ",")
+                SW.Write("""" & Replace(dvMaster(0)("ShipFrom") & "", """", """""") & """,")
+                SW.Write("""" & Replace(dvMaster(0)("ShipTo") & "", """", """""") & """,")
 
                 tempUnit = unitString_Temp(0)
                 TO_Biased = U.Units(6).UnitMode
