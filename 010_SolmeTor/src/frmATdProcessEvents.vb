@@ -82,7 +82,7 @@ Partial Public Class frmATdProcessEvents
 
     End Sub
 
-    Private Sub frmSXdProcessEvents_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmATdProcessEvents_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If IsBELMEZA = 1 Then
             If P.Status = 3 Then
@@ -338,13 +338,13 @@ Partial Public Class frmATdProcessEvents
         T.Start()
     End Sub
 
-    Private Sub frmSXdProcessEvents_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.FormClosing
+    Private Sub frmATdProcessEvents_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.FormClosing
         ' Runs on every close, including Cancel and normal completion, so the owner is always
         ' re-enabled.
         Owner.Enabled = True
     End Sub
 
-    Private Sub frmSXdProcessEvents_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmATdProcessEvents_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         FormIsLoaded = False
         If G IsNot Nothing Then G.Dispose()
         If Bmp IsNot Nothing Then Bmp.Dispose()
