@@ -297,17 +297,13 @@ Partial Public Class SolmeTorTests
     ' the fixes and the photo around it.
     <Fact>
     Public Sub ImportsUnderADayFirstDateFormat()
-        Dim Was = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
-        Try
-            Using Answer As Timer = AnswerMessages()
-                ImportsAGPSTrackForTheTripsEvents("csv", 2, 0, "-60 41,30 42", "45.4 42 45.5")
-                ImportsAGPSTrackForTheTripsEvents("txt", 3, 0, "-60 41,60 43", "41 42 43")
-                ImportsAPhotoFolderByTime(False, "a b -")
-            End Using
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = Was
-        End Try
+        InCulture("en-GB", Sub()
+                               Using Answer As Timer = AnswerMessages()
+                                   ImportsAGPSTrackForTheTripsEvents("csv", 2, 0, "-60 41,30 42", "45.4 42 45.5")
+                                   ImportsAGPSTrackForTheTripsEvents("txt", 3, 0, "-60 41,60 43", "41 42 43")
+                                   ImportsAPhotoFolderByTime(False, "a b -")
+                               End Using
+                           End Sub)
     End Sub
 
     ' Setup > Trip Photos with a photo named in the setup whose copy is gone from the current

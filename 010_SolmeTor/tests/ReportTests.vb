@@ -310,15 +310,11 @@ Partial Public Class SolmeTorTests
         Dim DS As DataSet = Process("sample.SXd")
         Dim Doc As New ceTe.DynamicPDF.Document
         Dim Logo As New ceTe.DynamicPDF.PageElements.Image(New Bitmap(App.GetManifestResourceStream("SolmeTor.ALTEMEX-LOGO-LARGE2.png")), 0, 0, 0.42)
-        Dim Culture = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        Try
-            Using AnswerMessages()
-                Run("Report_SimpleHealthMonitor_BELMEZA", Doc, Logo, 1, "(EventMasterID=" & Trip(DS, "sample.SXd") & ")", OpenDB(), DS)
-            End Using
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = Culture
-        End Try
+        InCulture("de-DE", Sub()
+                               Using AnswerMessages()
+                                   Run("Report_SimpleHealthMonitor_BELMEZA", Doc, Logo, 1, "(EventMasterID=" & Trip(DS, "sample.SXd") & ")", OpenDB(), DS)
+                               End Using
+                           End Sub)
         Assert.NotEmpty(Doc.Pages)
     End Sub
 
@@ -342,21 +338,15 @@ Partial Public Class SolmeTorTests
         ' without GPS or orientation data.
         <Fact>
         Public Sub ExportsTheEventTableInColumns()
-            Dim Was = Threading.Thread.CurrentThread.CurrentCulture
-            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-            Try
-                ' (Per channel on the vibration trip, whose events all have a block for each channel.)
-                For Each E In {({"ExportEventTable_TopLevel", T.Shock}), ({"ExportEventTable_TopLevel", T.Vib}),
-                               ({"ExportEventTable_TopLevel_TempRH", T.Shock}), ({"ExportEventTable_PerChannel", T.Vib})}
-                    Dim FName = T.Dir & E(0) & E(1) & ".csv"
-                    Run(E(0), T.DS, E(1), FName, T.DB.DBName, False, False, 1, False, True)
-                    Dim Lines = File.ReadAllLines(FName).Skip(2).ToArray
-                    Assert.Equal(T.Rows(E(1)).Length + 1, Lines.Length)
-                    Assert.All(Lines, Sub(L) Assert.Equal(Lines(0).Split(","c).Length, L.Split(","c).Length))
-                Next
-            Finally
-                Threading.Thread.CurrentThread.CurrentCulture = Was
-            End Try
+            ' (Per channel on the vibration trip, whose events all have a block for each channel.)
+            For Each E In {({"ExportEventTable_TopLevel", T.Shock}), ({"ExportEventTable_TopLevel", T.Vib}),
+                           ({"ExportEventTable_TopLevel_TempRH", T.Shock}), ({"ExportEventTable_PerChannel", T.Vib})}
+                Dim FName = T.Dir & E(0) & E(1) & ".csv"
+                InCulture("de-DE", Sub() Run(E(0), T.DS, E(1), FName, T.DB.DBName, False, False, 1, False, True))
+                Dim Lines = File.ReadAllLines(FName).Skip(2).ToArray
+                Assert.Equal(T.Rows(E(1)).Length + 1, Lines.Length)
+                Assert.All(Lines, Sub(L) Assert.Equal(Lines(0).Split(","c).Length, L.Split(","c).Length))
+            Next
         End Sub
     End Class
 End Class

@@ -26,6 +26,17 @@ Public Class SolmeTorTests
         Return M.Invoke(Nothing, Args)
     End Function
 
+    ' Runs Job with the thread's culture set to Name, as on a machine with that regional setting.
+    Friend Shared Sub InCulture(Name As String, Job As Action)
+        Dim Was = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Name)
+        Try
+            Job()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Was
+        End Try
+    End Sub
+
     ' The pages a form's PrintDocument gives to the preview (File > Print > Preview).
     Friend Shared Function Preview(F As Form, Doc As String) As Bitmap()
         Dim D As Printing.PrintDocument = Member(F, Doc)
@@ -333,13 +344,7 @@ Public Class SolmeTorTests
     Public Sub ExportsTheGPSTrackToKMLWithDecimalPointsUnderACommaCulture()
         Dim DS As DataSet = Process("vib.ATd")
         Dim KML As String = Work & "trip.KML"
-        Dim Was = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        Try
-            Run("ExportGPS_KML", KML, Trip(DS, "vib.ATd"), OpenDB(), 30.0F, 65.5F, 1500.0F, True, True, True, True, 1000, 50, 20, False)
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = Was
-        End Try
+        InCulture("de-DE", Sub() Run("ExportGPS_KML", KML, Trip(DS, "vib.ATd"), OpenDB(), 30.0F, 65.5F, 1500.0F, True, True, True, True, 1000, 50, 20, False))
         Dim Text = Function(Name As String) XDocument.Load(KML).Descendants.Where(Function(N) N.Name.LocalName = Name).Select(Function(N) N.Value.Trim).ToList
         Assert.Contains(Text("coordinates"), Function(C) C.StartsWith("-75.51,45.51,"))
         Assert.All(Text("longitude"), Sub(L) Assert.StartsWith("-75.5", L))
