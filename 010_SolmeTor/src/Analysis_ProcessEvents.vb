@@ -124,6 +124,9 @@ Public Class Analysis_ProcessEvents
             EventCount_Timer = 0
             EventMasterID = 0
             EventMasterCHmap = 0
+            ' No event of this file is read yet, and a text file's events are Signal events.
+            D = New Event_Details
+            MemType = Mem.Signal
 
             '   Get File and Set Up the Streem
             '-------------------------------------------------------------
@@ -152,14 +155,19 @@ Public Class Analysis_ProcessEvents
                     SDD = T.ReadEventDataFromFile(FNameDefaultData_AT)
                     T = Nothing
 
-                    ' The first signal event finds the trip of an earlier import of this file, as in .sxd.
-                    If EventCount_Signal > 0 Then D = ATReader.ReadEvent(SDD, Mem.Signal, 0)
+                    ' The first event (Signal if present, otherwise Timer) finds the trip of an
+                    ' earlier import of this file, as in .sxd.
+                    If EventCount_Signal > 0 Then
+                        D = ATReader.ReadEvent(SDD, Mem.Signal, 0)
+                    ElseIf EventCount_Timer > 0 Then
+                        D = ATReader.ReadEvent(SDD, Mem.Timer, 0)
+                    End If
                     InstrumentID = DBtmp.dbInstrumentCheckExists(UnitDetails.UnitID)
                     If InstrumentID = 0 Then
                         InstrumentID = DBtmp.dbInstrumentCreate(UnitDetails.UnitID, UnitDetails.UnitType)
                     End If
 
-                    EventID = DBtmp.dbEvent_CheckExists(InstrumentID, D.EventTime, D.SubSecondOrder, MemType)
+                    EventID = DBtmp.dbEvent_CheckExists(InstrumentID, D.EventTime, D.SubSecondOrder, If(EventCount_Signal > 0, Mem.Signal, Mem.Timer))
                     EventMasterID = DBtmp.dbEvent_GetEventMasterID(EventID)
                     EventMasterID = DBtmp.dbEventMaster_Update(EventMasterID, InstrumentID, S, Img1, Img2, ISet, System.IO.Path.GetFileName(FName), File.GetCreationTimeUtc(FName), System.DateTime.UtcNow)
 
@@ -293,7 +301,7 @@ Public Class Analysis_ProcessEvents
 
                     ' D is the first event read above (Signal if present, otherwise Timer). It is
                     ' used to look up an existing event and its master.
-                    EventID = DBtmp.dbEvent_CheckExists(InstrumentID, D.EventTime, D.SubSecondOrder, MemType)
+                    EventID = DBtmp.dbEvent_CheckExists(InstrumentID, D.EventTime, D.SubSecondOrder, If(EventCount_Signal > 0, Mem.Signal, Mem.Timer))
                     EventMasterID = DBtmp.dbEvent_GetEventMasterID(EventID)
                     EventMasterID = DBtmp.dbEventMaster_Update(EventMasterID, InstrumentID, S, Img1, Img2, ISet, System.IO.Path.GetFileName(FName), File.GetCreationTimeUtc(FName), System.DateTime.UtcNow)
 
@@ -500,9 +508,9 @@ Public Class Analysis_ProcessEvents
                     ' S_P1 returned here is the position the loop starts from, so the loop reads
                     ' the first event again and stores it.
                     S_P1 = TXTReader.Read_ChanDescriptions(FileStream, channelDesc, SampleRate)
-                    ' Every event in this file gets this same local time. SubSecondOrder (ItemNum)
-                    ' is the only thing that tells them apart. SubSecondOrder is a Byte, so CByte
-                    ' throws once ItemNum passes 255.
+                    ' Every event in this file gets this same local time, one second later for each
+                    ' 255 events. SubSecondOrder (1 to 255, from ItemNum) tells them apart within a
+                    ' second, as it is a Byte.
                     Dim EventDate As DateTime = Now
                     Dim ItemNum As Integer = 1
                     EventMasterCHmap = EventMasterCHmap Or (D.DynamicChannelMap * 2)
@@ -543,9 +551,10 @@ Public Class Analysis_ProcessEvents
 
                     Do
                         D = TXTReader.ReadEvent(FileStream, EndofFile, S_P1, ChLen, SampleRate)
-                        D.EventTime = EventDate
-                        D.SubSecondOrder = CByte(ItemNum)
+                        D.EventTime = EventDate.AddSeconds((ItemNum - 1) \ 255)
+                        D.SubSecondOrder = CByte((ItemNum - 1) Mod 255 + 1)
                         ItemNum += 1
+                        EventID = DBtmp.dbEvent_CheckExists(InstrumentID, D.EventTime, D.SubSecondOrder, MemType)
                         If EventID = 0 Then
                             TrigNumber = DBtmp.dbEvent_ReadTriggerNumber_Next(EventMasterID, MemType)
                         Else
@@ -650,6 +659,7 @@ Public Class Analysis_ProcessEvents
                         ' SubSecondOrder stays at 1 here because the time offset already separates
                         ' the events.
                         D.SubSecondOrder = 1
+                        EventID = DBtmp.dbEvent_CheckExists(InstrumentID, D.EventTime, D.SubSecondOrder, MemType)
                         If EventID = 0 Then
                             TrigNumber = DBtmp.dbEvent_ReadTriggerNumber_Next(EventMasterID, MemType)
                         Else
@@ -750,9 +760,10 @@ Public Class Analysis_ProcessEvents
                     '------------------------------------------------------
                     Do
                         D = TXTReader2.ReadEvent(FileStream, EndofFile, S_P1, ChLen, SampleRate)
-                        D.EventTime = EventDate
-                        D.SubSecondOrder = CByte(ItemNum)
+                        D.EventTime = EventDate.AddSeconds((ItemNum - 1) \ 255)
+                        D.SubSecondOrder = CByte((ItemNum - 1) Mod 255 + 1)
                         ItemNum += 1
+                        EventID = DBtmp.dbEvent_CheckExists(InstrumentID, D.EventTime, D.SubSecondOrder, MemType)
                         If EventID = 0 Then
                             TrigNumber = DBtmp.dbEvent_ReadTriggerNumber_Next(EventMasterID, MemType)
                         Else

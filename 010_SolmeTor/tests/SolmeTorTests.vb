@@ -167,15 +167,42 @@ Public Class SolmeTorTests
     End Sub
 
     ' Typed .txt and .csv files (an info line, channel names, rows of time x y z) of 2052 rows, a
-    ' block of 2048 and one of 4: every block is stored, under the file's channel names.
+    ' block of 2048 and one of 4, after a .SXd: every block is stored as a signal event with its
+    ' own trigger number (the two files share a trip, as their descriptions match), under the
+    ' file's channel names.
     <Fact>
     Public Sub StoresEveryBlockOfTextFiles()
         Dim Rows = {"pulse", "Time X Y Z"}.Concat(Enumerable.Range(0, 2052).Select(Function(I) I / 1000 & " 0 " & I Mod 7 & " 0"))
         File.WriteAllLines(Work & "pulse.txt", Rows.Select(Function(L) L.Replace(" ", vbTab)))
         File.WriteAllLines(Work & "pulse.csv", Rows.Select(Function(L) L.Replace(" ", ",")))
-        Dim DS As DataSet = Process(Work & "pulse.txt", Work & "pulse.csv")
-        Assert.Equal({2, 2}, DS.Tables("Events").Select().GroupBy(Function(R) R("InstrumentID")).Select(Function(E) E.Count))
-        Assert.Equal({"X", "Y", "Z"}, DS.Tables("EventsMasterChannels").Select("Channel > 0", "Channel").Select(Function(R) R("Description")).Distinct)
+        Dim DS As DataSet = Process("sample.SXd", Work & "pulse.txt", Work & "pulse.csv")
+        Dim Text As String = "EventMasterID <> " & Trip(DS, "sample.SXd")
+        Assert.Equal({"0 1", "0 2", "0 3", "0 4"}, DS.Tables("Events").Select(Text, "TriggerNumber").Select(Function(R) R("TriggerMethodID") & " " & R("TriggerNumber")))
+        Assert.Equal({"X", "Y", "Z"}, DS.Tables("EventsMasterChannels").Select(Text & " AND Channel > 0", "Channel").Select(Function(R) R("Description")).Distinct)
+    End Sub
+
+    ' A batch finds each file's own trip: a .SXd imported again after another file finds the trip it
+    ' made the first time, and an .ATd of the same unit with only a timer event takes no trip of the
+    ' file before it.
+    <Fact>
+    Public Sub FindsEachFilesOwnTripAfterAnotherFile()
+        Dim Text As String = File.ReadAllText(Path.Combine(Here, "Data", "timer.ATd"))
+        File.WriteAllText(Work & "later.ATd", Text.Remove(Text.IndexOf("""SignalEvents""")).Replace("10:20:00Z", "11:20:00Z") & """SignalEvents"":[]}")
+        Dim First As Integer = Trip(Process("vib.ATd", "sample.SXd"), "sample.SXd")
+        Dim DS As DataSet = Process("timer.ATd", Work & "later.ATd", "sample.SXd")
+        Assert.Equal(First, Trip(DS, "sample.SXd"))
+        Assert.Equal({"0 1", "1 1"}, Events(DS, Trip(DS, "timer.ATd")).Select(Function(R) R("TriggerMethodID") & " " & R("TriggerNumber")))
+        Assert.Equal({"1 1"}, Events(DS, Trip(DS, "later.ATd")).Select(Function(R) R("TriggerMethodID") & " " & R("TriggerNumber")))
+    End Sub
+
+    ' A .txt file of 256 blocks: the import stores all of them.
+    <Fact>
+    Public Sub StoresATextFileOfMoreThan255Blocks()
+        File.WriteAllLines(Work & "long.txt", {"long", "Time X Y Z"}.Concat(Enumerable.Range(0, 255 * 2048 + 1).Select(Function(I) I / 1000 & " 0 " & I Mod 7 & " 0")).Select(Function(L) L.Replace(" ", vbTab)))
+        Dim P As New Analysis_ProcessEvents With {.FileNames = {Work & "long.txt"}}
+        P.Compute()
+        Dim DS As DataSet = OpenDB().ReadEventTable(False)
+        Assert.Equal(256, Events(DS, Trip(DS, "long.txt")).Length)
     End Sub
 
     ' A text file named .SXd: the program says the instrument type is unknown (answered here), and
