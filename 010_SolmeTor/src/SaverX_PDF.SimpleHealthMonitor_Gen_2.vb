@@ -845,8 +845,10 @@ Partial Module SaverX_PDF
         TmpRow2.Cells.Add(RHStr)
         TmpRow2.Cells(1).ColumnSpan = 3
 
-        ' The change-rate row appears only when TimerMemoryProtection is 1 or 2.
+        ' The change-rate row appears only when TimerMemoryProtection is 1 or 2. Its rate was
+        ' converted in the user's mode, so unit 6 is back in that mode while the row is made.
         If (ORSensorSetup.SetupGen.TimerMemoryProtection = 1) Or (ORSensorSetup.SetupGen.TimerMemoryProtection = 2) Then
+            U.SetUnit(6, UnitMode_Bak)
             TmpRow2 = Table_AddRow(TmpTable2, Header_BackColor)
             TmpRow2.Cells.Add("Maximum Temperature Change Rate")
             TmpRow2.Cells.Add(Format(TmpAvgVelChg, "f2") & " " & U.Units(6).Label & "/hour")
@@ -856,6 +858,7 @@ Partial Module SaverX_PDF
                 If (U.TempIncreamentConv_Out(SHM_TRHP.MaxTemperatureRate) < TmpAvgVelChg) Then TmpRow2.Cells(1).BackgroundColor = RgbColor.Red
             End If
             TmpRow2.Cells(1).ColumnSpan = 3
+            U.SetUnit(6, 0)
         End If
 
         TmpRow2 = Table_AddRow(TmpTable2, Header_BackColor)

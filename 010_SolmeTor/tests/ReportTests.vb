@@ -348,5 +348,45 @@ Partial Public Class SolmeTorTests
                 Assert.All(Lines, Sub(L) Assert.Equal(Lines(0).Split(","c).Length, L.Split(","c).Length))
             Next
         End Sub
+
+        ' Simple Health Monitor (Gen 2) in °C on a trip whose setup has timer memory protection and
+        ' the temperature alarm on (its 5 °C/hour rate limit): timer readings of 20 and 26 °C show a
+        ' rate of 6 °C/hour, labelled in °C and shown red.
+        <Fact>
+        Public Sub HealthTemperatureRateInTheUsersUnit()
+            Dim S As New SaverXHardware.SaverXCom
+            S.DefaultSetup()
+            S.SetupGen.TimerMemoryProtection = 1
+            S.SetupGen.TimerModeWakeupInterval = 600
+            Dim TRHP As ValueType = Run("Gen_DefaultSafetyLevels_TRHPressure")
+            TRHP.GetType.GetField("AlarmTemperature").SetValue(TRHP, CByte(1))
+            Run("FileSetupSaveXML", T.Dir & "A.SXs", S, G("SHM_BELMEZA"), G("SHM_Gen"), TRHP)
+            Dim X = File.ReadAllBytes(T.Dir & "A.SXs")
+            Dim Attach = Enumerable.Range(0, 10).Select(Function(I) CByte(I)).Concat(BitConverter.GetBytes(X.Length)).Concat(X).ToArray
+            Dim DS As DataSet = T.DS.Copy
+            Dim M = DS.Tables("EventsMaster").Select("EventMasterID=" & T.Shock)(0)
+            Dim N As Integer = T.DB.dbEventMaster_Update(0, M("InstrumentID"), S, Nothing, Nothing, Attach, "rate.SXd", Now, Now)
+            Dim R = DS.Tables("EventsMaster").NewRow
+            R.ItemArray = M.ItemArray
+            R("EventMasterID") = N
+            DS.Tables("EventsMaster").Rows.Add(R)
+            Dim Ev = DS.Tables("Events").Select("EventMasterID=" & T.Shock, "EventTime")
+            For Each E In Ev
+                E("EventMasterID") = N : E("TriggerMethodID") = 1
+            Next
+            Ev(0)("Temperature") = 20 : Ev(1)("Temperature") = 26
+            Dim U As SaverXUnitConverstions.UnitConversions = G("U"), Was = U.Units(6).UnitMode
+            U.SetUnit(6, SaverXUnitConverstions.UnitConversions.UnitTemp.Deg_C)
+            Try
+                Dim Text = T.PDF("Report_SimpleHealthMonitor_Gen_2", T.Filter(N), T.DB, DS)
+                Assert.Matches("Maximum Temperature Change Rate\s+6.00 °C/hour", Text)
+                ' Its page (the second) at 36 dpi: the rate's cell is the only red one.
+                Diagnostics.Process.Start(New ProcessStartInfo("pdftoppm", "-r 36 -f 2 -l 2 -png -singlefile """ & T.Dir & "Report_SimpleHealthMonitor_Gen_2.pdf"" """ & T.Dir & "T2""") With {.UseShellExecute = False}).WaitForExit()
+                Dim B As New Bitmap(T.Dir & "T2.png")
+                Assert.True(Enumerable.Range(0, B.Width * B.Height).Any(Function(I) B.GetPixel(I Mod B.Width, I \ B.Width).ToArgb = Color.Red.ToArgb))
+            Finally
+                U.SetUnit(6, Was)
+            End Try
+        End Sub
     End Class
 End Class
