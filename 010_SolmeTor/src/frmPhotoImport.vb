@@ -285,7 +285,7 @@ Public Class frmPhotoImport
         GU.trace.Series(0).OnOff = 0
         TraceRec1.Ymax = 10 : TraceRec1.Ymin = 0.00000001
         '--------- Create bitmaps used: time, psd, to combine everthing -----------------
-        BmpFrame1 = New Bitmap(720, 480)
+        BmpFrame1 = New Bitmap(1920, 1080)
         BmpTime = New Bitmap(328, 130)
         BmpPSD = New Bitmap(238, 190)
         '--- create graphics object that is associated with bitmap ---------------
@@ -385,7 +385,7 @@ Public Class frmPhotoImport
         FrameNumber += 1
     End Sub
     ''' <summary>
-    ''' Same frame sequence as EportPhotoData, on a 320x240 layout. The output folder is named from
+    ''' Same frame sequence as EportPhotoData, on a 720x480 layout. The output folder is named from
     ''' the trigger text of the first DVe row.
     ''' </summary>
     Sub ExportPhotoData_2(ByVal DVndx As DataView, ByVal DVe As DataView, ByVal FPathOut As String)
@@ -429,7 +429,7 @@ Public Class frmPhotoImport
         GU.trace.Series(0).OnOff = 0
         TraceRec1.Ymax = 10 : TraceRec1.Ymin = 0.00000001
         '--------- Create bitmaps used: time, psd, to combine everthing -----------------
-        BmpFrame1 = New Bitmap(320, 240)
+        BmpFrame1 = New Bitmap(720, 480)
         BmpTime = New Bitmap(328, 130)
         BmpPSD = New Bitmap(238, 190)
         BmpFrame2 = New Bitmap(640, 480)

@@ -322,4 +322,43 @@ Partial Public Class SolmeTorTests
         End Try
     End Sub
 
+    ' Mono makes a folder named with "\" (the export's own) that its Directory.Delete can't remove.
+    Private Declare Function rmdir Lib "libc" (Name As String) As Integer
+
+    ' A trip's photo frames in each layout (HD and SD): the summary panel, the time and PSD graphs
+    ' and the logo land on the saved frame around the photo. The logos and frame folders are the
+    ' export's fixed Windows names, here in the current folder.
+    <Fact>
+    Public Sub ExportsPhotoFramesWithTheirPanel()
+        Dim DS As DataSet = Process("gps.ATd")
+        Dim Was = Environment.CurrentDirectory
+        Environment.CurrentDirectory = Work
+        Try
+            For Each Logo In {"C:\Marketing_Materials\Home\NewWeb\Logos\VALSARIX-NoBar-Mini.png", "C:\SaverX\SolmeTor\Bitmaps\LFTL-Logo-Large2.png"}
+                Using B As New Bitmap(240, 73), LG As Graphics = Graphics.FromImage(B)
+                    LG.Clear(Color.Lime)
+                    B.Save(Logo)
+                End Using
+            Next
+            Dim Ndx As New DataTable
+            Ndx.Columns.Add("FileName", GetType(String)) : Ndx.Columns.Add("FixTime", GetType(Date)) : Ndx.Columns.Add("TimeDiff", GetType(Integer))
+            Ndx.Rows.Add(Jpg(Work & "p.jpg", 64), Events(DS, Trip(DS, "gps.ATd"))(0)("EventTime"))
+            Dim DVe As New DataView(DS.Tables("Events"), "EventMasterID=" & Trip(DS, "gps.ATd"), "EventTime", DataViewRowState.CurrentRows)
+            Dim F As New frmPhotoImport With {.db = OpenDB(), .DS = DS}
+            F.EportPhotoData(New DataView(Ndx), DVe, "")
+            F.ExportPhotoData_2(New DataView(Ndx), DVe, "")
+            ' Points in the panel, the Time and PSD label strips (navy) and the logo (lime).
+            For Each Frame In {("G:\PNG_Frames_1_0001\", {1065, 21, 21, 900, 1065, 600, 1070, 345}), ("G:\SD_Frames\PNG_Frames_1_Events_Signal - 1\", {406, 51, 73, 420, 406, 420, 410, 165})}
+                Using B As New Bitmap(Frame.Item1 & "Frame_00000000.png")
+                    Assert.Equal({Color.Navy, Color.Navy, Color.Navy, Color.Lime}.Select(Function(C) C.ToArgb), Enumerable.Range(0, 4).Select(Function(I) B.GetPixel(Frame.Item2(2 * I), Frame.Item2(2 * I + 1)).ToArgb))
+                End Using
+            Next
+        Finally
+            For Each D In Directory.GetDirectories(Work)
+                rmdir(D)
+            Next
+            Environment.CurrentDirectory = Was
+        End Try
+    End Sub
+
 End Class
