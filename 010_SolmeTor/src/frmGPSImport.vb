@@ -58,7 +58,7 @@ Partial Public Class frmGPSImport
             If RadioButton2.Checked = True Then impGPS = GPS_Import_Type.Event_To_GPS
             If RadioButton3.Checked = True Then impGPS = GPS_Import_Type.Interpolate_Between_GPS
             ' The designer limits the offset to -43200..43200 seconds, which is 12 hours either
-            ' way. It is added to the GPS time here and to the event time in the other two modes.
+            ' way. In every mode an event time plus the offset is the GPS time it matches.
             Dim offSet As Integer = Convert.ToInt32(NumericUpDown1.Value)
             Try
                 ImportGPS(FileName, EventMasterID, impGPS, offSet)
@@ -155,7 +155,7 @@ Partial Public Class frmGPSImport
                     If GPSFix.FixStatus = &H0 Or GPSFix.FixStatus = &HFF Then
                         eventTime = GPSFix.FixTime
                         If TimeOffsetSec <> 0 Then
-                            eventTime = eventTime.AddSeconds(TimeOffsetSec)
+                            eventTime = eventTime.AddSeconds(-TimeOffsetSec)
                         End If
                         eventID = db.dbEvent_FindNearest(EventMasterID, eventTime)
                         If eventID > 0 Then

@@ -103,9 +103,10 @@ Public Class frmPhotoImport
                 FName = ERow.Item("FileName")
                 TimeVal1 = ERow.Item("FixTime")
                 If NumericUpDown1.Value <> 0 Then
-                    ' The offset shifts the photo time before the search. For example, a photo at
-                    ' 10:00:00 with an offset of -30 is matched as 09:59:30.
-                    TimeVal1 = CType(TimeVal1, Date).AddSeconds(NumericUpDown1.Value)
+                    ' The offset shifts the photo time back before the search, as the other mode
+                    ' adds it to the event time. A photo at 10:00:00 with an offset of -30 is matched
+                    ' as 10:00:30.
+                    TimeVal1 = CType(TimeVal1, Date).AddSeconds(-NumericUpDown1.Value)
                 End If
                 EventID = db.dbEvent_FindNearest(EventMasterID, TimeVal1)
                 ' An EventID of 0 or less means no event was found, and the photo is skipped.

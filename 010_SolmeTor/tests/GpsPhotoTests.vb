@@ -361,4 +361,29 @@ Partial Public Class SolmeTorTests
         End Try
     End Sub
 
+    ' The one Time Offset of the track and photo imports, in each matching mode: an event time plus
+    ' the offset is the time of the fix or photo that goes with it. The track's clock here is 30 min
+    ' behind the events' (-1800), the camera's 400 s ahead, with its photo 600 s after the middle event.
+    <Fact>
+    Public Sub AppliesTheTimeOffsetAlikeInEachMode()
+        ImportsAGPSTrackForTheTripsEvents("gps", 1, -1800, "-1790 41", "45.4 41 45.5")
+        Dim Attached As Integer = 0
+        For Each PhotoToEvent In {True, False}
+            Dim DS As DataSet = Process("gps.ATd")
+            Dim E = Events(DS, Trip(DS, "gps.ATd"))
+            Directory.CreateDirectory(Work & "photos")
+            File.SetLastWriteTimeUtc(Jpg(Work & "photos/a.jpg", 16), Date.SpecifyKind(CDate(E(1)("EventTime")).AddSeconds(600), DateTimeKind.Utc))
+            Dim F As New frmPhotoImport With {.db = OpenDB(), .DS = DS, .EventMasterID = Trip(DS, "gps.ATd")}
+            F.Show()
+            Find(Of RadioButton)(F, "RadioButton1").Checked = PhotoToEvent
+            Find(Of RadioButton)(F, "RadioButton2").Checked = Not PhotoToEvent
+            Find(Of NumericUpDown)(F, "NumericUpDown1").Value = 400
+            Find(Of TextBox)(F, "TextBox1").Text = Work & "photos\"
+            Find(Of Button)(F, "Button1").PerformClick()
+            ' Each pass adds the photo to the middle event (the trip's events stay in the database).
+            Attached += 1
+            Assert.Equal({0, Attached, 0}, E.Select(Function(R) OpenDB().ReadEventPhoto(R("EventID")).Rows.Count))
+        Next
+    End Sub
+
 End Class
