@@ -315,6 +315,8 @@ Public Class frmSummarySelect
         If Tmp1.Length > 0 Then Tmp1 = "(" & Tmp1 & ")"
         If Tmp2.Length > 0 Then Tmp2 = "(" & Tmp2 & ")"
         Tmp_SQL = "(" & Tmp1 & Tmp21 & Tmp2 & ")"
+        ' Nothing is added when no type or orientation is checked.
+        If Tmp_SQL = "()" Then Exit Sub
 
         If SQLc.Length > 0 Then
             Tmp3 = " AND "
