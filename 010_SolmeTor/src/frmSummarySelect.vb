@@ -352,9 +352,10 @@ Public Class frmSummarySelect
         End If
 
         ' The # delimiters and the month-first order form the date literal the UPDATE is run with.
-        ' The tt designator is needed because hh is a 12-hour clock.
-        SQLc = SQLc & Cmd1 & "EventTime >= #" & Format(Start_Time, "MM/dd/yyyy hh:mm:ss tt") & "# AND " & _
-                            "EventTime <= #" & Format(End_Time, "MM/dd/yyyy hh:mm:ss tt") & "# "
+        ' The tt designator is needed because hh is a 12-hour clock. The invariant culture keeps the
+        ' '/' separators, the Gregorian year and the AM/PM designator whatever the regional settings.
+        SQLc = SQLc & Cmd1 & "EventTime >= #" & Start_Time.ToString("MM/dd/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture) & "# AND " & _
+                            "EventTime <= #" & End_Time.ToString("MM/dd/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture) & "# "
 
         DisplaySQL()
         btnRunSQL.Enabled = True
