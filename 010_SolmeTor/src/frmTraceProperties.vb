@@ -234,8 +234,11 @@ Public Class frmTraceProperties
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        ' Defaults fill the rows only; TraceProperties keeps its values until OK.
+        Dim Kept() As TracePropertyDetails = TraceProperties.Clone
         DefaultTraceProperties()
         LoadColorTable()
+        Kept.CopyTo(TraceProperties, 0)
     End Sub
 
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
