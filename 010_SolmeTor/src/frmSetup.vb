@@ -523,8 +523,12 @@ Public Class frmSetup
         Dim tmpSaverX As SaverXHardware.SaverXCom
         tmpSaverX = S
 
-        ' S must hold the form's current, unsaved settings while SaverX_EventsPossible runs. It is
-        ' set back to tmpSaverX straight after the call.
+        ' S must hold the form's current, unsaved settings while SaverX_EventsPossible runs. They
+        ' go into copies of the setup, so Cancel leaves tmpSaverX as it was, and S is set back to
+        ' tmpSaverX straight after the call.
+        S = New SaverXHardware.SaverXCom
+        DeepCopy(tmpSaverX.SetupGen, S.SetupGen)
+        DeepCopy(tmpSaverX.SetupChans, S.SetupChans)
         S = SaveSetupSettings()
 
         tmpFlashMemSize = IStatus.FlashMem_Size
@@ -532,7 +536,7 @@ Public Class frmSetup
             tmpFlashMemSize = 0
         End If
 
-        With tmpSaverX
+        With S
 
             ' tmpFlashMemSize * 16384 / 1024 is the size times 16. For example, 8 becomes 128.
             Call .SaverX_EventsPossible(ActualFlashSpace, 262144, ResBinSize, EventsPossible(0), EventsPossible(1), Instr, CInt(CDbl(tmpFlashMemSize) * 16384 / 1024))
