@@ -82,4 +82,53 @@ Partial Public Class SolmeTorTests
         Assert.Equal(Before, Summary())
     End Sub
 
+    ' Summary Selector: an impact type Add with nothing ticked adds nothing, and an event time span
+    ' from before 11:15 to after noon, added under a regional setting with '.' between the date
+    ' parts, or with no AM/PM and another calendar, runs on that span.
+    <Fact>
+    Public Sub SelectsTheSummaryEventsByTimeAfterAnEmptyImpactTypeInAnyCulture()
+        Dim DS As DataSet = Process("vib.ATd")
+        Dim DB = OpenDB(), M As Integer = Trip(DS, "vib.ATd")
+        Dim Second As Date = CDate(Events(DS, M)(1)("EventTime")).ToLocalTime
+        Dim Summary = Function() String.Join(" ", Events(DB.ReadEventTable(False), M).Select(Function(R) R("Summary")))
+        Dim Pick = Sub(Impact As Boolean)
+                       Dim F As New frmSummarySelect With {.db = DB, .EventMasterID = M, .XTimeStart = Second.AddMinutes(-1), .XTimeEnd = Second.AddHours(2)}
+                       F.Show()
+                       Find(Of Button)(F, "Button2").PerformClick()
+                       Dim Tabs = Find(Of TabControl)(F, "TabControl1")
+                       Tabs.SelectedTab = Find(Of TabPage)(F, "TabPage2")
+                       If Impact Then Find(Of Button)(F, "Btn_Add_ImpactType").PerformClick()
+                       Tabs.SelectedTab = Find(Of TabPage)(F, "TabPage3")
+                       Find(Of Button)(F, "Btn_Add_Time").PerformClick()
+                       Find(Of Button)(F, "btnRunSQL").PerformClick()
+                       F.Close()
+                   End Sub
+        Using Answer As Timer = AnswerMessages()
+            Pick(True)
+            Assert.Equal("False True", Summary())
+            For Each Name In {"de-DE", "th-TH"}
+                InCulture(Name, Sub() Pick(False))
+                Assert.Equal("False True", Summary())
+            Next
+        End Using
+    End Sub
+
+    ' Setup Details of a 3X90: a new signal sample rate, counted into the events possible, is
+    ' dropped by Cancel and kept by OK.
+    <Fact>
+    Public Sub CancelDropsTheChangedSetupDetails()
+        Dim S As SaverXHardware.SaverXCom = G("S")
+        Dim Was As Single = -1
+        For Each Btn In {"Btn_Cancel", "Btn_OK"}
+            Dim F As New frmSetup With {.TargetInstrument = 4}
+            F.Show()
+            If Was < 0 Then Was = S.SetupGen.SigSampleRate
+            Find(Of ComboBox)(F, "ComboBox1S").Text = If(Was = 1000, "500", "1000")
+            Dim Recount As Timer = Member(F, "UpdateEventsPossible")
+            Pump(Function() Not Recount.Enabled)
+            Find(Of Button)(F, Btn).PerformClick()
+            Assert.Equal(If(Btn = "Btn_OK", If(Was = 1000, 500, 1000), Was), S.SetupGen.SigSampleRate)
+        Next
+    End Sub
+
 End Class

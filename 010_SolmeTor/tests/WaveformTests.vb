@@ -16,4 +16,21 @@ Partial Public Class SolmeTorTests
         F.Close()
     End Sub
 
+    ' Graph trace properties: Defaults shows the default colours, and Cancel then leaves the
+    ' settings as they were.
+    <Fact>
+    Public Sub CancelAfterDefaultsKeepsTheTraceProperties()
+        Dim T As Array = G("TraceProperties")
+        Dim P As ValueType = T.GetValue(6)
+        P.GetType.GetField("TColor").SetValue(P, Color.Orange.ToArgb)
+        T.SetValue(P, 6)
+        Dim F As New frmTraceProperties
+        F.Show()
+        Find(Of Button)(F, "Button3").PerformClick()
+        Dim DT As DataTable = Member(F, "DT")
+        Assert.Equal(Color.Red.ToArgb, CInt(DT.Select("ItemID = 6")(0)("TColor")))
+        Find(Of Button)(F, "Button2").PerformClick()
+        Assert.Equal(Color.Orange.ToArgb, CInt(T.GetValue(6).TColor))
+    End Sub
+
 End Class
