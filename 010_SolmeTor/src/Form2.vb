@@ -65,6 +65,9 @@ Public Class Form2
         End If
 
         Dim err As SaverAPI.ErrorInformation = S.cSaver.SetCellConfiguration(cc)
+        If err.errorCode <> 0 Then
+            MsgBox("SaverAPI.SaverError: " & err.errorMessage)
+        End If
 
     End Sub
 

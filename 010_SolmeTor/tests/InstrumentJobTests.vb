@@ -31,4 +31,28 @@ Public Class InstrumentJobTests
         Assert.True(Read.Invoke(Nothing, New Object() {0, Work & "c.pdf"}))
         Assert.StartsWith("%PDF", File.ReadAllText(Work & "c.pdf"))
     End Sub
+
+    ' Form2's Set Cell Config after the connected AT unit is unplugged: the failed write is shown,
+    ' not passed over as applied.
+    <Fact>
+    Public Sub ShowsAFailedCellConfigWrite()
+        Start("AT")
+        S.SaverX_Unit_Connect(0, 0)
+        Environment.SetEnvironmentVariable("SAVER_SIM_UNITS", "")
+        Dim F As New Form2
+        F.Show()
+        Dim Shown As New List(Of String)
+        Using Answer As New Timer With {.Interval = 50, .Enabled = True}
+            AddHandler Answer.Tick, Sub()
+                                        For Each M In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name = "MessageBoxForm").ToList
+                                            Shown.Add(M.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(M))
+                                            M.Controls.OfType(Of Button).First.PerformClick()
+                                        Next
+                                    End Sub
+            DirectCast(F.Controls.Find("btn_SetCfgCell", True)(0), Button).PerformClick()
+        End Using
+        F.Close()
+        Assert.Equal(1, Shown.Count)
+        Assert.StartsWith("SaverAPI.SaverError: ", Shown(0))
+    End Sub
 End Class
