@@ -2042,7 +2042,7 @@ Partial Public Class Renderers
     Private Function GetClassCThresHold1(ByVal UpperThresHold As Double, ByVal LowerThresHold As Double) As Threshold
 
         Dim ClassCThreshold1 As New Threshold(UpperThresHold, LowerThresHold)
-        Dim ClassCPen As New Pen(New TextureBrush(New Bitmap("C:/sample home/framework/data/icons/darkbuffgranite.bmp")), 3)
+        Dim ClassCPen As New Pen(New TextureBrush(New Bitmap((mShapefileDataDirectory & "\Images\darkbuffgranite.bmp").Replace("\"c, Path.DirectorySeparatorChar))), 3)
         Dim ClassCSymbolRendrer1 As New SymbolRenderer(New LineSymbol(ClassCPen))
 
         ClassCThreshold1.SymbolRenderers.Add(ClassCSymbolRendrer1)

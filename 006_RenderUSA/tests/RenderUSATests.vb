@@ -97,4 +97,17 @@ Public Class RenderUSATests
         Assert.Equal(22, Layers.Count)
     End Sub
 
+    <Fact>
+    Public Sub GroundTransportationTileTakesItsTextureFromTheDataFolder()
+        Shp(Data & "\A\B\12345678lkc.shp")
+        Using B As New Bitmap(2, 2)
+            B.Save(IO.Path.Combine(Data, "Images", "darkbuffgranite.bmp"))
+        End Using
+        IO.File.WriteAllText(Root & "\SpatialIndex.txt", "")
+        Dim Tile As New RenderUSALayer(Data & "\A\B\12345678lkc.shp", RenderUSALayer.LayerTypes.USADynamicly)
+        GetType(Renderers).GetMethod("RenderLayer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New Renderers(Root, Data), {Tile})
+        Assert.Equal("Ground Transportation", Tile.Name)
+        Assert.Equal(Drawing2D.PenType.TextureFill, CType(Tile.Thresholds(0).SymbolRenderers(0).Symbols(0), LineSymbol).Pen.PenType)
+    End Sub
+
 End Class
